@@ -1,0 +1,3 @@
+Public Class frmLangMaint
+Inherits System.Windows.Forms.Form
+End Class
