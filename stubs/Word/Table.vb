@@ -1,0 +1,177 @@
+' Stand-in for Microsoft Word (a host program; there is no COM here), used by BradeVik's cWordPrintNet:
+' tables of the plain text document. Cell texts are the content; style, widths, heights and borders are
+' kept and change nothing.
+
+''' <summary>
+''' The tables of a document or of the selection, counted from 1.
+''' </summary>
+Public Class Tables
+    Private moStory As cStory
+    Private maTables As List(Of Table)
+
+    Friend Sub New(ByVal oStory As cStory, ByVal aTables As List(Of Table))
+        moStory = oStory
+        maTables = aTables
+    End Sub
+
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As Table
+        Get
+            Return maTables(Index - 1)
+        End Get
+    End Property
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return maTables.Count
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Puts an empty table at the range's place in its story; the selection goes to its first cell.
+    ''' </summary>
+    Public Function Add(ByVal Range As Range, ByVal NumRows As Integer, ByVal NumColumns As Integer, _
+            ByVal DefaultTableBehavior As WdDefaultTableBehavior, ByVal AutoFitBehavior As WdAutoFitBehavior) As Table
+        Range.moStory.MoveToCaretOf(Range)
+        Return Range.moStory.InsertTable(NumRows, NumColumns)
+    End Function
+End Class
+
+Public Class Table
+    Private moStory As cStory
+    Friend maRows As New List(Of Row)
+    Private moColumns As Columns
+    Private moBorders As New Borders
+
+    Friend Sub New(ByVal oStory As cStory, ByVal iRows As Integer, ByVal iColumns As Integer)
+        Dim i As Integer
+
+        moStory = oStory
+        moColumns = New Columns(iColumns)
+        For i = 1 To iRows
+            maRows.Add(New Row(iColumns))
+        Next
+    End Sub
+
+    Public Property Style() As Object
+
+    Public ReadOnly Property Columns() As Columns
+        Get
+            Return moColumns
+        End Get
+    End Property
+
+    Public ReadOnly Property Borders() As Borders
+        Get
+            Return moBorders
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Puts the caret in the first cell.
+    ''' </summary>
+    Public Sub [Select]()
+        moStory.MoveTo(moStory.maBlocks.IndexOf(Me))
+    End Sub
+End Class
+
+''' <summary>
+''' The rows of the selection; their height and heading settings are kept on each row.
+''' </summary>
+Public Class Rows
+    Private maRows As List(Of Row)
+
+    Friend Sub New(ByVal aRows As List(Of Row))
+        maRows = aRows
+    End Sub
+
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As Row
+        Get
+            Return maRows(Index - 1)
+        End Get
+    End Property
+
+    Public WriteOnly Property HeadingFormat() As Boolean
+        Set(ByVal Value As Boolean)
+            For Each oRow As Row In maRows
+                oRow.mbHeadingFormat = Value
+            Next
+        End Set
+    End Property
+
+    Public WriteOnly Property HeightRule() As WdRowHeightRule
+        Set(ByVal Value As WdRowHeightRule)
+            For Each oRow As Row In maRows
+                oRow.miHeightRule = Value
+            Next
+        End Set
+    End Property
+
+    Public WriteOnly Property Height() As Single
+        Set(ByVal Value As Single)
+            For Each oRow As Row In maRows
+                oRow.mnHeight = Value
+            Next
+        End Set
+    End Property
+End Class
+
+Public Class Row
+    Friend maCells As New List(Of Cell)
+    Friend mbHeadingFormat As Boolean
+    Friend miHeightRule As WdRowHeightRule
+    Friend mnHeight As Single
+
+    Friend Sub New(ByVal iColumns As Integer)
+        Dim i As Integer
+
+        For i = 1 To iColumns
+            maCells.Add(New Cell)
+        Next
+    End Sub
+End Class
+
+Public Class Cell
+    Friend msText As String = ""
+End Class
+
+''' <summary>
+''' Column widths of a table, counted from 1.
+''' </summary>
+Public Class Columns
+    Private maColumns As New List(Of Column)
+
+    Friend Sub New(ByVal iColumns As Integer)
+        Dim i As Integer
+
+        For i = 1 To iColumns
+            maColumns.Add(New Column)
+        Next
+    End Sub
+
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As Column
+        Get
+            Return maColumns(Index - 1)
+        End Get
+    End Property
+End Class
+
+Public Class Column
+    Public Property Width() As Single
+End Class
+
+Public Class Borders
+    Private maBorders As New Dictionary(Of WdBorderType, Border)
+
+    Default Public ReadOnly Property Item(ByVal Index As WdBorderType) As Border
+        Get
+            If Not maBorders.ContainsKey(Index) Then maBorders(Index) = New Border
+            Return maBorders(Index)
+        End Get
+    End Property
+
+    Public Property Shadow() As Boolean
+End Class
+
+Public Class Border
+    Public Property LineStyle() As WdLineStyle
+End Class
