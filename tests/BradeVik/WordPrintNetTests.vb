@@ -1,0 +1,64 @@
+Imports BradeVik
+Imports ReportDataType = BradeVik.cWordPrintNet.ReportDataType
+
+''' <summary>
+''' Reports through cWordPrintNet into the Word stand-in, saved with OutPutMode "F" and read back.
+''' </summary>
+<Collection("Word")>
+Public Class WordPrintNetTests
+
+    Private Shared Function SaveReport(ByVal oReport As cWordPrintNet) As String()
+        Dim sFile As String = Path.Combine(Path.GetTempPath(), "WordReport" & Guid.NewGuid().ToString("N") & ".txt")
+
+        oReport.ReportFileName = sFile
+        oReport.OutPutMode = "F"
+        oReport.EndWord()
+        Try
+            Return File.ReadAllLines(sFile)
+        Finally
+            File.Delete(sFile)
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub ReportHoldsHeaderTextTableAndFooter()
+        Dim oReport As New cWordPrintNet
+        Dim sInsert As String = Path.GetTempFileName()
+
+        File.WriteAllText(sInsert, "Inserted one" & vbCrLf & "Inserted two" & vbCrLf)
+        oReport.InitWord()
+        oReport.OutTextToWord("Stock report", ReportDataType.Header, False)
+        oReport.OutTextToWord("Opening", ReportDataType.Detail, False)
+        oReport.StartTable()
+        oReport.AddColumn()
+        oReport.AddColumn()
+        oReport.Column_Caption(1) = "Item"
+        oReport.Column_Width(2) = 1.5
+        oReport.Column_Bold(2) = True
+        oReport.SendDataToTable(New Object(,) {{"Bolt", "12"}, {"Nut", "30"}}, ReportDataType.Detail, False)
+        oReport.InsertLine()
+        oReport.InsertAFile(sInsert)
+        oReport.OutTextToWord("Closing", ReportDataType.Detail, False)
+        oReport.InsertPageNo("Page ", 2, ReportDataType.Footer, False)
+        oReport.OutTextToWord("Footer text", ReportDataType.Footer, False)
+        File.Delete(sInsert)
+
+        Assert.Equal(New String() {"Stock report", "", "Opening", "Bolt" & vbTab & "12", "Nut" & vbTab & "30", "", _
+            "Inserted one", "Inserted two", "Closing", "", "Page 1", "Footer text"}, SaveReport(oReport))
+    End Sub
+
+    <Fact>
+    Public Sub TableOfOtherWidthIsRefusedAndViewReturnsToBody()
+        Dim oReport As New cWordPrintNet
+
+        oReport.InitWord()
+        oReport.StartTable()
+        oReport.AddColumn()
+        oReport.AddColumn()
+        oReport.SendDataToTable(New Object(,) {{"a", "b", "c"}}, ReportDataType.Header, False)
+        oReport.OutTextToWord("Body", ReportDataType.Detail, False)
+
+        Assert.Equal(New String() {"Body"}, SaveReport(oReport))
+    End Sub
+
+End Class
