@@ -92,6 +92,9 @@ Public Class Selection
         End With
     End Function
 
+    ''' <summary>
+    ''' Moves the caret to the end of its line, its table row or the story; Extend moves it the same way.
+    ''' </summary>
     Public Sub EndKey(Optional ByVal Unit As WdUnits = WdUnits.wdLine, Optional ByVal Extend As WdMovementType = WdMovementType.wdMove)
         Story.MoveToEdge(Unit, True)
     End Sub
@@ -107,7 +110,7 @@ Public Class Selection
     ''' <summary>
     ''' Moves by table cells (the unit cWordPrintNet uses).
     ''' </summary>
-    Public Sub MoveRight(Optional ByVal Unit As WdUnits = WdUnits.wdCell, Optional ByVal Count As Integer = 1, Optional ByVal Extend As WdMovementType = WdMovementType.wdMove)
+    Public Sub MoveRight(ByVal Unit As WdUnits, Optional ByVal Count As Integer = 1, Optional ByVal Extend As WdMovementType = WdMovementType.wdMove)
         Story.MoveCells(Count)
     End Sub
 
