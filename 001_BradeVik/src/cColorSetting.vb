@@ -559,9 +559,9 @@ Public Class cColorSetting
         Dim ArrAllKeys() As String
         Try
             bRet = False
-            ' Every Apply call on a grid comes here and saves the exe configuration file. If that
-            ' file cannot be written, Save throws, the catch runs, the result stays False and no
-            ' colours are applied.
+            ' Every Apply call on a grid comes here and, when keys are missing, saves the exe
+            ' configuration file. If that file cannot be written, Save throws, the catch runs, the
+            ' result stays False and no colours are applied.
             moConfig = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
             If Not moConfig Is Nothing Then
                 colorKey = moConfig.AppSettings.Settings
@@ -589,7 +589,9 @@ Public Class cColorSetting
                     End If
                 Next
                 'Save and then retrieve the new settings
-                moConfig.Save()
+                ' Saved only when keys were added (n counts them before): Mono writes an unchanged
+                ' appSettings section as empty, which would drop every key in it.
+                If colorKey.AllKeys.Length <> n Then moConfig.Save()
                 ' Keys are re-read after the additions so the keys just written are found below.
                 n = colorKey.AllKeys.Length
                 ArrAllKeys = colorKey.AllKeys
