@@ -83,6 +83,7 @@ Public Class LangInitializeTests
         cLangInitialize.LanguageFilePath = sEmptyFolder
         cLangInitialize.LanguageLoaded = False
         Try
+            Assert.False(cLangInitialize.LoadLanguage())
             Assert.Equal("", cLangInitialize.GetLangString("62"))
             Assert.Equal("Invalid User Name.", cLangInitialize.GetLangString("Invalid User Name."))
             Assert.False(cLangInitialize.LanguageLoaded)
