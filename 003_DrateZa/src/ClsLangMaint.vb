@@ -1153,6 +1153,7 @@ Public Class ClsLangMaint
                                     Exit For
                                 End If
                             Next i
+                            miLangMsgCnt = iMsgCtr1
                         End If
                         FileClose(lEngFileNum)
                     End If
