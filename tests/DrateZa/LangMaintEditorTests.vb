@@ -128,6 +128,24 @@ Public Class LangMaintEditorTests
     End Sub
 
     <Fact>
+    Public Sub MissingFileIsRefusedWithAMessage()
+        Dim lsFile As String = Path.Combine(NewFolder(), "GENUTENG.LANG")
+        Dim loLang As New ClsLangMaint
+        Dim liBoxes As Integer
+
+        loLang.LanguageID = "ENG"
+        liBoxes = DriveModal(Of frmLangMaint)(
+            Sub() loLang.ShowEditor(),
+            Sub(oForm)
+                OpenFile(oForm, lsFile)
+                Assert.Null(Grid(oForm).DataSource)
+                Assert.False(Ctl(Of Button)(oForm, "cmdSave").Enabled)
+            End Sub)
+        Assert.Equal(1, liBoxes)
+        Assert.Equal("ENG", loLang.LanguageID)
+    End Sub
+
+    <Fact>
     Public Sub HostActionsAreAbsentUnlessHandedIn()
         Dim lsFile As String = WriteLangFile(NewFolder() & "\GENUTENG.LANG", "Fiel", "Edit")
         Dim loHost As New HostObjects

@@ -101,29 +101,21 @@ Friend Module LangTestHelper
     ''' <summary>
     ''' Runs oShow, which shows a form of type T modally, and drives that form from a timer with
     ''' oDrive. The form is closed afterwards, and a failure inside oDrive is thrown here. Message
-    ''' boxes the code opens on the way are closed too, and their count is returned.
+    ''' boxes the code opens on the way, even inside oDrive, are closed, and their count is returned.
     ''' </summary>
     Friend Function DriveModal(Of T As Form)(ByVal oShow As Action, ByVal oDrive As Action(Of T)) As Integer
         Dim loTimer As New Timer
         Dim loError As Exception = Nothing
         Dim lbDone As Boolean = False
-        Dim liBoxes As Integer = 0
+        Dim liBoxes As Integer
 
         loTimer.Interval = 50
         AddHandler loTimer.Tick,
             Sub()
                 Dim loForm As Form
                 For Each loForm In Application.OpenForms
-                    If IsMessageBox(loForm) Then
-                        ' A message box opened by the code under test.
-                        liBoxes += 1
-                        loForm.Close()
-                        Exit Sub
-                    End If
-                Next
-                If lbDone Then Exit Sub
-                For Each loForm In Application.OpenForms
                     If TypeOf loForm Is T Then
+                        loTimer.Stop()
                         lbDone = True
                         Try
                             oDrive(CType(loForm, T))
@@ -138,7 +130,7 @@ Friend Module LangTestHelper
             End Sub
         loTimer.Start()
         Try
-            oShow()
+            liBoxes = CloseBoxes(oShow)
         Finally
             loTimer.Stop()
             loTimer.Dispose()
