@@ -53,6 +53,20 @@ Public Class LanguageSetupTests
     End Sub
 
     <Fact>
+    Public Sub SetupRefusesToAddALanguageAlreadyDefined()
+        Dim lsExe As String = EnglishFrenchConfig()
+        Dim loLang As New ClsLangMaint
+        Dim liBoxes As Integer
+
+        liBoxes = DriveModal(Of frmLangDefSetup)(
+            Sub() loLang.LanguageSetup(),
+            Sub(oForm) AddLanguage(oForm, "French"))
+
+        Assert.Equal(1, liBoxes)
+        Assert.Null(ConfigValue(lsExe, "LangId3"))
+    End Sub
+
+    <Fact>
     Public Sub SelectionSavesTheCurrentLanguagePointerAndLoadReadsItBack()
         Dim lsExe As String = EnglishFrenchConfig()
         Dim loLang As New ClsLangMaint
