@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' Editor of one language message file (.LANG). ClsLangMaint.ShowEditor shows it modally. The
 ''' messages are held by a ClsLangMaint of its own; spell check, colours and export come from the
