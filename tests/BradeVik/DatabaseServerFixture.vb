@@ -1,0 +1,164 @@
+Imports System.Collections.Concurrent
+Imports System.Data.SqlClient
+Imports System.Diagnostics
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+
+''' <summary>
+''' Starts the SQL Server stand-in (stubs/SqlServer) on a free port with a database folder of its
+''' own, and stops it when the tests of the collection are done. The tests run on one thread of
+''' its own (see OnTestThread).
+''' </summary>
+Public Class DatabaseServerFixture
+    Implements IDisposable
+
+    Private moProcess As Process
+    Private msFolder As String
+    Private moThread As Thread
+    Private moWork As New BlockingCollection(Of Action)
+
+    Public ReadOnly Property Server() As String
+
+    Public Sub New()
+        moThread = New Thread(Sub()
+                                  For Each oWork As Action In moWork.GetConsumingEnumerable()
+                                      oWork()
+                                  Next
+                              End Sub)
+        moThread.SetApartmentState(ApartmentState.STA)
+        moThread.IsBackground = True
+        moThread.Start()
+        ' BradeVik's log gets a file of its own, apart from DrateZa's
+        OnTestThread(Sub()
+                         Dim oMy As Type = GetType(BradeVik.cDatabase).Assembly.GetType("BradeVik.My.MyProject")
+                         Dim oApplication As Object = oMy.GetProperty("Application", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                         CType(CallByName(oApplication, "Log", CallType.Get), Logging.Log).DefaultFileLogWriter.BaseFileName = "BradeVik-tests"
+                     End Sub)
+
+        Dim oProbe As New TcpListener(IPAddress.Loopback, 0)
+        oProbe.Start()
+        Dim iPort As Integer = CType(oProbe.LocalEndpoint, IPEndPoint).Port
+        oProbe.Stop()
+
+        msFolder = Path.Combine(Path.GetTempPath(), "sqlserver-tests-" & Guid.NewGuid().ToString("N"))
+        Dim oStart As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe") & """ " & iPort & " """ & msFolder & """")
+        oStart.UseShellExecute = False
+        oStart.RedirectStandardOutput = True
+        moProcess = Process.Start(oStart)
+        ' the stand-in writes one line once it listens
+        If moProcess.StandardOutput.ReadLine() Is Nothing Then Throw New InvalidOperationException("The SQL Server stand-in did not start.")
+        Server = "127.0.0.1," & iPort
+    End Sub
+
+    ''' <summary>
+    ''' Runs oTest on the one thread these tests share. My.Application belongs to a thread, and
+    ''' under Mono a second My.Application.Log writing to the same log file (from another thread
+    ''' or another assembly) fails with a sharing violation.
+    ''' </summary>
+    Public Sub OnTestThread(ByVal oTest As Action)
+        Dim oError As Exception = Nothing
+        Using oDone As New ManualResetEventSlim
+            moWork.Add(Sub()
+                           Try
+                               oTest()
+                           Catch ex As Exception
+                               oError = ex
+                           Finally
+                               oDone.Set()
+                           End Try
+                       End Sub)
+            oDone.Wait()
+        End Using
+        If oError IsNot Nothing Then ExceptionDispatchInfo.Capture(oError).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' A cDatabase for catalogue sCatalog with a SQL login, not yet opened.
+    ''' </summary>
+    Public Function NewDatabase(ByVal sCatalog As String) As BradeVik.cDatabase
+        Dim oDatabase As New BradeVik.cDatabase
+        oDatabase.DatabaseType = BradeVik.DataSourceType.SQLServer
+        oDatabase.DatabaseServer = Server
+        oDatabase.DatabaseName = sCatalog
+        oDatabase.SQLLoginId = "sa"
+        oDatabase.SQLPassword = "sa"
+        oDatabase.LoginId = "tester"
+        Return oDatabase
+    End Function
+
+    ''' <summary>
+    ''' Runs set-up SQL straight through SqlClient and returns the first value of its result.
+    ''' </summary>
+    Public Function Run(ByVal sCatalog As String, ByVal sSql As String) As Object
+        Using oConn As New SqlConnection("Data Source=" & Server & ";Initial Catalog=" & sCatalog & ";uid=sa;pwd=sa")
+            oConn.Open()
+            Using oCmd As New SqlCommand(sSql, oConn)
+                Return oCmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        moWork.CompleteAdding()
+        SqlConnection.ClearAllPools()
+        If Not moProcess.HasExited Then moProcess.Kill()
+        moProcess.WaitForExit()
+        moProcess.Dispose()
+        If Directory.Exists(msFolder) Then Directory.Delete(msFolder, True)
+    End Sub
+End Class
+
+<CollectionDefinition("SqlServer")>
+Public Class DatabaseServerCollection
+    Implements ICollectionFixture(Of DatabaseServerFixture)
+End Class
+
+''' <summary>
+''' What the BradeVik and SQL Server tests share.
+''' </summary>
+Friend Module DatabaseTestHelpers
+
+    ''' <summary>
+    ''' The text BradeVik's language file gives message iNumber (GetLangString is Friend there).
+    ''' </summary>
+    Friend Function LangText(ByVal iNumber As Integer) As String
+        Dim oMethod As MethodInfo = GetType(BradeVik.cLangInitialize).GetMethod("GetLangString", BindingFlags.NonPublic Or BindingFlags.Static)
+        Return CStr(oMethod.Invoke(Nothing, New Object() {CStr(iNumber)}))
+    End Function
+
+    ''' <summary>
+    ''' Runs fnAction while a Timer hands each visible form (a modal dialog or message box) to
+    ''' oAnswer. After 20 seconds the forms are closed instead, so no test hangs.
+    ''' </summary>
+    Friend Function WithDialogs(Of T)(ByVal oAnswer As Action(Of Form), ByVal fnAction As Func(Of T)) As T
+        Dim oTimer As New System.Windows.Forms.Timer
+        Dim iTicks As Integer = 0
+
+        oTimer.Interval = 200
+        AddHandler oTimer.Tick, Sub()
+                                    oTimer.Stop()
+                                    iTicks += 1
+                                    Dim oForms As New List(Of Form)
+                                    For Each oForm As Form In Application.OpenForms
+                                        If oForm.Visible Then oForms.Add(oForm)
+                                    Next
+                                    For Each oForm As Form In oForms
+                                        If iTicks > 100 Then oForm.Close() Else oAnswer(oForm)
+                                    Next
+                                    oTimer.Start()
+                                End Sub
+        oTimer.Start()
+        Try
+            Return fnAction()
+        Finally
+            oTimer.Dispose()
+        End Try
+    End Function
+
+    Friend Function FindControl(Of T As Control)(ByVal oForm As Form, ByVal sName As String) As T
+        Return CType(oForm.Controls.Find(sName, True)(0), T)
+    End Function
+End Module
