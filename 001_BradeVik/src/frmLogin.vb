@@ -139,8 +139,9 @@ Public Class frmLogin
 
     Private Sub frmLogin_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Only a close by the user, such as the title-bar button, counts as a cancel. Closes by
-        ' code or by Windows leave the flag unchanged.
-        If e.CloseReason = CloseReason.UserClosing Then
+        ' code or by Windows leave the flag unchanged. Mono reports the end of a modal form hidden
+        ' by code (cmdAccept) as a user close too; the form is no longer visible then.
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.Visible Then
             mbCancelSelected = True
         End If
 
