@@ -31,11 +31,14 @@ Public Class DatabaseServerFixture
         moThread.SetApartmentState(ApartmentState.STA)
         moThread.IsBackground = True
         moThread.Start()
-        ' BradeVik's log gets a file of its own, apart from DrateZa's
+        ' on this thread BradeVik's and DrateZa's logs get files of their own
         OnTestThread(Sub()
-                         Dim oMy As Type = GetType(BradeVik.cDatabase).Assembly.GetType("BradeVik.My.MyProject")
-                         Dim oApplication As Object = oMy.GetProperty("Application", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-                         CType(CallByName(oApplication, "Log", CallType.Get), Logging.Log).DefaultFileLogWriter.BaseFileName = "BradeVik-tests"
+                         For Each oAssembly As Assembly In {GetType(BradeVik.cDatabase).Assembly, GetType(DrateZa.ClsLangMaint).Assembly}
+                             Dim sName As String = oAssembly.GetName().Name
+                             Dim oMy As Type = oAssembly.GetType(sName & ".My.MyProject")
+                             Dim oApplication As Object = oMy.GetProperty("Application", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                             CType(CallByName(oApplication, "Log", CallType.Get), Logging.Log).DefaultFileLogWriter.BaseFileName = sName & "-SqlServerTests"
+                         Next
                      End Sub)
 
         Dim oProbe As New TcpListener(IPAddress.Loopback, 0)
@@ -130,8 +133,8 @@ Friend Module DatabaseTestHelpers
     End Function
 
     ''' <summary>
-    ''' Runs fnAction while a Timer hands each visible form (a modal dialog or message box) to
-    ''' oAnswer. After 20 seconds the forms are closed instead, so no test hangs.
+    ''' Runs fnAction while a Timer hands each visible form of this thread (a modal dialog or
+    ''' message box) to oAnswer. After 20 seconds the forms are closed instead, so no test hangs.
     ''' </summary>
     Friend Function WithDialogs(Of T)(ByVal oAnswer As Action(Of Form), ByVal fnAction As Func(Of T)) As T
         Dim oTimer As New System.Windows.Forms.Timer
@@ -143,7 +146,8 @@ Friend Module DatabaseTestHelpers
                                     iTicks += 1
                                     Dim oForms As New List(Of Form)
                                     For Each oForm As Form In Application.OpenForms
-                                        If oForm.Visible Then oForms.Add(oForm)
+                                        ' forms of other tests' threads are theirs to answer
+                                        If oForm.Visible AndAlso Not oForm.InvokeRequired Then oForms.Add(oForm)
                                     Next
                                     For Each oForm As Form In oForms
                                         If iTicks > 100 Then oForm.Close() Else oAnswer(oForm)
