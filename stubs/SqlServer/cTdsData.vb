@@ -56,10 +56,6 @@ Public Class cTdsReader
     Public Function ReadBText() As String
         Return ReadText(ReadByte())
     End Function
-
-    Public Function ReadRest() As Byte()
-        Return ReadBytes(mabData.Length - miPos)
-    End Function
 End Class
 
 ''' <summary>
