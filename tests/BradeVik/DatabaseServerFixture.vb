@@ -31,13 +31,19 @@ Public Class DatabaseServerFixture
         moThread.SetApartmentState(ApartmentState.STA)
         moThread.IsBackground = True
         moThread.Start()
-        ' on this thread BradeVik's and DrateZa's logs get files of their own
+        ' Under Mono each My.Application.Log (one per assembly and thread) has a file listener of
+        ' its own besides the one they share, all on the same log file, and the second listener to
+        ' write gets a sharing violation. On this thread BradeVik and DrateZa keep only the shared
+        ' one, writing to a file of these tests.
         OnTestThread(Sub()
                          For Each oAssembly As Assembly In {GetType(BradeVik.cDatabase).Assembly, GetType(DrateZa.ClsLangMaint).Assembly}
-                             Dim sName As String = oAssembly.GetName().Name
-                             Dim oMy As Type = oAssembly.GetType(sName & ".My.MyProject")
+                             Dim oMy As Type = oAssembly.GetType(oAssembly.GetName().Name & ".My.MyProject")
                              Dim oApplication As Object = oMy.GetProperty("Application", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-                             CType(CallByName(oApplication, "Log", CallType.Get), Logging.Log).DefaultFileLogWriter.BaseFileName = sName & "-SqlServerTests"
+                             Dim oLog As Logging.Log = CType(CallByName(oApplication, "Log", CallType.Get), Logging.Log)
+                             For i As Integer = oLog.TraceSource.Listeners.Count - 1 To 0 Step -1
+                                 If TypeOf oLog.TraceSource.Listeners(i) Is Logging.FileLogTraceListener AndAlso oLog.TraceSource.Listeners(i) IsNot oLog.DefaultFileLogWriter Then oLog.TraceSource.Listeners.RemoveAt(i)
+                             Next
+                             oLog.DefaultFileLogWriter.BaseFileName = "SqlServerTests"
                          Next
                      End Sub)
 
