@@ -94,7 +94,7 @@ Public Class cTdsSession
             moStream = moClient.GetStream()
             Do While ReadMessage(byType, byStatus, abData)
                 ' A pooled connection handed out again asks for a reset: an open transaction ends.
-                If (byStatus And &H18) <> 0 Then ResetSession()
+                If (byStatus And &H8) <> 0 Then ResetSession()
                 Select Case byType
                     Case PKT_PRELOGIN
                         SendPreLoginReply()
