@@ -111,7 +111,7 @@ Public Module mCompareGlobals
                 .HideMatchingRowCol = False
                 .HighlightChanges = False
                 .ExcelReportFolder = System.Windows.Forms.Application.StartupPath
-                .OutPutReportOn = cCompareXLS.tOutPutReportOn.EXCEL
+                .OutPutReportOn = eReportOutputOn.eReportPutSameSheet
                 .Save()
             End With
         End If
