@@ -179,7 +179,6 @@ Public Class cExcelClass
             moException.HandleException(ex)
 
         Finally
-            Return InitExcel
         End Try
 
     End Function
@@ -303,7 +302,6 @@ Public Class cExcelClass
             moException.ShowMessage = True
             moException.HandleException(ex)
         Finally
-            Return ShowExcel
         End Try
     End Function
 
@@ -647,7 +645,6 @@ Public Class cExcelClass
             moException.HandleException(ex)
 
         Finally
-            Return SendDataToExcel
         End Try
 
     End Function
@@ -991,7 +988,6 @@ Public Class cExcelClass
             moException.HandleException(ex)
 
         Finally
-            Return FastImport
         End Try
     End Function
 
@@ -1044,7 +1040,6 @@ Public Class cExcelClass
             PrintExcelReport = False
             moException.HandleException(ex)
         Finally
-            Return (PrintExcelReport)
         End Try
     End Function
 
@@ -1061,7 +1056,6 @@ Public Class cExcelClass
             moException.HandleException(ex)
 
         Finally
-            Return ShowPreview
         End Try
     End Function
 
@@ -1222,14 +1216,14 @@ Public Class cExcelClass
     End Property
     ' reference of application object is given.
 
-    ReadOnly Property XlsApp() As System.Windows.Forms.Application
+    ReadOnly Property XlsApp() As MSXL.Application
         Get
             Return moExcelApp
         End Get
 
 
     End Property
-    ReadOnly Property XlsWorkbook() As System.Windows.Forms.Application
+    ReadOnly Property XlsWorkbook() As MSXL.Workbook
         Get
             Return moWorkBook
         End Get
@@ -2155,7 +2149,6 @@ Public Class cExcelClass
 
             moException.HandleException(ex)
         Finally
-            Return ValidateSendToExcel
         End Try
     End Function
 

@@ -199,7 +199,7 @@ Partial Public Class Range
         End Get
     End Property
 
-    Public ReadOnly Property HorizontalAlignment() As Object
+    Public Property HorizontalAlignment() As Object
         Get
             Select Case FirstCellStyle().Alignment
                 Case NPOI.SS.UserModel.HorizontalAlignment.Left
@@ -220,6 +220,9 @@ Partial Public Class Range
                     Return XlHAlign.xlHAlignGeneral
             End Select
         End Get
+        Set(ByVal value As Object)
+            SetHorizontalAlignment(value)
+        End Set
     End Property
 
     ''' <summary>
@@ -235,10 +238,13 @@ Partial Public Class Range
         End Get
     End Property
 
-    Public ReadOnly Property NumberFormat() As Object
+    Public Property NumberFormat() As Object
         Get
             Return FirstCellStyle().GetDataFormatString()
         End Get
+        Set(ByVal value As Object)
+            SetNumberFormat(value)
+        End Set
     End Property
 
     Public ReadOnly Property HasFormula() As Object
@@ -415,31 +421,43 @@ Partial Public Class Font
         Return oValue
     End Function
 
-    Public ReadOnly Property Name() As Object
+    Public Property Name() As Object
         Get
             Return Common(Function(f) f.FontName)
         End Get
+        Set(ByVal value As Object)
+            SetName(value)
+        End Set
     End Property
 
-    Public ReadOnly Property Size() As Object
+    Public Property Size() As Object
         Get
             Return Common(Function(f) f.FontHeightInPoints)
         End Get
+        Set(ByVal value As Object)
+            SetSize(value)
+        End Set
     End Property
 
-    Public ReadOnly Property Italic() As Object
+    Public Property Italic() As Object
         Get
             Return Common(Function(f) f.IsItalic)
         End Get
+        Set(ByVal value As Object)
+            SetItalic(value)
+        End Set
     End Property
 
     ''' <summary>
     ''' The colour as Excel's number, R + G * 256 + B * 65536; automatic counts as black.
     ''' </summary>
-    Public ReadOnly Property Color() As Object
+    Public Property Color() As Object
         Get
             Return Common(Function(f) ColorNumber(f))
         End Get
+        Set(ByVal value As Object)
+            SetColor(value)
+        End Set
     End Property
 
     Private Function ColorNumber(ByVal oFont As IFont) As Object

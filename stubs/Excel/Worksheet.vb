@@ -39,10 +39,13 @@ Partial Public Class Worksheet
         End Get
     End Property
 
-    Public ReadOnly Property Name() As String
+    Public Property Name() As String
         Get
             Return moSheet.SheetName
         End Get
+        Set(ByVal value As String)
+            Rename(value)
+        End Set
     End Property
 
     ''' <summary>
@@ -66,27 +69,27 @@ Partial Public Class Worksheet
                 End If
             Loop
             If iRow2 = 0 Then
-                Return New Range(Me, 1, 1, 0, 0, Range.RangeKind.Cells)
+                Return New Range(Me, 1, 1, 0, 0, Excel.Range.RangeKind.Cells)
             End If
-            Return New Range(Me, iRow1, iCol1, iRow2, iCol2, Range.RangeKind.Cells)
+            Return New Range(Me, iRow1, iCol1, iRow2, iCol2, Excel.Range.RangeKind.Cells)
         End Get
     End Property
 
     Public ReadOnly Property Cells() As Range
         Get
-            Return New Range(Me, 1, 1, MaxRows, MaxColumns, Range.RangeKind.Cells)
+            Return New Range(Me, 1, 1, MaxRows, MaxColumns, Excel.Range.RangeKind.Cells)
         End Get
     End Property
 
     Public ReadOnly Property Rows() As Range
         Get
-            Return New Range(Me, 1, 1, MaxRows, MaxColumns, Range.RangeKind.Rows)
+            Return New Range(Me, 1, 1, MaxRows, MaxColumns, Excel.Range.RangeKind.Rows)
         End Get
     End Property
 
     Public ReadOnly Property Columns() As Range
         Get
-            Return New Range(Me, 1, 1, MaxRows, MaxColumns, Range.RangeKind.Columns)
+            Return New Range(Me, 1, 1, MaxRows, MaxColumns, Excel.Range.RangeKind.Columns)
         End Get
     End Property
 
