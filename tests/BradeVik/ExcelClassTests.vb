@@ -273,7 +273,7 @@ Public Class ExcelClassTests
         Using oTimer As Timer = CloseWhenShown("Print Preview")
             Assert.True(oExcel.ShowPreview())
         End Using
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text.StartsWith("Excel")).ToList()
             frm.Close()
         Next
         Dim oSheet As ISheet = SaveAndRead(oExcel)
