@@ -136,6 +136,11 @@ Friend Class SheetPrinter
                         oFormat.Alignment = StringAlignment.Center
                     Case NPOI.SS.UserModel.HorizontalAlignment.Right
                         oFormat.Alignment = StringAlignment.Far
+                    Case NPOI.SS.UserModel.HorizontalAlignment.General
+                        ' General alignment puts numbers on the right, as Excel does.
+                        If oCell.CellType = CellType.Numeric OrElse (oCell.CellType = CellType.Formula AndAlso oCell.CachedFormulaResultType = CellType.Numeric) Then
+                            oFormat.Alignment = StringAlignment.Far
+                        End If
                 End Select
                 oFormat.LineAlignment = StringAlignment.Far
                 If Not oStyle.WrapText Then
