@@ -447,7 +447,11 @@ Public Class frmLookup
         Try
             oColumn = grdLookup.SortedColumn
             If oColumn Is Nothing Then
-                oColumn = grdLookup.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+                For Each oColumn In grdLookup.Columns
+                    If oColumn.Visible Then
+                        Exit For
+                    End If
+                Next
             End If
 
             moSearch = New cSearch

@@ -5,6 +5,15 @@
 ''' cGridNavigate and cColorSetting keep Shared state.
 ''' </summary>
 Friend Class LookupDriver
+    ''' <summary>
+    ''' My.Application.Log is one per assembly and thread, all writing the same file, and under
+    ''' Mono a log cannot open that file while another one holds it: its write then throws out of
+    ''' the Catch that logs. Run therefore executes every test of the collection on this one
+    ''' thread, whose BradeVik and DrateZa logs get files of their own (OwnLogFiles).
+    ''' </summary>
+    Private Shared ReadOnly moQueue As New Concurrent.BlockingCollection(Of Action)
+    Private Shared moThread As Threading.Thread
+
     Private ReadOnly moTimer As New Timer
     Private ReadOnly moSteps As Action(Of Form)
     Private moFailure As Exception
@@ -39,6 +48,44 @@ Friend Class LookupDriver
     Friend Sub Check()
         moTimer.Dispose()
         If moFailure IsNot Nothing Then Throw New Exception(moFailure.Message, moFailure)
+    End Sub
+
+    Friend Shared Sub Run(ByVal oTest As Action)
+        Dim oFailure As Exception = Nothing
+        SyncLock moQueue
+            If moThread Is Nothing Then
+                moThread = New Threading.Thread(Sub()
+                                                    OwnLogFiles()
+                                                    For Each oWork As Action In moQueue.GetConsumingEnumerable()
+                                                        oWork()
+                                                    Next
+                                                End Sub)
+                moThread.IsBackground = True
+                moThread.SetApartmentState(Threading.ApartmentState.STA)
+                moThread.Start()
+            End If
+        End SyncLock
+        Using oDone As New Threading.ManualResetEventSlim
+            moQueue.Add(Sub()
+                            Try
+                                oTest()
+                            Catch ex As Exception
+                                oFailure = ex
+                            Finally
+                                oDone.Set()
+                            End Try
+                        End Sub)
+            oDone.Wait()
+        End Using
+        If oFailure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(oFailure).Throw()
+    End Sub
+
+    Private Shared Sub OwnLogFiles()
+        For Each oAssembly As Reflection.Assembly In {GetType(BradeVik.cLookup).Assembly, GetType(DrateZa.ClsLangMaint).Assembly}
+            Dim sName As String = oAssembly.GetName().Name
+            Dim oApplication As Object = oAssembly.GetType(sName & ".My.MyProject").GetProperty("Application", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+            oApplication.Log.DefaultFileLogWriter.BaseFileName = sName & "-LookupTests"
+        Next
     End Sub
 
     Friend Shared Function Grid(ByVal oForm As Form) As DataGridView
