@@ -97,6 +97,7 @@ Partial Class frmLookup
         '
         Me.tlsTxtSearch.Name = "tlsTxtSearch"
         Me.tlsTxtSearch.Size = New System.Drawing.Size(150, 25)
+        Me.tlsTxtSearch.TextBox.MinimumSize = New System.Drawing.Size(150, 0)
         '
         'tlsBtnFind
         '
@@ -153,7 +154,6 @@ Partial Class frmLookup
         '
         'frmLookup
         '
-        Me.AcceptButton = Me.btnOK
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.btnCancel

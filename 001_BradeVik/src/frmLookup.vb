@@ -277,10 +277,8 @@ Public Class frmLookup
             btnCancel.Visible = Not Value
             btnClose.Visible = Value
             If Value Then
-                Me.AcceptButton = Nothing
                 Me.CancelButton = btnClose
             Else
-                Me.AcceptButton = btnOK
                 Me.CancelButton = btnCancel
             End If
         End Set
