@@ -34,6 +34,7 @@ Partial Class frmLookup
         Me.btnOK = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.btnClose = New System.Windows.Forms.Button()
+        Me.btnExport = New System.Windows.Forms.Button()
         CType(Me.grdLookup, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tlsLookup.SuspendLayout()
         Me.pnlButtons.SuspendLayout()
@@ -115,6 +116,7 @@ Partial Class frmLookup
         Me.pnlButtons.Controls.Add(Me.btnOK)
         Me.pnlButtons.Controls.Add(Me.btnCancel)
         Me.pnlButtons.Controls.Add(Me.btnClose)
+        Me.pnlButtons.Controls.Add(Me.btnExport)
         Me.pnlButtons.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.pnlButtons.Location = New System.Drawing.Point(0, 325)
         Me.pnlButtons.Name = "pnlButtons"
@@ -151,6 +153,17 @@ Partial Class frmLookup
         Me.btnClose.Text = "C&lose"
         Me.btnClose.UseVisualStyleBackColor = True
         Me.btnClose.Visible = False
+        '
+        'btnExport
+        '
+        Me.btnExport.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnExport.Location = New System.Drawing.Point(316, 6)
+        Me.btnExport.Name = "btnExport"
+        Me.btnExport.Size = New System.Drawing.Size(75, 25)
+        Me.btnExport.TabIndex = 3
+        Me.btnExport.Text = "&Excel"
+        Me.btnExport.UseVisualStyleBackColor = True
+        Me.btnExport.Visible = False
         '
         'frmLookup
         '
@@ -190,4 +203,5 @@ Partial Class frmLookup
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents btnExport As System.Windows.Forms.Button
 End Class

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The lookup and view dialog behind cLookup.ShowLookup and cView.ShowView. It shows the first
 ''' table of DataSet in a grid. In lookup mode OK returns the chosen rows in SelectedDataSet; in
-''' view mode (ShowAsView) the rows are only shown. The properties may also be set while the dialog
-''' is open, as cLookup does from its IndexChanged handler.
+''' view mode (ShowAsView) the rows are shown and can be exported to Excel. The properties may also
+''' be set while the dialog is open, as cLookup does from its IndexChanged handler.
 ''' </summary>
 Public Class frmLookup
 
@@ -265,7 +265,7 @@ Public Class frmLookup
     End Property
 
     ''' <summary>
-    ''' True shows the rows only: Close replaces OK and Cancel.
+    ''' True shows the rows only: Close and the Excel export replace OK and Cancel.
     ''' </summary>
     Friend Property ShowAsView() As Boolean
         Get
@@ -276,6 +276,7 @@ Public Class frmLookup
             btnOK.Visible = Not Value
             btnCancel.Visible = Not Value
             btnClose.Visible = Value
+            btnExport.Visible = Value
             If Value Then
                 Me.CancelButton = btnClose
             Else
@@ -513,6 +514,27 @@ Public Class frmLookup
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         moSelectedDataSet = New DataSet
         Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Writes CompanayName and ExcelReportTitle in the first two rows of a new sheet, the column
+    ''' names and rows from row 4, and shows the sheet. A failure shows cExcelClass's message.
+    ''' </summary>
+    Private Sub btnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExport.Click
+        Dim oExcel As New cExcelClass
+
+        Try
+            If oExcel.InitExcel() Then
+                oExcel.PutValueInCell(1, 1, msCompanyName)
+                oExcel.PutValueInCell(2, 1, msExcelReportTitle)
+                If oExcel.SendDataToExcel(moDataSet, 4, 1, cExcelClass.EnumExcelExportOptions.ShowOnly, True, True) Then
+                    Exit Sub
+                End If
+            End If
+            MsgBox(oExcel.ErrorMessage, MsgBoxStyle.Information, msMessageTitle)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click

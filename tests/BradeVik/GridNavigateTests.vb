@@ -1,36 +1,37 @@
 Imports BradeVik
 
-<Collection("LookupDialog")>
+<Collection("Host settings")>
 Public Class GridNavigateTests
+
+    Public Sub New()
+        UseOwnLogFiles()
+    End Sub
 
     <Fact>
     Public Sub MovesStopAtTheFirstAndLastRows()
-        LookupDriver.Run(
-            Sub()
-                Dim oLookup As New cLookup With {.Caption = "Numbers",
-                    .DataSet = LookupDriver.Items({{"N", GetType(Integer)}}, {1}, {2}, {3}, {4}, {5})}
-                Dim oDriver As New LookupDriver(
-                    Sub(oForm)
-                        Dim oGrid As DataGridView = LookupDriver.Grid(oForm)
-                        ' A move clears the search position another test's search may have left.
-                        LookupDriver.Click(oForm, "tlsBtnNext")
+        Dim oLookup As New cLookup With {.Caption = "Numbers",
+            .DataSet = LookupDriver.Items({{"N", GetType(Integer)}}, {1}, {2}, {3}, {4}, {5})}
+        Dim oDriver As New LookupDriver(
+            Sub(oForm)
+                Dim oGrid As DataGridView = oForm.grdLookup
+                ' A move clears the search position another test's search may have left.
+                oForm.tlsBtnNext.PerformClick()
 
-                        LookupDriver.Click(oForm, "tlsBtnFirst")
-                        Assert.Equal(0, oGrid.CurrentCell.RowIndex)
-                        LookupDriver.Click(oForm, "tlsBtnPrevious")
-                        Assert.Equal(0, oGrid.CurrentCell.RowIndex)
+                oForm.tlsBtnFirst.PerformClick()
+                Assert.Equal(0, oGrid.CurrentCell.RowIndex)
+                oForm.tlsBtnPrevious.PerformClick()
+                Assert.Equal(0, oGrid.CurrentCell.RowIndex)
 
-                        LookupDriver.Click(oForm, "tlsBtnLast")
-                        Assert.Equal(4, oGrid.CurrentCell.RowIndex)
-                        Assert.True(oGrid.Rows(4).Selected)
-                        LookupDriver.Click(oForm, "tlsBtnNext")
-                        Assert.Equal(4, oGrid.CurrentCell.RowIndex)
-                        LookupDriver.Click(oForm, "tlsBtnPrevious")
-                        Assert.Equal(3, oGrid.CurrentCell.RowIndex)
-                    End Sub)
-
-                oLookup.ShowLookup()
-                oDriver.Check()
+                oForm.tlsBtnLast.PerformClick()
+                Assert.Equal(4, oGrid.CurrentCell.RowIndex)
+                Assert.True(oGrid.Rows(4).Selected)
+                oForm.tlsBtnNext.PerformClick()
+                Assert.Equal(4, oGrid.CurrentCell.RowIndex)
+                oForm.tlsBtnPrevious.PerformClick()
+                Assert.Equal(3, oGrid.CurrentCell.RowIndex)
             End Sub)
+
+        oLookup.ShowLookup()
+        oDriver.Check()
     End Sub
 End Class
