@@ -1,8 +1,8 @@
 ''' <summary>
 ''' An example host of BradeVik. It logs in through cLogin against a SQL Server (the stand-in in
 ''' stubs/SqlServer), reads the users into a DataSet and shows it in a grid coloured by
-''' cColorSetting, exports it through cExcelClass, and opens the colour settings and report setup
-''' editors.
+''' cColorSetting, in cLookup and in cView, exports it through cExcelClass, and opens the colour
+''' settings and report setup editors.
 ''' </summary>
 Module mBradeVikExample
 
@@ -103,6 +103,8 @@ Module mBradeVikExample
         moGrid.DataSource = moDataSet.Tables(0)
         loButtons.Dock = DockStyle.Bottom
         loButtons.Height = 36
+        AddButton(loButtons, "Lookup", AddressOf ShowLookup)
+        AddButton(loButtons, "View", AddressOf ShowView)
         AddButton(loButtons, "Export to Excel", AddressOf ExportToExcel)
         AddButton(loButtons, "Colour settings", Sub()
                                                     moColors.ShowColorEditor()
@@ -122,6 +124,40 @@ Module mBradeVikExample
         loButton.AutoSize = True
         AddHandler loButton.Click, Sub() oClick()
         oPanel.Controls.Add(loButton)
+    End Sub
+
+    ''' <summary>
+    ''' Lets the user pick users and names the ones picked.
+    ''' </summary>
+    Private Sub ShowLookup()
+        Dim loLookup As New cLookup
+        Dim loRow As DataRow
+        Dim lsPicked As String = ""
+
+        loLookup.Caption = "Users"
+        loLookup.DataSet = moDataSet
+        If Not loLookup.ShowLookup() Then
+            MsgBox(loLookup.ErrorMsg, MsgBoxStyle.Exclamation)
+        ElseIf loLookup.SelectedDataSet IsNot Nothing Then
+            For Each loRow In loLookup.SelectedDataSet.Tables(0).Rows
+                lsPicked = lsPicked & " " & loRow("UserId")
+            Next
+            MsgBox("Picked:" & lsPicked)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the users read-only, with headings of its own.
+    ''' </summary>
+    Private Sub ShowView()
+        Dim loView As New cView
+
+        loView.Dataset = moDataSet
+        loView.Caption = "Users"
+        loView.GridColumnName(0) = "User"
+        loView.GridColumnName(1) = "Permissions"
+        loView.ExcelReportTitle = "Users"
+        loView.ShowView()
     End Sub
 
     ''' <summary>
