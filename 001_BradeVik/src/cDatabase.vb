@@ -260,12 +260,12 @@ Public Class cDatabase
     ''' </summary>
     Public Function Save_To_Database(ByVal oDataTable As DataTable, ByVal sSelectSql As String) As Boolean
       Dim oAccessDataAdapt As OleDbDataAdapter
-      Dim oCommand As New OleDb.OleDbCommand
+      Dim oCommand As OleDb.OleDbCommand
       Dim oAccessCmdBuilder As OleDbCommandBuilder
       Dim oSQLCmdBuilder As SqlClient.SqlCommandBuilder
       Dim oSQLCommand As New SqlClient.SqlCommand
       Dim oSQLDataAdapt As SqlClient.SqlDataAdapter
-      Dim oAccessCommand As New OleDb.OleDbCommand
+      Dim oAccessCommand As OleDb.OleDbCommand
       Dim oSQLCmd As New SqlClient.SqlCommand
       Dim bRetVal As Boolean
       Try
@@ -523,12 +523,13 @@ Public Class cDatabase
     ''' </summary>
     Public Function ExecuteQuery(ByVal Type As CommandType, ByVal sCommandText As String) As Object
       Dim oRetval As Object = Nothing
-      Dim oAccessCmd As New OleDb.OleDbCommand
+      Dim oAccessCmd As OleDb.OleDbCommand
       Dim oSQLCmd As New SqlClient.SqlCommand
 
       msErrorMsg = ""
       ExecuteQuery = Nothing
       If (muDataSourceType = DataSourceType.Access) Then
+        oAccessCmd = New OleDb.OleDbCommand
         'If a transaction has been started, then assign it to the command object's transaction property 
         If mbBeginTrans Then
           oAccessCmd.Transaction = moAccessTransaction
