@@ -136,7 +136,7 @@ Public Class frmCompareMultipleXLS
                         objWorkSheet = Nothing
                         objWorkBook = Nothing
                         oColtoAdd = Nothing
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkXLS)
+                        Marshal.ReleaseComObject(objWorkXLS)
                         objWorkXLS = Nothing
                         LoadSheets = True
                     Else

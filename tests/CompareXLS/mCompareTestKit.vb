@@ -186,10 +186,12 @@ Friend Module mCompareTestKit
     End Function
 
     ''' <summary>
-    ''' Shows the form modally and runs oDrive once it is on screen; oDrive closes it.
+    ''' Shows the form modally and runs oDrive once it is on screen, then closes it if oDrive did
+    ''' not; message boxes meanwhile get eAnswer. Returns the message texts.
     ''' </summary>
-    Friend Sub ShowAndDrive(ByVal oForm As Form, ByVal oDrive As Action)
+    Friend Function ShowAndDrive(ByVal oForm As Form, ByVal oDrive As Action, Optional ByVal eAnswer As DialogResult = DialogResult.OK) As List(Of String)
         Dim oError As Exception = Nothing
+        Dim oMessages As List(Of String)
         AddHandler oForm.Shown, _
             Sub()
                 Try
@@ -202,10 +204,11 @@ Friend Module mCompareTestKit
                     End If
                 End Try
             End Sub
-        oForm.ShowDialog()
+        oMessages = AnswerMessageBoxes(eAnswer, Sub() oForm.ShowDialog())
         If oError IsNot Nothing Then
             Throw New Exception(oError.Message, oError)
         End If
-    End Sub
+        Return oMessages
+    End Function
 
 End Module
