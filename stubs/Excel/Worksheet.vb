@@ -126,21 +126,35 @@ Partial Public Class Worksheet
     End Function
 
     ''' <summary>
-    ''' The cells the sheet holds inside the range, row by row.
+    ''' The cells the sheet holds inside the range, row by row. A range of few rows looks its rows
+    ''' up; one of many (whole columns) walks the rows the sheet holds.
     ''' </summary>
     Friend Function CellsIn(ByVal oRange As Range) As List(Of ICell)
         Dim oCells As New List(Of ICell)
-        Dim oEnum As IEnumerator = moSheet.GetRowEnumerator()
-        Do While oEnum.MoveNext()
-            Dim oRow As IRow = CType(oEnum.Current, IRow)
-            If oRow.RowNum + 1 >= oRange.Row AndAlso oRow.RowNum + 1 <= oRange.LastRow Then
-                For Each oCell As ICell In oRow.Cells
-                    If oCell.ColumnIndex + 1 >= oRange.Column AndAlso oCell.ColumnIndex + 1 <= oRange.LastColumn Then
-                        oCells.Add(oCell)
-                    End If
-                Next
-            End If
-        Loop
+        Dim oRows As New List(Of IRow)
+        Dim iRow As Integer
+        If oRange.LastRow - oRange.Row + 1 <= moSheet.PhysicalNumberOfRows Then
+            For iRow = oRange.Row To oRange.LastRow
+                If moSheet.GetRow(iRow - 1) IsNot Nothing Then
+                    oRows.Add(moSheet.GetRow(iRow - 1))
+                End If
+            Next
+        Else
+            Dim oEnum As IEnumerator = moSheet.GetRowEnumerator()
+            Do While oEnum.MoveNext()
+                Dim oRow As IRow = CType(oEnum.Current, IRow)
+                If oRow.RowNum + 1 >= oRange.Row AndAlso oRow.RowNum + 1 <= oRange.LastRow Then
+                    oRows.Add(oRow)
+                End If
+            Loop
+        End If
+        For Each oRow As IRow In oRows
+            For Each oCell As ICell In oRow.Cells
+                If oCell.ColumnIndex + 1 >= oRange.Column AndAlso oCell.ColumnIndex + 1 <= oRange.LastColumn Then
+                    oCells.Add(oCell)
+                End If
+            Next
+        Next
         Return oCells
     End Function
 

@@ -45,6 +45,7 @@ Partial Friend Class frmWorkbookView
         oGrid.ReadOnly = True
         oGrid.AllowUserToAddRows = False
         oGrid.RowHeadersWidth = 60
+        oGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         For iCol = 1 To iCols
             oGrid.Columns.Add("col" & iCol, ColumnLetters(iCol))
         Next

@@ -153,6 +153,10 @@ Friend Module mCompareTestKit
         AddHandler oTimer.Tick, _
             Sub()
                 For Each oForm As Form In OpenForms()
+                    ' Only this thread's forms: tests of other classes may show their own.
+                    If oForm.InvokeRequired Then
+                        Continue For
+                    End If
                     If oForm.GetType().Name = "MessageBoxForm" AndAlso oForm.Visible Then
                         oTexts.Add(CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)))
                         oForm.DialogResult = eAnswer
