@@ -188,6 +188,23 @@ Public Class CompareRulesTests
     End Sub
 
     <Fact>
+    Public Sub ColumnWise_HidesMatchingColumnsInBothFiles()
+        SetOptions(msFolder, Sub(s)
+                                 s.CompareRowWise = False
+                                 s.HideMatchingRowCol = True
+                             End Sub)
+        Dim sFile1 As String = Book("a.xls", {Cells("a", "b", "c"), Cells(1, 2, 3)})
+        Dim sFile2 As String = Book("b.xls", {Cells("a", "x", "c"), Cells(1, 2, 3)})
+        Compare(sFile1, sFile2, "S", "S")
+
+        Assert.Equal({"1|1|2|b|x|Values are different"}, ReportLines(msFolder).ToArray())
+        For Each sFile As String In {sFile1, sFile2}
+            Dim oSheet As ISheet = OpenWorkbook(sFile).GetSheet("S")
+            Assert.Equal({True, False, True}, {oSheet.IsColumnHidden(0), oSheet.IsColumnHidden(1), oSheet.IsColumnHidden(2)})
+        Next
+    End Sub
+
+    <Fact>
     Public Sub NewSheetForEachPair_PutsEachPairOnItsOwnReportSheet()
         SetOptions(msFolder, Sub(s) s.OutPutReportOn = eReportOutputOn.eReportPutNewSheetForEachLoop)
         Dim sFile1 As String = MakeWorkbook(Path.Combine(msFolder, "a.xls"), _
