@@ -561,7 +561,7 @@ Public Class CCompareExcel
 
                 For i = 0 To iRows2 - 1
                     bMatchingRowCol = True
-                    If i > iRows1 Then
+                    If i >= iRows1 Then
                         moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                         moReportSheet.Cells(miCurrReportRow, 2) = i + 1
                         moReportSheet.Cells(miCurrReportRow, 6) = "New Row in " & oExcelSheet2.Name
@@ -616,7 +616,7 @@ Public Class CCompareExcel
 
                 For i = 0 To iRows1 - 1
                     bMatchingRowCol = True
-                    If i > iRows2 Then
+                    If i >= iRows2 Then
                         moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                         moReportSheet.Cells(miCurrReportRow, 2) = i + 1
                         moReportSheet.Cells(miCurrReportRow, 6) = "New Row in " & oExcelSheet1.Name
@@ -679,8 +679,8 @@ Public Class CCompareExcel
 
         Dim oTplString As String
         If iTotalColCt2 > iTotalColCt1 Then
-            For j = 0 To iTotalColCt2
-                If j > iTotalColCt1 Then
+            For j = 0 To iTotalColCt2 - 1
+                If j >= iTotalColCt1 Then
                     moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                     moReportSheet.Cells(miCurrReportRow, 2) = iRowIndex1 + 1
                     moReportSheet.Cells(miCurrReportRow, 3) = j + 1
@@ -702,8 +702,8 @@ Public Class CCompareExcel
             System.Windows.Forms.Application.DoEvents()
 
         Else
-            For j = 0 To iTotalColCt1
-                If j > iTotalColCt2 Then
+            For j = 0 To iTotalColCt1 - 1
+                If j >= iTotalColCt2 Then
                     moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                     moReportSheet.Cells(miCurrReportRow, 2) = iRowIndex1 + 1
                     moReportSheet.Cells(miCurrReportRow, 3) = j + 1
@@ -779,7 +779,7 @@ Public Class CCompareExcel
 
                 For j = 0 To iCols2 - 1
                     bMatchingRowCol = True
-                    If j > iCols1 Then
+                    If j >= iCols1 Then
                         moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                         moReportSheet.Cells(miCurrReportRow, 3) = j + 1
                         moReportSheet.Cells(miCurrReportRow, 6) = "New Col in " & oExcelSheet2.Name
@@ -826,7 +826,7 @@ Public Class CCompareExcel
 
                 For j = 0 To iCols1 - 1
                     bMatchingRowCol = True
-                    If j > iCols2 Then
+                    If j >= iCols2 Then
                         moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                         moReportSheet.Cells(miCurrReportRow, 3) = j + 1
                         moReportSheet.Cells(miCurrReportRow, 6) = "New Column in " & oExcelSheet1.Name
@@ -889,8 +889,8 @@ Public Class CCompareExcel
         Dim oTplString As String
 
         If iTotalRows2 > iTotalRows1 Then
-            For i = 0 To iTotalRows2
-                If i > iTotalRows1 Then
+            For i = 0 To iTotalRows2 - 1
+                If i >= iTotalRows1 Then
 
                     moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                     moReportSheet.Cells(miCurrReportRow, 2) = i + 1
@@ -910,9 +910,9 @@ Public Class CCompareExcel
         Else
 
 
-            For i = 0 To iTotalRows1
+            For i = 0 To iTotalRows1 - 1
 
-                If i > iTotalRows2 Then
+                If i >= iTotalRows2 Then
 
                     moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                     moReportSheet.Cells(miCurrReportRow, 2) = i + 1

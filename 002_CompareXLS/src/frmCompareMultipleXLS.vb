@@ -309,7 +309,6 @@ Public Class frmCompareMultipleXLS
             mobjCompare.SheetNamesToCompare = oDTSelectedSheet
 
             mobjCompare.StartComparing()
-            mobjCompare.StopComparing()
             If mobjCompare.CompareResult = True Then
                 System.Windows.Forms.MessageBox.Show("Comparision process is completed successfully.", "Compare XLS")
             End If

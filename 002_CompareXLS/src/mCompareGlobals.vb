@@ -9,7 +9,7 @@ Public Module mCompareGlobals
 
     Public Const gsAppName As String = "Compare XLS"
     Private msErrMessage As String
-    Private mocException As cException
+    Private mocException As New cException
     Public gbIsDemoVersion As Boolean
 
     Private msLogFilePath As String

@@ -53,9 +53,7 @@ Public Class CompareJobsTests
                 frm.cmdShowCpmparison.PerformClick()
             End Sub)
 
-        ' StartCompareEvent calls StopComparing before it reads CompareResult, so the success
-        ' message never shows.
-        Assert.Empty(oMessages)
+        Assert.Equal({"Comparision process is completed successfully."}, oMessages)
         Assert.Equal({"1|2|2|10|12|Values are different", "1|1|1|same|changed|Values are different"}, ReportLines(msFolder).ToArray())
         Dim oView As Form = OpenForms().Find(Function(f) f.Text = "Excel - CompareResult.xls")
         Assert.NotNull(oView)

@@ -68,12 +68,10 @@ Public Class CompareRulesTests
         Dim sFile2 As String = Book("b.xls", {Cells("a", "b", "e"), Cells("c", "d"), Cells("f"), Cells("g")})
         Compare(sFile1, sFile2, "S", "S")
 
-        Assert.Equal({"1|1|3||e|Values are different", _
-                      "2|1|4|||Cell Not in S", _
-                      "3|2|4|||Cell Not in S", _
-                      "4|3|1||f|Values are different", _
-                      "5|3|4|||Cell Not in S", _
-                      "6|4||||New Row in S"}, ReportLines(msFolder).ToArray())
+        Assert.Equal({"1|1|3|||Cell Not in S", _
+                      "2|2|3|||Cell Not in S", _
+                      "3|3||||New Row in S", _
+                      "4|4||||New Row in S"}, ReportLines(msFolder).ToArray())
     End Sub
 
     <Fact>

@@ -157,8 +157,11 @@ Friend Module mCompareTestKit
                     ElseIf TypeOf oForm Is frmShowProgress AndAlso oForm.Visible AndAlso Not oActivated.Contains(oForm) Then
                         ' Xvfb has no window manager to activate the progress form, which starts
                         ' the comparison on activation.
+                        ' Raised after this tick, so the timer still answers the message boxes
+                        ' the comparison shows.
                         oActivated.Add(oForm)
-                        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {EventArgs.Empty})
+                        Dim oProgress As Form = oForm
+                        oForm.BeginInvoke(New Action(Sub() GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oProgress, {EventArgs.Empty})))
                     End If
                 Next
             End Sub
