@@ -2160,7 +2160,7 @@ Public Class cExcelClass
     Private Sub ReleaseObject(ByRef oExcelObject As Object)
         Try
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcelObject)
+            Marshal.ReleaseComObject(oExcelObject)
 
         Catch ex As Exception
             moException.HandleException(ex)
