@@ -13,175 +13,140 @@ End Enum
 ''' values in the user settings, for every later instance and the next run.
 ''' </summary>
 Public Class CompareXLSSettings
+    Inherits System.Configuration.ApplicationSettingsBase
 
-    Private mbCompareValues As Boolean
-    Private mbCompareFormulas As Boolean
-    Private mbCompareFonts As Boolean
-    Private mbCompareDecimals As Boolean
-    Private mbCompareAlignment As Boolean
-    Private mbCompareComments As Boolean
-    Private mbCompareRowWise As Boolean
-    Private mbHighlightChanges As Boolean
-    Private mbHideMatchingRowCol As Boolean
-    Private moChangeColor As Color
-    Private msExcelReportFolder As String
-    Private meOutPutReportOn As eReportOutputOn
-
-    Public Sub New()
-        With My.Settings
-            mbCompareValues = .CompareValues
-            mbCompareFormulas = .CompareFormulas
-            mbCompareFonts = .CompareFonts
-            mbCompareDecimals = .CompareDecimals
-            mbCompareAlignment = .CompareAlignment
-            mbCompareComments = .CompareComments
-            mbCompareRowWise = .CompareRowWise
-            mbHighlightChanges = .HighlightChanges
-            mbHideMatchingRowCol = .HideMatchingRowCol
-            moChangeColor = .ChangeColor
-            msExcelReportFolder = .ExcelReportFolder
-            meOutPutReportOn = CType(.OutPutReportOn, eReportOutputOn)
-        End With
-    End Sub
-
-    Public Sub Save()
-        With My.Settings
-            .CompareValues = mbCompareValues
-            .CompareFormulas = mbCompareFormulas
-            .CompareFonts = mbCompareFonts
-            .CompareDecimals = mbCompareDecimals
-            .CompareAlignment = mbCompareAlignment
-            .CompareComments = mbCompareComments
-            .CompareRowWise = mbCompareRowWise
-            .HighlightChanges = mbHighlightChanges
-            .HideMatchingRowCol = mbHideMatchingRowCol
-            .ChangeColor = moChangeColor
-            .ExcelReportFolder = msExcelReportFolder
-            .OutPutReportOn = meOutPutReportOn
-            .Save()
-        End With
-    End Sub
-
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("True")> _
     Public Property CompareValues() As Boolean
         Get
-            Return mbCompareValues
+            Return CType(Me("CompareValues"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbCompareValues = value
+            Me("CompareValues") = value
         End Set
     End Property
 
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("False")> _
     Public Property CompareFormulas() As Boolean
         Get
-            Return mbCompareFormulas
+            Return CType(Me("CompareFormulas"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbCompareFormulas = value
+            Me("CompareFormulas") = value
         End Set
     End Property
 
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("False")> _
     Public Property CompareFonts() As Boolean
         Get
-            Return mbCompareFonts
+            Return CType(Me("CompareFonts"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbCompareFonts = value
+            Me("CompareFonts") = value
         End Set
     End Property
 
     ''' <summary>
     ''' Compares the number formats of the cells.
     ''' </summary>
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("False")> _
     Public Property CompareDecimals() As Boolean
         Get
-            Return mbCompareDecimals
+            Return CType(Me("CompareDecimals"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbCompareDecimals = value
+            Me("CompareDecimals") = value
         End Set
     End Property
 
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("False")> _
     Public Property CompareAlignment() As Boolean
         Get
-            Return mbCompareAlignment
+            Return CType(Me("CompareAlignment"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbCompareAlignment = value
+            Me("CompareAlignment") = value
         End Set
     End Property
 
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("False")> _
     Public Property CompareComments() As Boolean
         Get
-            Return mbCompareComments
+            Return CType(Me("CompareComments"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbCompareComments = value
+            Me("CompareComments") = value
         End Set
     End Property
 
     ''' <summary>
     ''' True walks the sheets row by row, False column by column.
     ''' </summary>
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("True")> _
     Public Property CompareRowWise() As Boolean
         Get
-            Return mbCompareRowWise
+            Return CType(Me("CompareRowWise"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbCompareRowWise = value
+            Me("CompareRowWise") = value
         End Set
     End Property
 
     ''' <summary>
     ''' Colours differing cells in the compared files with ChangeColor, which saves them.
     ''' </summary>
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("False")> _
     Public Property HighlightChanges() As Boolean
         Get
-            Return mbHighlightChanges
+            Return CType(Me("HighlightChanges"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbHighlightChanges = value
+            Me("HighlightChanges") = value
         End Set
     End Property
 
     ''' <summary>
     ''' Hides matching rows (or columns) in the compared files, which saves them.
     ''' </summary>
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("False")> _
     Public Property HideMatchingRowCol() As Boolean
         Get
-            Return mbHideMatchingRowCol
+            Return CType(Me("HideMatchingRowCol"), Boolean)
         End Get
         Set(ByVal value As Boolean)
-            mbHideMatchingRowCol = value
+            Me("HideMatchingRowCol") = value
         End Set
     End Property
 
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("Yellow")> _
     Public Property ChangeColor() As Color
         Get
-            Return moChangeColor
+            Return CType(Me("ChangeColor"), Color)
         End Get
         Set(ByVal value As Color)
-            moChangeColor = value
+            Me("ChangeColor") = value
         End Set
     End Property
 
     ''' <summary>
     ''' The folder CompareResult.xls is written to; empty means the application folder.
     ''' </summary>
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("")> _
     Public Property ExcelReportFolder() As String
         Get
-            Return msExcelReportFolder
+            Return CType(Me("ExcelReportFolder"), String)
         End Get
         Set(ByVal value As String)
-            msExcelReportFolder = value
+            Me("ExcelReportFolder") = value
         End Set
     End Property
 
+    <System.Configuration.UserScopedSetting(), System.Configuration.DefaultSettingValue("eReportPutSameSheet")> _
     Public Property OutPutReportOn() As eReportOutputOn
         Get
-            Return meOutPutReportOn
+            Return CType(Me("OutPutReportOn"), eReportOutputOn)
         End Get
         Set(ByVal value As eReportOutputOn)
-            meOutPutReportOn = value
+            Me("OutPutReportOn") = value
         End Set
     End Property
 
