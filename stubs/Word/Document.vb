@@ -68,10 +68,7 @@ Public Class Document
     ''' </summary>
     Friend ReadOnly Property CurrentPage() As Integer
         Get
-            With moPageSetup
-                Return maStories(WdSeekView.wdSeekMainDocument).LineIndex \ _
-                    Math.Max(1, CInt(Int((.PageHeight - .TopMargin - .BottomMargin) / cStory.LINE_HEIGHT))) + 1
-            End With
+            Return maStories(WdSeekView.wdSeekMainDocument).LineIndex \ moPageSetup.LinesPerPage + 1
         End Get
     End Property
 
@@ -196,6 +193,15 @@ Public Class PageSetup
     Public Property RightMargin() As Single = 72
     Public Property TopMargin() As Single = 72
     Public Property BottomMargin() As Single = 72
+
+    ''' <summary>
+    ''' Whole lines between the top and bottom margins, at least one.
+    ''' </summary>
+    Friend ReadOnly Property LinesPerPage() As Integer
+        Get
+            Return Math.Max(1, CInt(Int((PageHeight - TopMargin - BottomMargin) / cStory.LINE_HEIGHT)))
+        End Get
+    End Property
 End Class
 
 Public Class Shapes

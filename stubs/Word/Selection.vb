@@ -83,12 +83,9 @@ Public Class Selection
     ''' line's distance in points from the top of its page.
     ''' </summary>
     Public Function Information(ByVal Type As WdInformation) As Object
-        Dim iLinesPerPage As Integer
-
         If Type = WdInformation.wdWithInTable Then Return Story.InTable
         With moDoc.PageSetup
-            iLinesPerPage = Math.Max(1, CInt(Int((.PageHeight - .TopMargin - .BottomMargin) / cStory.LINE_HEIGHT)))
-            Return .TopMargin + (Story.LineIndex Mod iLinesPerPage) * cStory.LINE_HEIGHT
+            Return .TopMargin + (Story.LineIndex Mod .LinesPerPage) * cStory.LINE_HEIGHT
         End With
     End Function
 
