@@ -98,7 +98,7 @@ Public Class Document
 
     Public ReadOnly Property Tables() As Tables
         Get
-            Return New Tables(maStories(WdSeekView.wdSeekMainDocument), maStories(WdSeekView.wdSeekMainDocument).Tables)
+            Return New Tables(maStories(WdSeekView.wdSeekMainDocument).Tables)
         End Get
     End Property
 

@@ -44,7 +44,7 @@ Public Class Selection
             Dim aTables As New List(Of Table)
 
             If Story.InTable Then aTables.Add(Story.CaretTable)
-            Return New Tables(Story, aTables)
+            Return New Tables(aTables)
         End Get
     End Property
 

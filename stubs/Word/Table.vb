@@ -6,11 +6,9 @@
 ''' The tables of a document or of the selection, counted from 1.
 ''' </summary>
 Public Class Tables
-    Private moStory As cStory
     Private maTables As List(Of Table)
 
-    Friend Sub New(ByVal oStory As cStory, ByVal aTables As List(Of Table))
-        moStory = oStory
+    Friend Sub New(ByVal aTables As List(Of Table))
         maTables = aTables
     End Sub
 
