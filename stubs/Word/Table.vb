@@ -73,7 +73,7 @@ Public Class Table
 End Class
 
 ''' <summary>
-''' The rows of the selection; their height and heading settings are kept on each row.
+''' The rows of the selection; their height and heading settings are kept and change nothing.
 ''' </summary>
 Public Class Rows
     Private maRows As List(Of Row)
@@ -88,36 +88,13 @@ Public Class Rows
         End Get
     End Property
 
-    Public WriteOnly Property HeadingFormat() As Boolean
-        Set(ByVal Value As Boolean)
-            For Each oRow As Row In maRows
-                oRow.mbHeadingFormat = Value
-            Next
-        End Set
-    End Property
-
-    Public WriteOnly Property HeightRule() As WdRowHeightRule
-        Set(ByVal Value As WdRowHeightRule)
-            For Each oRow As Row In maRows
-                oRow.miHeightRule = Value
-            Next
-        End Set
-    End Property
-
-    Public WriteOnly Property Height() As Single
-        Set(ByVal Value As Single)
-            For Each oRow As Row In maRows
-                oRow.mnHeight = Value
-            Next
-        End Set
-    End Property
+    Public Property HeadingFormat() As Boolean
+    Public Property HeightRule() As WdRowHeightRule
+    Public Property Height() As Single
 End Class
 
 Public Class Row
     Friend maCells As New List(Of Cell)
-    Friend mbHeadingFormat As Boolean
-    Friend miHeightRule As WdRowHeightRule
-    Friend mnHeight As Single
 
     Friend Sub New(ByVal iColumns As Integer)
         Dim i As Integer
