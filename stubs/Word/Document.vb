@@ -40,7 +40,6 @@ Public Class Document
     Private Shared moWordList As WordList
 
     Friend moApp As Application
-    Friend moSelectedShape As Shape
     ''' <summary>
     ''' Body, page header and page footer, in the order of WdSeekView.
     ''' </summary>
@@ -49,7 +48,7 @@ Public Class Document
     Friend moWindow As Window
     Friend moSelection As Selection
     Private moPageSetup As New PageSetup
-    Private moShapes As New Shapes(Me)
+    Private moShapes As New Shapes
 
     Friend Sub New(ByVal oApp As Application)
         moApp = oApp
@@ -205,52 +204,25 @@ Public Class PageSetup
 End Class
 
 Public Class Shapes
-    Private moDoc As Document
-    Private maShapes As New List(Of Shape)
-
-    Friend Sub New(ByVal oDoc As Document)
-        moDoc = oDoc
-    End Sub
-
     ''' <summary>
-    ''' Keeps a line from (BeginX, BeginY) to (EndX, EndY), in points; the text does not show it.
+    ''' A line from (BeginX, BeginY) to (EndX, EndY), in points; the text does not show it.
     ''' </summary>
     Public Function AddLine(ByVal BeginX As Single, ByVal BeginY As Single, ByVal EndX As Single, ByVal EndY As Single) As Shape
-        Dim oShape As New Shape(moDoc, BeginX, BeginY, EndX, EndY)
-
-        maShapes.Add(oShape)
-        Return oShape
+        Return New Shape
     End Function
 End Class
 
+''' <summary>
+''' A line shape; selecting it changes nothing the text shows.
+''' </summary>
 Public Class Shape
-    Private moDoc As Document
-    Friend manPoints() As Single
-    Friend miRelativeVerticalPosition As WdRelativeVerticalPosition
-
-    Friend Sub New(ByVal oDoc As Document, ByVal ParamArray anPoints() As Single)
-        moDoc = oDoc
-        manPoints = anPoints
-    End Sub
-
     Public Sub [Select]()
-        moDoc.moSelectedShape = Me
     End Sub
 End Class
 
 ''' <summary>
-''' The selected shape, if any.
+''' The selected shape; its position setting is kept and changes nothing.
 ''' </summary>
 Public Class ShapeRange
-    Private moShape As Shape
-
-    Friend Sub New(ByVal oShape As Shape)
-        moShape = oShape
-    End Sub
-
-    Public WriteOnly Property RelativeVerticalPosition() As WdRelativeVerticalPosition
-        Set(ByVal Value As WdRelativeVerticalPosition)
-            If moShape IsNot Nothing Then moShape.miRelativeVerticalPosition = Value
-        End Set
-    End Property
+    Public Property RelativeVerticalPosition() As WdRelativeVerticalPosition
 End Class

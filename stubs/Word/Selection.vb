@@ -74,7 +74,7 @@ Public Class Selection
 
     Public ReadOnly Property ShapeRange() As ShapeRange
         Get
-            Return New ShapeRange(moDoc.moSelectedShape)
+            Return New ShapeRange
         End Get
     End Property
 
@@ -153,7 +153,6 @@ Public Class Selection
 
     Public Sub Collapse()
         Story.miExtent = 0
-        moDoc.moSelectedShape = Nothing
     End Sub
 End Class
 
