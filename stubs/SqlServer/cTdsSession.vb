@@ -182,6 +182,17 @@ Public Class cTdsSession
     End Sub
 
     ''' <summary>
+    ''' A reply of one ERROR token and the DONE that marks it failed.
+    ''' </summary>
+    Private Sub SendError(ByVal iNumber As Integer, ByVal byClass As Byte, ByVal sMessage As String)
+        Dim oOut As New cTdsWriter
+
+        oOut.WriteError(iNumber, byClass, sMessage)
+        oOut.WriteDone(TOK_DONE, DONE_ERROR, 0, 0)
+        SendReply(oOut.ToArray())
+    End Sub
+
+    ''' <summary>
     ''' Batches, RPC and transaction requests begin with ALL_HEADERS (its total length first).
     ''' </summary>
     Private Shared Function SkipAllHeaders(ByVal abData() As Byte) As Integer
@@ -235,15 +246,11 @@ Public Class cTdsSession
         If sDatabase = "" Then sDatabase = "master"
 
         If BitConverter.ToUInt16(abData, 80) > 0 Then
-            oOut.WriteError(18452, 14, "Login failed. The login is from an untrusted domain and cannot be used with Windows authentication.")
-            oOut.WriteDone(TOK_DONE, DONE_ERROR, 0, 0)
-            SendReply(oOut.ToArray())
+            SendError(18452, 14, "Login failed. The login is from an untrusted domain and cannot be used with Windows authentication.")
             Return
         End If
         If sDatabase.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 OrElse sDatabase.StartsWith(".") Then
-            oOut.WriteError(4060, 11, "Cannot open database """ & sDatabase & """ requested by the login. The login failed.")
-            oOut.WriteDone(TOK_DONE, DONE_ERROR, 0, 0)
-            SendReply(oOut.ToArray())
+            SendError(4060, 11, "Cannot open database """ & sDatabase & """ requested by the login. The login failed.")
             Return
         End If
 
@@ -324,12 +331,12 @@ Public Class cTdsSession
                 Case Else
                     Throw New NotSupportedException("Transaction manager request " & iRequest & " is not supported.")
             End Select
-            oOut.WriteToken(TOK_ENVCHANGE, oEnv)
-            oOut.WriteDone(TOK_DONE, 0, 0, 0)
         Catch ex As Exception
-            oOut.WriteError(3902, 16, ex.Message)
-            oOut.WriteDone(TOK_DONE, DONE_ERROR, 0, 0)
+            SendError(3902, 16, ex.Message)
+            Return
         End Try
+        oOut.WriteToken(TOK_ENVCHANGE, oEnv)
+        oOut.WriteDone(TOK_DONE, 0, 0, 0)
         SendReply(oOut.ToArray())
     End Sub
 #End Region
