@@ -653,8 +653,9 @@ Public Class cTdsSession
         If Not IsDBNull(oInfo("ColumnSize")) Then iSize = CInt(oInfo("ColumnSize"))
 
         For Each aoValues As Object() In oRows
-            If IsDBNull(aoValues(iColumn)) Then oCol.Nullable = True
-            If Not IsDBNull(aoValues(iColumn)) Then
+            If IsDBNull(aoValues(iColumn)) Then
+                oCol.Nullable = True
+            Else
                 If oCol.BaseTable = "" OrElse oType Is Nothing Then oType = aoValues(iColumn).GetType()
                 If TypeOf aoValues(iColumn) Is String Then iSize = Math.Max(iSize, CStr(aoValues(iColumn)).Length)
                 If TypeOf aoValues(iColumn) Is Byte() Then iSize = Math.Max(iSize, CType(aoValues(iColumn), Byte()).Length)
