@@ -15,22 +15,7 @@ Public Class ExcelClassTests
 
     Public Sub New()
         Directory.CreateDirectory(msFolder)
-        UseOwnLogFile(GetType(cExcelClass))
-        UseOwnLogFile(GetType(cException))
-    End Sub
-
-    ''' <summary>
-    ''' The errors the library of this type logs go to a file of its own; two writers on the
-    ''' default file of the test host refuse each other under Mono.
-    ''' </summary>
-    Private Shared Sub UseOwnLogFile(ByVal oLibraryType As Type)
-        Dim oMy As Type = oLibraryType.Assembly.GetType(oLibraryType.Namespace & ".My.MyProject")
-        Dim oApplication As Object = oMy.GetProperty("Application", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
-        Dim oWriter As Microsoft.VisualBasic.Logging.FileLogTraceListener = oApplication.Log.DefaultFileLogWriter
-        If oWriter.Location = Microsoft.VisualBasic.Logging.LogFileLocation.Custom Then Exit Sub
-        oWriter.Location = Microsoft.VisualBasic.Logging.LogFileLocation.Custom
-        oWriter.CustomLocation = Path.GetTempPath()
-        oWriter.BaseFileName = "ExcelClassTests-" & System.Guid.NewGuid().ToString("N")
+        UseOwnLogFiles()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
