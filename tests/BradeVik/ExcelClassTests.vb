@@ -11,10 +11,9 @@ Imports NPOI.SS.UserModel
 Public Class ExcelClassTests
     Implements IDisposable
 
-    Private ReadOnly msFolder As String = Path.Combine(Path.GetTempPath(), "ExcelClassTests" & System.Guid.NewGuid().ToString("N"))
+    Private ReadOnly msFolder As String = NewFolder()
 
     Public Sub New()
-        Directory.CreateDirectory(msFolder)
         UseOwnLogFiles()
     End Sub
 

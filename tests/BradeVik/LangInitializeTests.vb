@@ -78,8 +78,7 @@ Public Class LangInitializeTests
 
     <Fact>
     Public Sub GetLangString_WithoutTheFile_GivesEmptyNumbersAndTextAsGiven()
-        Dim sEmptyFolder As String = Path.Combine(Path.GetTempPath(), "LangInitializeTests" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(sEmptyFolder)
+        Dim sEmptyFolder As String = NewFolder()
         cLangInitialize.LanguageFilePath = sEmptyFolder
         cLangInitialize.LanguageLoaded = False
         Try
