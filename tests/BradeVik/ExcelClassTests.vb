@@ -1,5 +1,4 @@
 Imports BradeVik
-Imports NPOI.HSSF.UserModel
 Imports NPOI.HSSF.Util
 Imports NPOI.SS.UserModel
 
@@ -46,9 +45,7 @@ Public Class ExcelClassTests
         Dim sPath As String = NewPath(System.Guid.NewGuid().ToString("N") & ".xls")
         oExcel.ExcelExportPath = sPath
         Assert.True(oExcel.SendDataToExcel(OneTable(New Object() {"end", 0}), 60, 1, cExcelClass.EnumExcelExportOptions.SaveOnly))
-        Using oStream As New FileStream(sPath, FileMode.Open, FileAccess.Read)
-            Return New HSSFWorkbook(oStream).GetSheetAt(0)
-        End Using
+        Return OpenWorkbook(sPath).GetSheetAt(0)
     End Function
 
     Private Shared Function NewExcel() As cExcelClass
@@ -84,10 +81,7 @@ Public Class ExcelClassTests
                                            cExcelClass.EnumExcelExportOptions.SaveOnly, True, True, True))
         Assert.Equal(3, oExcel.LastRowNo)
 
-        Dim oSheet As ISheet
-        Using oStream As New FileStream(sPath, FileMode.Open, FileAccess.Read)
-            oSheet = New HSSFWorkbook(oStream).GetSheetAt(0)
-        End Using
+        Dim oSheet As ISheet = OpenWorkbook(sPath).GetSheetAt(0)
         Assert.Equal("Code     ", Cell(oSheet, 1, 1).StringCellValue)
         ' The string column keeps "007" as text; the numbers of the other column become numbers.
         Assert.Equal("007", Cell(oSheet, 2, 1).StringCellValue)
@@ -282,17 +276,11 @@ Public Class ExcelClassTests
 
     <Fact>
     Public Sub FastImport_ReadsOneSheetIntoATextTable()
-        Dim sPath As String = NewPath("import.xls")
-        Dim oBook As New HSSFWorkbook
-        oBook.CreateSheet("First").CreateRow(0).CreateCell(0).SetCellValue("not this")
-        Dim oSheet As ISheet = oBook.CreateSheet("Second")
-        oSheet.CreateRow(0).CreateCell(0).SetCellValue("Name")
-        oSheet.GetRow(0).CreateCell(1).SetCellValue("Qty")
-        oSheet.CreateRow(1).CreateCell(0).SetCellValue("bolt")
-        oSheet.GetRow(1).CreateCell(1).SetCellValue(12)
-        Using oStream As New FileStream(sPath, FileMode.Create)
-            oBook.Write(oStream)
-        End Using
+        Dim sPath As String = MakeWorkbook(NewPath("import.xls"),
+            Sub(b)
+                AddSheet(b, "First", {New Object() {"not this"}})
+                AddSheet(b, "Second", {New Object() {"Name", "Qty"}, New Object() {"bolt", 12}})
+            End Sub)
 
         Dim oSet As DataSet = Nothing
         Dim oExcel As New cExcelClass
