@@ -101,7 +101,8 @@ Friend Module LangTestHelper
     ''' <summary>
     ''' Runs oShow, which shows a form of type T modally, and drives that form from a timer with
     ''' oDrive. The form is closed afterwards, and a failure inside oDrive is thrown here. Message
-    ''' boxes the code opens on the way, even inside oDrive, are closed, and their count is returned.
+    ''' boxes the code opens on the way, even inside oDrive, are answered OK, and their count is
+    ''' returned.
     ''' </summary>
     Friend Function DriveModal(Of T As Form)(ByVal oShow As Action, ByVal oDrive As Action(Of T)) As Integer
         Dim loTimer As New Timer
@@ -130,7 +131,7 @@ Friend Module LangTestHelper
             End Sub
         loTimer.Start()
         Try
-            liBoxes = CloseBoxes(oShow)
+            liBoxes = AnswerMessageBoxes(DialogResult.OK, oShow).Count
         Finally
             loTimer.Stop()
             loTimer.Dispose()
@@ -138,39 +139,6 @@ Friend Module LangTestHelper
         If loError IsNot Nothing Then Throw New Exception(loError.Message, loError)
         Assert.True(lbDone, "The form was not shown")
         Return liBoxes
-    End Function
-
-    ''' <summary>
-    ''' Runs oAction and closes every message box it opens; returns how many there were.
-    ''' </summary>
-    Friend Function CloseBoxes(ByVal oAction As Action) As Integer
-        Dim loTimer As New Timer
-        Dim liBoxes As Integer = 0
-
-        loTimer.Interval = 50
-        AddHandler loTimer.Tick,
-            Sub()
-                Dim loForm As Form
-                For Each loForm In Application.OpenForms
-                    If IsMessageBox(loForm) Then
-                        liBoxes += 1
-                        loForm.Close()
-                        Exit Sub
-                    End If
-                Next
-            End Sub
-        loTimer.Start()
-        Try
-            oAction()
-        Finally
-            loTimer.Stop()
-            loTimer.Dispose()
-        End Try
-        Return liBoxes
-    End Function
-
-    Private Function IsMessageBox(ByVal oForm As Form) As Boolean
-        Return oForm.GetType.FullName.StartsWith("System.Windows.Forms.MessageBox")
     End Function
 
     ''' <summary>

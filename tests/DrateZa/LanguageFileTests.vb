@@ -91,14 +91,14 @@ Public Class LanguageFileTests
         Dim lsMarker As String = "*** Duplicate message found hence Removed 2"
 
         WriteLangFile(lsFolder & "\GENUTFRE.LANG", "Oui", "Oui")
-        Assert.Equal(0, CloseBoxes(Sub() loLang = LoadLang(lsFolder, "FRE")))
+        Assert.Equal(0, AnswerMessageBoxes(DialogResult.OK, Sub() loLang = LoadLang(lsFolder, "FRE")).Count)
         Assert.Equal("Oui", loLang.GetLanguageString("2"))
 
         WriteLangFile(lsFolder & "\GENUTENG.LANG", "Yes", "Yes")
-        Assert.Equal(1, CloseBoxes(Sub() loLang = LoadLang(lsFolder, "ENG")))
+        Assert.Equal(1, AnswerMessageBoxes(DialogResult.OK, Sub() loLang = LoadLang(lsFolder, "ENG")).Count)
         Assert.Equal(lsMarker, loLang.GetLanguageString("2"))
         ' The marker is saved, so the file loads without a duplicate next time.
-        Assert.Equal(0, CloseBoxes(Sub() loLang = LoadLang(lsFolder, "ENG")))
+        Assert.Equal(0, AnswerMessageBoxes(DialogResult.OK, Sub() loLang = LoadLang(lsFolder, "ENG")).Count)
         Assert.Equal(lsMarker, loLang.GetLanguageString("2"))
     End Sub
 
