@@ -26,13 +26,6 @@ Friend Class ModalDriver
         Assert.Empty(moSteps)
     End Sub
 
-    ''' <summary>
-    ''' The text of a message box that MsgBox shows (Mono's own message box form keeps it here).
-    ''' </summary>
-    Friend Shared Function MessageText(ByVal oBox As Form) As String
-        Return CStr(oBox.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oBox))
-    End Function
-
     Private Sub moTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles moTimer.Tick
         Dim oTop As Form = Nothing
         For i As Integer = Application.OpenForms.Count - 1 To 0 Step -1
@@ -96,7 +89,7 @@ Public Class ColorSettingTests
             End Sub)
         oDriver.AddStep("MessageBoxForm",
             Sub(oBox)
-                Assert.Equal("Do you want to reset all colors to their default values?", ModalDriver.MessageText(oBox))
+                Assert.Equal("Do you want to reset all colors to their default values?", MessageText(oBox))
                 oBox.DialogResult = DialogResult.Yes
             End Sub)
         oDriver.AddStep("frmColorSettings",
@@ -108,7 +101,7 @@ Public Class ColorSettingTests
             End Sub)
         oDriver.AddStep("MessageBoxForm",
             Sub(oBox)
-                Assert.Equal("Do you want to save the changes?", ModalDriver.MessageText(oBox))
+                Assert.Equal("Do you want to save the changes?", MessageText(oBox))
                 oBox.DialogResult = DialogResult.No
             End Sub)
         oDriver.Start()
@@ -143,7 +136,7 @@ Public Class ColorSettingTests
         Dim sMessage As String = ""
         Dim oDriver As New ModalDriver
         oDriver.AddStep("MessageBoxForm", Sub(oBox)
-                                              sMessage = ModalDriver.MessageText(oBox)
+                                              sMessage = MessageText(oBox)
                                               oBox.DialogResult = DialogResult.OK
                                           End Sub)
         cColorSetting.SetColors(0) = Color.Black.ToArgb

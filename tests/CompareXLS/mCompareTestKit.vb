@@ -152,7 +152,7 @@ Friend Module mCompareTestKit
                         Continue For
                     End If
                     If oForm.GetType().Name = "MessageBoxForm" AndAlso oForm.Visible Then
-                        oTexts.Add(CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)))
+                        oTexts.Add(MessageText(oForm))
                         oForm.DialogResult = eAnswer
                     ElseIf TypeOf oForm Is frmShowProgress AndAlso oForm.Visible AndAlso Not oActivated.Contains(oForm) Then
                         ' Xvfb has no window manager to activate the progress form, which starts
@@ -173,6 +173,13 @@ Friend Module mCompareTestKit
             oTimer.Dispose()
         End Try
         Return oTexts
+    End Function
+
+    ''' <summary>
+    ''' The text of a message box that MsgBox shows (Mono's own message box form keeps it here).
+    ''' </summary>
+    Friend Function MessageText(ByVal oBox As Form) As String
+        Return CStr(oBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oBox))
     End Function
 
     ''' <summary>
