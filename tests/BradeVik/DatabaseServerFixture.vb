@@ -168,6 +168,21 @@ Friend Module DatabaseTestHelpers
         End Try
     End Function
 
+    ''' <summary>
+    ''' A table named Items with the given columns (name, type) and rows.
+    ''' </summary>
+    Friend Function Items(ByVal oColumns As Object(,), ByVal ParamArray oRows As Object()()) As DataSet
+        Dim oDataSet As New DataSet
+        Dim oTable As DataTable = oDataSet.Tables.Add("Items")
+        For iIndex As Integer = 0 To oColumns.GetUpperBound(0)
+            oTable.Columns.Add(CStr(oColumns(iIndex, 0)), CType(oColumns(iIndex, 1), Type))
+        Next
+        For Each oRow As Object() In oRows
+            oTable.Rows.Add(oRow)
+        Next
+        Return oDataSet
+    End Function
+
     Friend Function FindControl(Of T As Control)(ByVal oForm As Form, ByVal sName As String) As T
         Return CType(oForm.Controls.Find(sName, True)(0), T)
     End Function

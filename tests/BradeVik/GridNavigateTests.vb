@@ -10,8 +10,9 @@ Public Class GridNavigateTests
     <Fact>
     Public Sub MovesStopAtTheFirstAndLastRows()
         Dim oLookup As New cLookup With {.Caption = "Numbers",
-            .DataSet = LookupDriver.Items({{"N", GetType(Integer)}}, {1}, {2}, {3}, {4}, {5})}
-        Dim oDriver As New LookupDriver(
+            .DataSet = Items({{"N", GetType(Integer)}}, {1}, {2}, {3}, {4}, {5})}
+        DriveModal(Of frmLookup)(
+            Sub() oLookup.ShowLookup(),
             Sub(oForm)
                 Dim oGrid As DataGridView = oForm.grdLookup
                 ' A move clears the search position another test's search may have left.
@@ -30,8 +31,5 @@ Public Class GridNavigateTests
                 oForm.tlsBtnPrevious.PerformClick()
                 Assert.Equal(3, oGrid.CurrentCell.RowIndex)
             End Sub)
-
-        oLookup.ShowLookup()
-        oDriver.Check()
     End Sub
 End Class

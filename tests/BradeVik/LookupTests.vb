@@ -8,15 +8,16 @@ Public Class LookupTests
     End Sub
 
     Private Shared Function People() As DataSet
-        Return LookupDriver.Items({{"Id", GetType(Integer)}, {"Code", GetType(String)}, {"Name", GetType(String)}, {"Price", GetType(Double)}},
-                                  New Object() {1, "A1", "Anna", 1.5}, New Object() {2, "B2", "Bert", 2.5},
-                                  New Object() {3, "C3", "Carl", 3.5}, New Object() {4, "D4", "Dora", 4.5})
+        Return Items({{"Id", GetType(Integer)}, {"Code", GetType(String)}, {"Name", GetType(String)}, {"Price", GetType(Double)}},
+                     New Object() {1, "A1", "Anna", 1.5}, New Object() {2, "B2", "Bert", 2.5},
+                     New Object() {3, "C3", "Carl", 3.5}, New Object() {4, "D4", "Dora", 4.5})
     End Function
 
     <Fact>
     Public Sub ShowLookupReturnsTheChosenRows()
         Dim oLookup As New cLookup With {.Caption = "People", .DataSet = People(), .AllowMultiSelect = True}
-        Dim oDriver As New LookupDriver(
+        DriveModal(Of frmLookup)(
+            Sub() Assert.True(oLookup.ShowLookup()),
             Sub(oForm)
                 Dim oGrid As DataGridView = oForm.grdLookup
                 Assert.Equal("People", oForm.Text)
@@ -27,10 +28,6 @@ Public Class LookupTests
                 oForm.btnOK.PerformClick()
             End Sub)
 
-        Dim bResult As Boolean = oLookup.ShowLookup()
-        oDriver.Check()
-
-        Assert.True(bResult)
         Dim oRows As DataRowCollection = oLookup.SelectedDataSet.Tables(0).Rows
         Assert.Equal(2, oRows.Count)
         Assert.Equal("Bert", oRows(0)("Name"))
@@ -41,7 +38,8 @@ Public Class LookupTests
     Public Sub CancelOrNothingChosenGivesNoDataSet()
         For Each bCancel As Boolean In {True, False}
             Dim oLookup As New cLookup With {.Caption = "People", .DataSet = People()}
-            Dim oDriver As New LookupDriver(
+            DriveModal(Of frmLookup)(
+                Sub() Assert.True(oLookup.ShowLookup()),
                 Sub(oForm)
                     oForm.grdLookup.Rows(2).Selected = True
                     If bCancel Then
@@ -51,17 +49,14 @@ Public Class LookupTests
                         oForm.btnOK.PerformClick()
                     End If
                 End Sub)
-
-            Assert.True(oLookup.ShowLookup())
-            oDriver.Check()
             Assert.Null(oLookup.SelectedDataSet)
         Next
     End Sub
 
     <Fact>
     Public Sub ComboBoxChoiceRaisesGetChangedIndexAndShowsTheHostsRows()
-        Dim oFruit As DataSet = LookupDriver.Items({{"Name", GetType(String)}}, New Object() {"Apple"}, New Object() {"Pear"})
-        Dim oVegetables As DataSet = LookupDriver.Items({{"Name", GetType(String)}}, New Object() {"Leek"}, New Object() {"Kale"}, New Object() {"Bean"})
+        Dim oFruit As DataSet = Items({{"Name", GetType(String)}}, New Object() {"Apple"}, New Object() {"Pear"})
+        Dim oVegetables As DataSet = Items({{"Name", GetType(String)}}, New Object() {"Leek"}, New Object() {"Kale"}, New Object() {"Bean"})
         Dim oCombo As New ComboBox
         oCombo.Items.AddRange({"Fruit", "Vegetables"})
         Dim oLookup As New cLookup With {.Caption = "Food", .ShowComboBox = True, .LookupComboBox = oCombo,
@@ -73,7 +68,8 @@ Public Class LookupTests
                 oLookup.Caption = sText
                 oLookup.DataSet = If(iIndex = 0, oFruit, oVegetables)
             End Sub
-        Dim oDriver As New LookupDriver(
+        DriveModal(Of frmLookup)(
+            Sub() Assert.True(oLookup.ShowLookup()),
             Sub(oForm)
                 Dim oGrid As DataGridView = oForm.grdLookup
                 Assert.Equal("Fruit", oForm.Text)
@@ -85,9 +81,6 @@ Public Class LookupTests
                 oGrid.Rows(2).Selected = True
                 oForm.btnOK.PerformClick()
             End Sub)
-
-        Assert.True(oLookup.ShowLookup())
-        oDriver.Check()
 
         Assert.Contains("0 Fruit", oRaised)
         Assert.Contains("1 Vegetables", oRaised)
@@ -101,14 +94,15 @@ Public Class LookupTests
             New cLookup With {.Caption = "People"},
             New cLookup With {.Caption = "People", .ShowComboBox = True},
             New cLookup With {.Caption = "People", .ShowComboBox = True, .LookupComboBox = Nothing}}
-        Dim oDriver As New LookupDriver(Sub(oForm) Assert.Fail("no dialog expected"))
-
-        For Each oLookup As cLookup In oCases
-            Assert.False(oLookup.ShowLookup())
-            Assert.NotEqual("", oLookup.ErrorMsg)
-            Assert.Null(oLookup.SelectedDataSet)
-        Next
-        oDriver.Check()
+        DriveModal(Of frmLookup)(
+            Sub()
+                For Each oLookup As cLookup In oCases
+                    Assert.False(oLookup.ShowLookup())
+                    Assert.NotEqual("", oLookup.ErrorMsg)
+                    Assert.Null(oLookup.SelectedDataSet)
+                Next
+            End Sub,
+            Sub(oForm) Assert.Fail("no dialog expected"), bExpectForm:=False)
     End Sub
 
     ''' <summary>
@@ -123,7 +117,8 @@ Public Class LookupTests
         oLookup.HiddenColumnName(-1) = "Name"
         oLookup.HiddenColumnName(1) = "Missing"
         oLookup.HiddenColumnName(2) = " Price "
-        Dim oDriver As New LookupDriver(
+        DriveModal(Of frmLookup)(
+            Sub() Assert.True(oLookup.ShowLookup()),
             Sub(oForm)
                 Dim oGrid As DataGridView = oForm.grdLookup
                 Assert.True(oGrid.Columns("Id").Visible)
@@ -131,8 +126,5 @@ Public Class LookupTests
                 Assert.True(oGrid.Columns("Name").Visible)
                 Assert.False(oGrid.Columns("Price").Visible)
             End Sub)
-
-        Assert.True(oLookup.ShowLookup())
-        oDriver.Check()
     End Sub
 End Class

@@ -18,12 +18,10 @@ Public Class SearchTests
 
     Private Shared Sub Search(ByVal oSteps As Action(Of frmLookup))
         Dim oLookup As New cLookup With {.Caption = "Staff",
-            .DataSet = LookupDriver.Items({{"Id", GetType(Integer)}, {"Name", GetType(String)}, {"Born", GetType(Date)}},
-                                          New Object() {1, "Hanna", #2/3/2001#}, New Object() {2, "Bert", #5/6/1999#},
-                                          New Object() {3, "Anna", #2/3/2001#}, New Object() {4, "Carl", #1/1/1980#})}
-        Dim oDriver As New LookupDriver(oSteps)
-        oLookup.ShowLookup()
-        oDriver.Check()
+            .DataSet = Items({{"Id", GetType(Integer)}, {"Name", GetType(String)}, {"Born", GetType(Date)}},
+                             New Object() {1, "Hanna", #2/3/2001#}, New Object() {2, "Bert", #5/6/1999#},
+                             New Object() {3, "Anna", #2/3/2001#}, New Object() {4, "Carl", #1/1/1980#})}
+        DriveModal(Of frmLookup)(Sub() oLookup.ShowLookup(), oSteps)
     End Sub
 
     <Fact>

@@ -10,11 +10,12 @@ Public Class ViewTests
     <Fact>
     Public Sub ShowViewUsesTheGivenNamesWidthsAndSize()
         Dim oView As New cView With {.Caption = "Stock", .FormWidth = 600, .FormHeight = 400, .ShowSelection = False}
-        oView.Dataset = LookupDriver.Items({{"Id", GetType(Integer)}, {"Name", GetType(String)}},
-                                           New Object() {1, "Bolt"}, New Object() {2, "Nut"})
+        oView.Dataset = Items({{"Id", GetType(Integer)}, {"Name", GetType(String)}},
+                              New Object() {1, "Bolt"}, New Object() {2, "Nut"})
         oView.GridColumnName(0) = "Number"
         oView.GridColumnWidth(0) = 150
-        Dim oDriver As New LookupDriver(
+        DriveModal(Of frmLookup)(
+            Sub() oView.ShowView(),
             Sub(oForm)
                 Dim oGrid As DataGridView = oForm.grdLookup
                 Assert.Equal("Stock", oForm.Text)
@@ -27,9 +28,6 @@ Public Class ViewTests
                 Assert.Empty(oGrid.SelectedRows)
                 oForm.btnClose.PerformClick()
             End Sub)
-
-        oView.ShowView()
-        oDriver.Check()
     End Sub
 
     Private Shared Function FirstGrid(ByVal oParent As Control) As DataGridView
@@ -47,9 +45,10 @@ Public Class ViewTests
     <Fact>
     Public Sub ExportWritesCompanyTitleAndRowsToExcel()
         Dim oView As New cView With {.Caption = "Stock", .CompanayName = "Acme", .ExcelReportTitle = "Stock list"}
-        oView.Dataset = LookupDriver.Items({{"Id", GetType(Integer)}, {"Name", GetType(String)}},
-                                           New Object() {1, "Bolt"}, New Object() {2, "Nut"})
-        Dim oDriver As New LookupDriver(
+        oView.Dataset = Items({{"Id", GetType(Integer)}, {"Name", GetType(String)}},
+                              New Object() {1, "Bolt"}, New Object() {2, "Nut"})
+        DriveModal(Of frmLookup)(
+            Sub() oView.ShowView(),
             Sub(oForm)
                 oForm.btnExport.PerformClick()
                 Dim oExcel As Form = Nothing
@@ -66,8 +65,5 @@ Public Class ViewTests
                     oExcel.Close()
                 End Try
             End Sub)
-
-        oView.ShowView()
-        oDriver.Check()
     End Sub
 End Class

@@ -102,9 +102,9 @@ Friend Module LangTestHelper
     ''' Runs oShow, which shows a form of type T modally, and drives that form from a timer with
     ''' oDrive. The form is closed afterwards, and a failure inside oDrive is thrown here. Message
     ''' boxes the code opens on the way, even inside oDrive, are answered OK, and their count is
-    ''' returned.
+    ''' returned. With bExpectForm False, oShow need not show the form.
     ''' </summary>
-    Friend Function DriveModal(Of T As Form)(ByVal oShow As Action, ByVal oDrive As Action(Of T)) As Integer
+    Friend Function DriveModal(Of T As Form)(ByVal oShow As Action, ByVal oDrive As Action(Of T), Optional ByVal bExpectForm As Boolean = True) As Integer
         Dim loTimer As New Timer
         Dim loError As Exception = Nothing
         Dim lbDone As Boolean = False
@@ -137,7 +137,7 @@ Friend Module LangTestHelper
             loTimer.Dispose()
         End Try
         If loError IsNot Nothing Then Throw New Exception(loError.Message, loError)
-        Assert.True(lbDone, "The form was not shown")
+        If bExpectForm Then Assert.True(lbDone, "The form was not shown")
         Return liBoxes
     End Function
 
