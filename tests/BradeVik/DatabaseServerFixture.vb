@@ -182,8 +182,4 @@ Friend Module DatabaseTestHelpers
         Next
         Return oDataSet
     End Function
-
-    Friend Function FindControl(Of T As Control)(ByVal oForm As Form, ByVal sName As String) As T
-        Return CType(oForm.Controls.Find(sName, True)(0), T)
-    End Function
 End Module

@@ -40,14 +40,14 @@ Public Class LoginTests
     ''' Fills in frmLogin's SQL Server layout and presses Accept.
     ''' </summary>
     Private Sub AcceptLogin(ByVal oForm As Form, ByVal sPassword As String, ByVal bRemember As Boolean)
-        FindControl(Of TextBox)(oForm, "txtServerName").Text = moServer.Server
-        FindControl(Of RadioButton)(oForm, "optSqlAuth").Checked = True
-        FindControl(Of TextBox)(oForm, "txtSqlUser").Text = "sa"
-        FindControl(Of TextBox)(oForm, "txtSqlPassword").Text = "sa"
-        FindControl(Of TextBox)(oForm, "txtUserId").Text = "admin"
-        FindControl(Of TextBox)(oForm, "txtPassword").Text = sPassword
-        FindControl(Of CheckBox)(oForm, "chkRemPassword").Checked = bRemember
-        FindControl(Of Button)(oForm, "cmdAccept").PerformClick()
+        Ctl(Of TextBox)(oForm, "txtServerName").Text = moServer.Server
+        Ctl(Of RadioButton)(oForm, "optSqlAuth").Checked = True
+        Ctl(Of TextBox)(oForm, "txtSqlUser").Text = "sa"
+        Ctl(Of TextBox)(oForm, "txtSqlPassword").Text = "sa"
+        Ctl(Of TextBox)(oForm, "txtUserId").Text = "admin"
+        Ctl(Of TextBox)(oForm, "txtPassword").Text = sPassword
+        Ctl(Of CheckBox)(oForm, "chkRemPassword").Checked = bRemember
+        Ctl(Of Button)(oForm, "cmdAccept").PerformClick()
     End Sub
 
     <Fact>
@@ -65,7 +65,7 @@ Public Class LoginTests
                 Assert.True(WithDialogs(Sub(oForm)
                                             If oForm.Name = "frmLogin" Then
                                                 iShown += 1
-                                                bSqlLayout = FindControl(Of GroupBox)(oForm, "fraSqlServer").Visible
+                                                bSqlLayout = Ctl(Of GroupBox)(oForm, "fraSqlServer").Visible
                                                 AcceptLogin(oForm, If(iShown = 1, "wrong", "secret"), False)
                                             Else
                                                 iMessages += 1
@@ -107,9 +107,9 @@ Public Class LoginTests
                     oNext.ShowRememberPassword = True
                     Assert.True(WithDialogs(Sub(oForm)
                                                 For Each sName As String In {"txtServerName", "txtSqlUser", "txtSqlPassword", "txtUserId", "txtPassword"}
-                                                    sShown &= FindControl(Of TextBox)(oForm, sName).Text & "|"
+                                                    sShown &= Ctl(Of TextBox)(oForm, sName).Text & "|"
                                                 Next
-                                                FindControl(Of Button)(oForm, "cmdAccept").PerformClick()
+                                                Ctl(Of Button)(oForm, "cmdAccept").PerformClick()
                                             End Sub, Function() oNext.ShowLogin()))
                     Assert.Equal(moServer.Server & "|sa|sa|admin|secret|", sShown)
                     oNext.DataBase.CloseConnection()
