@@ -133,23 +133,16 @@ Public Class ColorSettingTests
     Public Sub SaveColorSettings_RefusesAReadOnlyConfigurationFile()
         Dim aColor() As Color = SaveKnownColors()
         Dim sFile As String = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).FilePath
-        Dim sMessage As String = ""
-        Dim oDriver As New ModalDriver
-        oDriver.AddStep("MessageBoxForm", Sub(oBox)
-                                              sMessage = MessageText(oBox)
-                                              oBox.DialogResult = DialogResult.OK
-                                          End Sub)
+        Dim oMessages As List(Of String)
         cColorSetting.SetColors(0) = Color.Black.ToArgb
         File.SetAttributes(sFile, FileAttributes.ReadOnly)
         Try
-            oDriver.Start()
-            Assert.False(cColorSetting.SaveColorSettings())
-            oDriver.Check()
+            oMessages = AnswerMessageBoxes(DialogResult.OK, Sub() Assert.False(cColorSetting.SaveColorSettings()))
         Finally
             File.SetAttributes(sFile, FileAttributes.Normal)
         End Try
-        Assert.Equal("Color settings cannot be saved in " & sFile & " because the file is read-only." & vbCrLf &
-                     "Remove the read-only attribute of the file and try again.", sMessage)
+        Assert.Equal({"Color settings cannot be saved in " & sFile & " because the file is read-only." & vbCrLf &
+                      "Remove the read-only attribute of the file and try again."}, oMessages)
         Assert.True(cColorSetting.GetColorSettings())
         Assert.Equal(aColor(0), cColorSetting.OddColor)
     End Sub

@@ -10,35 +10,31 @@ Public Class ReportSetupTests
     <Fact>
     Public Sub ShowEditor_ReportSetup_SavesWhatTheUserAccepts()
         Dim sLogo As String = Path.GetTempFileName()
-        Dim oDriver As New ModalDriver
-        oDriver.AddStep("frmReportSetup",
-            Sub(oForm)
-                Dim frm = CType(oForm, frmReportSetup)
-                Assert.Equal("Report Setup", frm.Text)
-                Assert.Equal("Customer Logo Alignment", frm.lblCustLogoAlign.Text)
-                Assert.Equal("Right", frm.rdbRightAlign.Text)
-                Assert.Equal("Detail Font", frm.grpDetailFont.Text)
-                Assert.Equal("Display Page No.", frm.chkDisplayPageNo.Text)
-                Assert.False(frm.btnAccept.Enabled)
-                ' typed text, and the labels as the logo, font and colour buttons fill them
-                frm.txtUserName.Text = "Jane Roe"
-                frm.txtHeaderInfo.Text = "Quarterly figures"
-                frm.lblCustLogoFileNameDisp.Text = sLogo
-                frm.rdbRightAlign.Checked = True
-                frm.lblHeaderFontSizeDisp.Text = "14"
-                frm.lblHeaderFontColorDisp.BackColor = Color.FromArgb(255, 0, 0, 128)
-                frm.lblDetailFontSizeDisp.Text = "9"
-                frm.chkDisplayPageNo.Checked = True
-                frm.chkDisplayDate.Checked = True
-                Assert.True(frm.btnAccept.Enabled)
-                frm.btnAccept.PerformClick()
-                Assert.False(frm.btnAccept.Enabled)
-                frm.btnClose.PerformClick()
-            End Sub)
         Try
-            oDriver.Start()
-            Call New cReportSetup().ShowEditor_ReportSetup()
-            oDriver.Check()
+            DriveModal(Of frmReportSetup)(
+                Sub() Call New cReportSetup().ShowEditor_ReportSetup(),
+                Sub(frm)
+                    Assert.Equal("Report Setup", frm.Text)
+                    Assert.Equal("Customer Logo Alignment", frm.lblCustLogoAlign.Text)
+                    Assert.Equal("Right", frm.rdbRightAlign.Text)
+                    Assert.Equal("Detail Font", frm.grpDetailFont.Text)
+                    Assert.Equal("Display Page No.", frm.chkDisplayPageNo.Text)
+                    Assert.False(frm.btnAccept.Enabled)
+                    ' typed text, and the labels as the logo, font and colour buttons fill them
+                    frm.txtUserName.Text = "Jane Roe"
+                    frm.txtHeaderInfo.Text = "Quarterly figures"
+                    frm.lblCustLogoFileNameDisp.Text = sLogo
+                    frm.rdbRightAlign.Checked = True
+                    frm.lblHeaderFontSizeDisp.Text = "14"
+                    frm.lblHeaderFontColorDisp.BackColor = Color.FromArgb(255, 0, 0, 128)
+                    frm.lblDetailFontSizeDisp.Text = "9"
+                    frm.chkDisplayPageNo.Checked = True
+                    frm.chkDisplayDate.Checked = True
+                    Assert.True(frm.btnAccept.Enabled)
+                    frm.btnAccept.PerformClick()
+                    Assert.False(frm.btnAccept.Enabled)
+                    frm.btnClose.PerformClick()
+                End Sub)
 
             cReportSetup.UserName = ""
             cReportSetup.HeaderFont = Nothing
