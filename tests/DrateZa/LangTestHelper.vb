@@ -9,7 +9,8 @@ Public Class DrateZaCollection
 End Class
 
 ''' <summary>
-''' Folders, configuration files, language files and modal forms for the DrateZa tests.
+''' Folders, configuration files, language files and modal forms for the DrateZa tests;
+''' NewFolder, DriveModal and Ctl serve the other tests too.
 ''' </summary>
 Friend Module LangTestHelper
 
