@@ -80,24 +80,6 @@ Partial Public Class Workbook
         Return moEvaluator.Evaluate(oCell)
     End Function
 
-    ''' <summary>
-    ''' The palette index nearest to a colour given as Excel's number (R + G * 256 + B * 65536),
-    ''' for an .xls workbook.
-    ''' </summary>
-    Friend Function PaletteIndex(ByVal iColor As Integer) As Short
-        Dim oPalette As HSSFPalette = CType(moBook, HSSFWorkbook).GetCustomPalette()
-        Dim bRGB() As Byte = RGBOf(iColor)
-        Dim oColor As NPOI.HSSF.Util.HSSFColor = oPalette.FindColor(bRGB(0), bRGB(1), bRGB(2))
-        If oColor Is Nothing Then
-            oColor = oPalette.FindSimilarColor(bRGB(0), bRGB(1), bRGB(2))
-        End If
-        Return oColor.Indexed
-    End Function
-
-    Friend Shared Function RGBOf(ByVal iColor As Integer) As Byte()
-        Return New Byte() {CByte(iColor And &HFF), CByte((iColor >> 8) And &HFF), CByte((iColor >> 16) And &HFF)}
-    End Function
-
 End Class
 
 Partial Public Class Worksheet
@@ -431,15 +413,6 @@ Partial Public Class Range
             ChangeStyle("wrap=" & bWrap, Sub(oStyle) oStyle.WrapText = bWrap)
         End Set
     End Property
-
-    ''' <summary>
-    ''' Gives every cell of the range a style like its own with one change.
-    ''' </summary>
-    Friend Sub ChangeStyle(ByVal sChangeKey As String, ByVal oApply As Action(Of ICellStyle))
-        For Each oCell As ICell In CreatedCells()
-            oCell.CellStyle = moSheet.Workbook.DerivedStyle(oCell.CellStyle, sChangeKey, oApply)
-        Next
-    End Sub
 
     Friend Sub SetHorizontalAlignment(ByVal value As Object)
         Dim eAlign As NPOI.SS.UserModel.HorizontalAlignment

@@ -299,6 +299,15 @@ Partial Public Class Range
         Return oCells
     End Function
 
+    ''' <summary>
+    ''' Gives every cell of the range a style like its own with one change.
+    ''' </summary>
+    Friend Sub ChangeStyle(ByVal sChangeKey As String, ByVal oApply As Action(Of ICellStyle))
+        For Each oCell As ICell In CreatedCells()
+            oCell.CellStyle = moSheet.Workbook.DerivedStyle(oCell.CellStyle, sChangeKey, oApply)
+        Next
+    End Sub
+
     Private Sub SetValue(ByVal value As Object)
         For Each oCell As ICell In CreatedCells()
             If value Is Nothing OrElse TypeOf value Is DBNull Then
@@ -556,24 +565,16 @@ Partial Public Class Interior
     Public WriteOnly Property Color() As Object
         Set(ByVal value As Object)
             Dim iColor As Integer = CInt(value)
-            Dim bRGB() As Byte = {CByte(iColor And &HFF), CByte((iColor >> 8) And &HFF), CByte((iColor >> 16) And &HFF)}
-            Dim oBook As IWorkbook = moRange.Sheet.Workbook.Book
-            For Each oCell As ICell In moRange.CreatedCells()
-                oCell.CellStyle = moRange.Sheet.Workbook.DerivedStyle(oCell.CellStyle, "fill=" & iColor, _
-                    Sub(oStyle)
-                        If TypeOf oBook Is HSSFWorkbook Then
-                            Dim oPalette As HSSFPalette = CType(oBook, HSSFWorkbook).GetCustomPalette()
-                            Dim oColor As NPOI.HSSF.Util.HSSFColor = oPalette.FindColor(bRGB(0), bRGB(1), bRGB(2))
-                            If oColor Is Nothing Then
-                                oColor = oPalette.FindSimilarColor(bRGB(0), bRGB(1), bRGB(2))
-                            End If
-                            oStyle.FillForegroundColor = oColor.Indexed
-                        Else
-                            CType(oStyle, XSSFCellStyle).SetFillForegroundColor(New XSSFColor(bRGB))
-                        End If
-                        oStyle.FillPattern = FillPattern.SolidForeground
-                    End Sub)
-            Next
+            Dim oWorkbook As Workbook = moRange.Sheet.Workbook
+            moRange.ChangeStyle("fill=" & iColor, _
+                Sub(oStyle)
+                    If TypeOf oWorkbook.Book Is HSSFWorkbook Then
+                        oStyle.FillForegroundColor = oWorkbook.PaletteIndex(iColor)
+                    Else
+                        CType(oStyle, XSSFCellStyle).SetFillForegroundColor(New XSSFColor(Workbook.RGBOf(iColor)))
+                    End If
+                    oStyle.FillPattern = FillPattern.SolidForeground
+                End Sub)
         End Set
     End Property
 

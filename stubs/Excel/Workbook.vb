@@ -135,6 +135,24 @@ Partial Public Class Workbook
     End Function
 
     ''' <summary>
+    ''' The palette index nearest to a colour given as Excel's number (R + G * 256 + B * 65536),
+    ''' for an .xls workbook.
+    ''' </summary>
+    Friend Function PaletteIndex(ByVal iColor As Integer) As Short
+        Dim oPalette As HSSFPalette = CType(moBook, HSSFWorkbook).GetCustomPalette()
+        Dim bRGB() As Byte = RGBOf(iColor)
+        Dim oColor As NPOI.HSSF.Util.HSSFColor = oPalette.FindColor(bRGB(0), bRGB(1), bRGB(2))
+        If oColor Is Nothing Then
+            oColor = oPalette.FindSimilarColor(bRGB(0), bRGB(1), bRGB(2))
+        End If
+        Return oColor.Indexed
+    End Function
+
+    Friend Shared Function RGBOf(ByVal iColor As Integer) As Byte()
+        Return New Byte() {CByte(iColor And &HFF), CByte((iColor >> 8) And &HFF), CByte((iColor >> 16) And &HFF)}
+    End Function
+
+    ''' <summary>
     ''' Writes the workbook back to the file it was opened from or last saved as.
     ''' </summary>
     Public Sub Save()
