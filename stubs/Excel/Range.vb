@@ -518,29 +518,69 @@ Partial Public Class Font
         End Get
         Set(ByVal value As Object)
             Dim bBold As Boolean = CBool(value)
-            For Each oCell As ICell In moRange.CreatedCells()
-                Dim oBase As IFont = oCell.CellStyle.GetFont(Book)
-                oCell.CellStyle = moRange.Sheet.Workbook.DerivedStyle(oCell.CellStyle, "bold=" & bBold, _
-                    Sub(oStyle) oStyle.SetFont(FontLike(oBase, bBold)))
-            Next
+            ChangeFont("bold=" & bBold, Sub(oSpec) oSpec.Bold = bBold)
         End Set
     End Property
 
     ''' <summary>
-    ''' A font of the workbook equal to oBase but for boldness, made when there is none.
+    ''' The properties of a font, to find or make a font of the workbook that has them.
     ''' </summary>
-    Private Function FontLike(ByVal oBase As IFont, ByVal bBold As Boolean) As IFont
-        Dim oFont As IFont = Book.FindFont(bBold, oBase.Color, CShort(oBase.FontHeight), oBase.FontName, oBase.IsItalic, oBase.IsStrikeout, oBase.TypeOffset, oBase.Underline)
+    Private Class FontSpec
+        Friend Name As String
+        Friend Height As Double
+        Friend Color As Short
+        Friend RGB() As Byte
+        Friend Bold As Boolean
+        Friend Italic As Boolean
+        Friend Strikeout As Boolean
+        Friend TypeOffset As FontSuperScript
+        Friend Underline As FontUnderlineType
+    End Class
+
+    ''' <summary>
+    ''' Gives every cell of the range a font like its own with one change.
+    ''' </summary>
+    Private Sub ChangeFont(ByVal sChangeKey As String, ByVal oChange As Action(Of FontSpec))
+        For Each oCell As ICell In moRange.CreatedCells()
+            Dim oBase As IFont = oCell.CellStyle.GetFont(Book)
+            oCell.CellStyle = moRange.Sheet.Workbook.DerivedStyle(oCell.CellStyle, "font:" & sChangeKey, _
+                Sub(oStyle) oStyle.SetFont(FontWith(oBase, oChange)))
+        Next
+    End Sub
+
+    Private Function FontWith(ByVal oBase As IFont, ByVal oChange As Action(Of FontSpec)) As IFont
+        Dim oSpec As New FontSpec
+        oSpec.Name = oBase.FontName
+        oSpec.Height = oBase.FontHeight
+        oSpec.Color = oBase.Color
+        oSpec.Bold = oBase.IsBold
+        oSpec.Italic = oBase.IsItalic
+        oSpec.Strikeout = oBase.IsStrikeout
+        oSpec.TypeOffset = oBase.TypeOffset
+        oSpec.Underline = oBase.Underline
+        If TypeOf oBase Is XSSFFont AndAlso CType(oBase, XSSFFont).GetXSSFColor() IsNot Nothing Then
+            oSpec.RGB = CType(oBase, XSSFFont).GetXSSFColor().RGB
+        End If
+        oChange(oSpec)
+
+        Dim oFont As IFont = Nothing
+        If oSpec.RGB Is Nothing Then
+            oFont = Book.FindFont(oSpec.Bold, oSpec.Color, CShort(oSpec.Height), oSpec.Name, oSpec.Italic, oSpec.Strikeout, oSpec.TypeOffset, oSpec.Underline)
+        End If
         If oFont Is Nothing Then
             oFont = Book.CreateFont()
-            oFont.FontName = oBase.FontName
-            oFont.FontHeight = oBase.FontHeight
-            oFont.Color = oBase.Color
-            oFont.IsItalic = oBase.IsItalic
-            oFont.IsStrikeout = oBase.IsStrikeout
-            oFont.TypeOffset = oBase.TypeOffset
-            oFont.Underline = oBase.Underline
-            oFont.IsBold = bBold
+            oFont.FontName = oSpec.Name
+            oFont.FontHeight = oSpec.Height
+            oFont.IsBold = oSpec.Bold
+            oFont.IsItalic = oSpec.Italic
+            oFont.IsStrikeout = oSpec.Strikeout
+            oFont.TypeOffset = oSpec.TypeOffset
+            oFont.Underline = oSpec.Underline
+            If oSpec.RGB IsNot Nothing Then
+                CType(oFont, XSSFFont).SetColor(New XSSFColor(oSpec.RGB))
+            Else
+                oFont.Color = oSpec.Color
+            End If
         End If
         Return oFont
     End Function
