@@ -9,7 +9,6 @@
 Partial Public Class Application
 
     Private moWorkbooks As Workbooks
-    Private mbDisplayAlerts As Boolean = True
     Private moWorksheetFunction As WorksheetFunction
     Private mfrmView As frmWorkbookView
 
@@ -61,14 +60,10 @@ Partial Public Class Application
     End Property
 
     ''' <summary>
-    ''' The stand-in asks nothing of the user, so the flag is only kept.
+    ''' The stand-in asks nothing of the user, so setting it changes nothing.
     ''' </summary>
-    Public Property DisplayAlerts() As Boolean
-        Get
-            Return mbDisplayAlerts
-        End Get
+    Public WriteOnly Property DisplayAlerts() As Boolean
         Set(ByVal value As Boolean)
-            mbDisplayAlerts = value
         End Set
     End Property
 
@@ -82,10 +77,7 @@ Partial Public Class Application
     ''' True shows the window with the cells of every open workbook (built afresh each time);
     ''' False hides it.
     ''' </summary>
-    Public Property Visible() As Boolean
-        Get
-            Return mfrmView IsNot Nothing AndAlso Not mfrmView.IsDisposed AndAlso mfrmView.Visible
-        End Get
+    Public WriteOnly Property Visible() As Boolean
         Set(ByVal value As Boolean)
             If value Then
                 If mfrmView IsNot Nothing AndAlso Not mfrmView.IsDisposed Then

@@ -9,17 +9,11 @@ Imports NPOI.XSSF.UserModel
 
 Partial Public Class Application
 
-    Private meWindowState As XlWindowState = XlWindowState.xlNormal
-
     ''' <summary>
-    ''' The state of the window shown while Visible; kept for the next time it is shown.
+    ''' The state of the window shown while Visible.
     ''' </summary>
-    Public Property WindowState() As XlWindowState
-        Get
-            Return meWindowState
-        End Get
+    Public WriteOnly Property WindowState() As XlWindowState
         Set(ByVal value As XlWindowState)
-            meWindowState = value
             If mfrmView IsNot Nothing AndAlso Not mfrmView.IsDisposed Then
                 mfrmView.WindowState = FormStateOf(value)
             End If

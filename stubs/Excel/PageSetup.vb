@@ -99,20 +99,17 @@ Partial Public Class HPageBreaks
         Dim oBefore As Range = CType(Before, Range)
         ' NPOI breaks after the 0-based row it is given, which is the 1-based row above Before.
         moSheet.Sheet.SetRowBreak(oBefore.Row - 2)
-        Return New HPageBreak(oBefore.Row)
+        Return New HPageBreak()
     End Function
 
 End Class
 
 ''' <summary>
-''' One horizontal page break, above the row it names.
+''' One horizontal page break.
 ''' </summary>
 Partial Public Class HPageBreak
 
-    Private miRow As Integer
-
-    Friend Sub New(ByVal iRow As Integer)
-        miRow = iRow
+    Friend Sub New()
     End Sub
 
 End Class
