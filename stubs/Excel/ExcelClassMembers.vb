@@ -67,11 +67,12 @@ End Class
 Partial Public Class Workbook
 
     ''' <summary>
-    ''' The result of a formula cell, computed afresh from the cells it refers to.
+    ''' The workbook's formula evaluator with the results it remembers dropped, so that it
+    ''' computes formulas afresh from the cells as they are now.
     ''' </summary>
-    Friend Function Evaluate(ByVal oCell As ICell) As CellValue
+    Friend Function FreshEvaluator() As IFormulaEvaluator
         moEvaluator.ClearAllCachedResultValues()
-        Return moEvaluator.Evaluate(oCell)
+        Return moEvaluator
     End Function
 
 End Class
@@ -206,15 +207,17 @@ Partial Public Class Range
     ''' </summary>
     Public Property Value() As Object
         Get
+            ' Reading changes no cell, so one fresh evaluator serves every cell read.
+            Dim oEvaluator As IFormulaEvaluator = moSheet.Workbook.FreshEvaluator()
             If miRow1 = miRow2 AndAlso miCol1 = miCol2 Then
-                Return CellValueOf(moSheet.GetCell(miRow1, miCol1))
+                Return CellValueOf(FirstCell(), oEvaluator)
             End If
             Dim oValues As Array = Array.CreateInstance(GetType(Object), New Integer() {miRow2 - miRow1 + 1, miCol2 - miCol1 + 1}, New Integer() {1, 1})
             Dim iRow As Integer
             Dim iCol As Integer
             For iRow = miRow1 To miRow2
                 For iCol = miCol1 To miCol2
-                    oValues.SetValue(CellValueOf(moSheet.GetCell(iRow, iCol)), iRow - miRow1 + 1, iCol - miCol1 + 1)
+                    oValues.SetValue(CellValueOf(moSheet.GetCell(iRow, iCol), oEvaluator), iRow - miRow1 + 1, iCol - miCol1 + 1)
                 Next
             Next
             Return oValues
@@ -233,13 +236,13 @@ Partial Public Class Range
         End Set
     End Property
 
-    Private Function CellValueOf(ByVal oCell As ICell) As Object
+    Private Shared Function CellValueOf(ByVal oCell As ICell, ByVal oEvaluator As IFormulaEvaluator) As Object
         If oCell Is Nothing Then
             Return Nothing
         End If
         Select Case oCell.CellType
             Case CellType.Formula
-                Dim oResult As CellValue = moSheet.Workbook.Evaluate(oCell)
+                Dim oResult As CellValue = oEvaluator.Evaluate(oCell)
                 Select Case oResult.CellType
                     Case CellType.Numeric
                         Return oResult.NumberValue
