@@ -413,24 +413,9 @@ Partial Public Class Range
 
     Friend Sub SetHorizontalAlignment(ByVal value As Object)
         Dim eAlign As NPOI.SS.UserModel.HorizontalAlignment
-        Select Case CType(CInt(value), XlHAlign)
-            Case XlHAlign.xlHAlignLeft
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Left
-            Case XlHAlign.xlHAlignCenter
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Center
-            Case XlHAlign.xlHAlignRight
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Right
-            Case XlHAlign.xlHAlignFill
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Fill
-            Case XlHAlign.xlHAlignJustify
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Justify
-            Case XlHAlign.xlHAlignCenterAcrossSelection
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.CenterSelection
-            Case XlHAlign.xlHAlignDistributed
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Distributed
-            Case Else
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.General
-        End Select
+        If Not moAlignments.TryGetValue(CType(CInt(value), XlHAlign), eAlign) Then
+            eAlign = NPOI.SS.UserModel.HorizontalAlignment.General
+        End If
         ChangeStyle("halign=" & eAlign.ToString(), Sub(oStyle) oStyle.Alignment = eAlign)
     End Sub
 

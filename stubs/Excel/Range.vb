@@ -199,26 +199,27 @@ Partial Public Class Range
         End Get
     End Property
 
+    ''' <summary>
+    ''' Excel's horizontal alignments with NPOI's; any other is General on both sides.
+    ''' </summary>
+    Private Shared ReadOnly moAlignments As New Dictionary(Of XlHAlign, NPOI.SS.UserModel.HorizontalAlignment) From { _
+        {XlHAlign.xlHAlignLeft, NPOI.SS.UserModel.HorizontalAlignment.Left}, _
+        {XlHAlign.xlHAlignCenter, NPOI.SS.UserModel.HorizontalAlignment.Center}, _
+        {XlHAlign.xlHAlignRight, NPOI.SS.UserModel.HorizontalAlignment.Right}, _
+        {XlHAlign.xlHAlignFill, NPOI.SS.UserModel.HorizontalAlignment.Fill}, _
+        {XlHAlign.xlHAlignJustify, NPOI.SS.UserModel.HorizontalAlignment.Justify}, _
+        {XlHAlign.xlHAlignCenterAcrossSelection, NPOI.SS.UserModel.HorizontalAlignment.CenterSelection}, _
+        {XlHAlign.xlHAlignDistributed, NPOI.SS.UserModel.HorizontalAlignment.Distributed}}
+
     Public Property HorizontalAlignment() As Object
         Get
-            Select Case FirstCellStyle().Alignment
-                Case NPOI.SS.UserModel.HorizontalAlignment.Left
-                    Return XlHAlign.xlHAlignLeft
-                Case NPOI.SS.UserModel.HorizontalAlignment.Center
-                    Return XlHAlign.xlHAlignCenter
-                Case NPOI.SS.UserModel.HorizontalAlignment.Right
-                    Return XlHAlign.xlHAlignRight
-                Case NPOI.SS.UserModel.HorizontalAlignment.Fill
-                    Return XlHAlign.xlHAlignFill
-                Case NPOI.SS.UserModel.HorizontalAlignment.Justify
-                    Return XlHAlign.xlHAlignJustify
-                Case NPOI.SS.UserModel.HorizontalAlignment.CenterSelection
-                    Return XlHAlign.xlHAlignCenterAcrossSelection
-                Case NPOI.SS.UserModel.HorizontalAlignment.Distributed
-                    Return XlHAlign.xlHAlignDistributed
-                Case Else
-                    Return XlHAlign.xlHAlignGeneral
-            End Select
+            Dim eAlign As NPOI.SS.UserModel.HorizontalAlignment = FirstCellStyle().Alignment
+            For Each oPair As KeyValuePair(Of XlHAlign, NPOI.SS.UserModel.HorizontalAlignment) In moAlignments
+                If oPair.Value = eAlign Then
+                    Return oPair.Key
+                End If
+            Next
+            Return XlHAlign.xlHAlignGeneral
         End Get
         Set(ByVal value As Object)
             SetHorizontalAlignment(value)
