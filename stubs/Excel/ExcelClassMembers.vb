@@ -9,17 +9,11 @@ Imports NPOI.XSSF.UserModel
 
 Partial Public Class Application
 
-    Private meWindowState As XlWindowState = XlWindowState.xlNormal
-
     ''' <summary>
-    ''' The state of the window shown while Visible; kept for the next time it is shown.
+    ''' The state of the window shown while Visible.
     ''' </summary>
-    Public Property WindowState() As XlWindowState
-        Get
-            Return meWindowState
-        End Get
+    Public WriteOnly Property WindowState() As XlWindowState
         Set(ByVal value As XlWindowState)
-            meWindowState = value
             If mfrmView IsNot Nothing AndAlso Not mfrmView.IsDisposed Then
                 mfrmView.WindowState = FormStateOf(value)
             End If
@@ -73,29 +67,12 @@ End Class
 Partial Public Class Workbook
 
     ''' <summary>
-    ''' The result of a formula cell, computed afresh from the cells it refers to.
+    ''' The workbook's formula evaluator with the results it remembers dropped, so that it
+    ''' computes formulas afresh from the cells as they are now.
     ''' </summary>
-    Friend Function Evaluate(ByVal oCell As ICell) As CellValue
+    Friend Function FreshEvaluator() As IFormulaEvaluator
         moEvaluator.ClearAllCachedResultValues()
-        Return moEvaluator.Evaluate(oCell)
-    End Function
-
-    ''' <summary>
-    ''' The palette index nearest to a colour given as Excel's number (R + G * 256 + B * 65536),
-    ''' for an .xls workbook.
-    ''' </summary>
-    Friend Function PaletteIndex(ByVal iColor As Integer) As Short
-        Dim oPalette As HSSFPalette = CType(moBook, HSSFWorkbook).GetCustomPalette()
-        Dim bRGB() As Byte = RGBOf(iColor)
-        Dim oColor As NPOI.HSSF.Util.HSSFColor = oPalette.FindColor(bRGB(0), bRGB(1), bRGB(2))
-        If oColor Is Nothing Then
-            oColor = oPalette.FindSimilarColor(bRGB(0), bRGB(1), bRGB(2))
-        End If
-        Return oColor.Indexed
-    End Function
-
-    Friend Shared Function RGBOf(ByVal iColor As Integer) As Byte()
-        Return New Byte() {CByte(iColor And &HFF), CByte((iColor >> 8) And &HFF), CByte((iColor >> 16) And &HFF)}
+        Return moEvaluator
     End Function
 
 End Class
@@ -230,15 +207,17 @@ Partial Public Class Range
     ''' </summary>
     Public Property Value() As Object
         Get
+            ' Reading changes no cell, so one fresh evaluator serves every cell read.
+            Dim oEvaluator As IFormulaEvaluator = moSheet.Workbook.FreshEvaluator()
             If miRow1 = miRow2 AndAlso miCol1 = miCol2 Then
-                Return CellValueOf(moSheet.GetCell(miRow1, miCol1))
+                Return CellValueOf(FirstCell(), oEvaluator)
             End If
             Dim oValues As Array = Array.CreateInstance(GetType(Object), New Integer() {miRow2 - miRow1 + 1, miCol2 - miCol1 + 1}, New Integer() {1, 1})
             Dim iRow As Integer
             Dim iCol As Integer
             For iRow = miRow1 To miRow2
                 For iCol = miCol1 To miCol2
-                    oValues.SetValue(CellValueOf(moSheet.GetCell(iRow, iCol)), iRow - miRow1 + 1, iCol - miCol1 + 1)
+                    oValues.SetValue(CellValueOf(moSheet.GetCell(iRow, iCol), oEvaluator), iRow - miRow1 + 1, iCol - miCol1 + 1)
                 Next
             Next
             Return oValues
@@ -257,13 +236,13 @@ Partial Public Class Range
         End Set
     End Property
 
-    Private Function CellValueOf(ByVal oCell As ICell) As Object
+    Private Shared Function CellValueOf(ByVal oCell As ICell, ByVal oEvaluator As IFormulaEvaluator) As Object
         If oCell Is Nothing Then
             Return Nothing
         End If
         Select Case oCell.CellType
             Case CellType.Formula
-                Dim oResult As CellValue = moSheet.Workbook.Evaluate(oCell)
+                Dim oResult As CellValue = oEvaluator.Evaluate(oCell)
                 Select Case oResult.CellType
                     Case CellType.Numeric
                         Return oResult.NumberValue
@@ -432,35 +411,11 @@ Partial Public Class Range
         End Set
     End Property
 
-    ''' <summary>
-    ''' Gives every cell of the range a style like its own with one change.
-    ''' </summary>
-    Friend Sub ChangeStyle(ByVal sChangeKey As String, ByVal oApply As Action(Of ICellStyle))
-        For Each oCell As ICell In CreatedCells()
-            oCell.CellStyle = moSheet.Workbook.DerivedStyle(oCell.CellStyle, sChangeKey, oApply)
-        Next
-    End Sub
-
     Friend Sub SetHorizontalAlignment(ByVal value As Object)
         Dim eAlign As NPOI.SS.UserModel.HorizontalAlignment
-        Select Case CType(CInt(value), XlHAlign)
-            Case XlHAlign.xlHAlignLeft
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Left
-            Case XlHAlign.xlHAlignCenter
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Center
-            Case XlHAlign.xlHAlignRight
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Right
-            Case XlHAlign.xlHAlignFill
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Fill
-            Case XlHAlign.xlHAlignJustify
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Justify
-            Case XlHAlign.xlHAlignCenterAcrossSelection
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.CenterSelection
-            Case XlHAlign.xlHAlignDistributed
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.Distributed
-            Case Else
-                eAlign = NPOI.SS.UserModel.HorizontalAlignment.General
-        End Select
+        If Not moAlignments.TryGetValue(CType(CInt(value), XlHAlign), eAlign) Then
+            eAlign = NPOI.SS.UserModel.HorizontalAlignment.General
+        End If
         ChangeStyle("halign=" & eAlign.ToString(), Sub(oStyle) oStyle.Alignment = eAlign)
     End Sub
 
@@ -507,69 +462,6 @@ Partial Public Class Range
 End Class
 
 Partial Public Class Font
-
-    ''' <summary>
-    ''' The properties of a font, to find or make a font of the workbook that has them.
-    ''' </summary>
-    Private Class FontSpec
-        Friend Name As String
-        Friend Height As Double
-        Friend Color As Short
-        Friend RGB() As Byte
-        Friend Bold As Boolean
-        Friend Italic As Boolean
-        Friend Strikeout As Boolean
-        Friend TypeOffset As FontSuperScript
-        Friend Underline As FontUnderlineType
-    End Class
-
-    ''' <summary>
-    ''' Gives every cell of the range a font like its own with one change.
-    ''' </summary>
-    Private Sub ChangeFont(ByVal sChangeKey As String, ByVal oChange As Action(Of FontSpec))
-        For Each oCell As ICell In moRange.CreatedCells()
-            Dim oBase As IFont = oCell.CellStyle.GetFont(Book)
-            oCell.CellStyle = moRange.Sheet.Workbook.DerivedStyle(oCell.CellStyle, "font:" & sChangeKey, _
-                Sub(oStyle) oStyle.SetFont(FontWith(oBase, oChange)))
-        Next
-    End Sub
-
-    Private Function FontWith(ByVal oBase As IFont, ByVal oChange As Action(Of FontSpec)) As IFont
-        Dim oSpec As New FontSpec
-        oSpec.Name = oBase.FontName
-        oSpec.Height = oBase.FontHeight
-        oSpec.Color = oBase.Color
-        oSpec.Bold = oBase.IsBold
-        oSpec.Italic = oBase.IsItalic
-        oSpec.Strikeout = oBase.IsStrikeout
-        oSpec.TypeOffset = oBase.TypeOffset
-        oSpec.Underline = oBase.Underline
-        If TypeOf oBase Is XSSFFont AndAlso CType(oBase, XSSFFont).GetXSSFColor() IsNot Nothing Then
-            oSpec.RGB = CType(oBase, XSSFFont).GetXSSFColor().RGB
-        End If
-        oChange(oSpec)
-
-        Dim oFont As IFont = Nothing
-        If oSpec.RGB Is Nothing Then
-            oFont = Book.FindFont(oSpec.Bold, oSpec.Color, CShort(oSpec.Height), oSpec.Name, oSpec.Italic, oSpec.Strikeout, oSpec.TypeOffset, oSpec.Underline)
-        End If
-        If oFont Is Nothing Then
-            oFont = Book.CreateFont()
-            oFont.FontName = oSpec.Name
-            oFont.FontHeight = oSpec.Height
-            oFont.IsBold = oSpec.Bold
-            oFont.IsItalic = oSpec.Italic
-            oFont.IsStrikeout = oSpec.Strikeout
-            oFont.TypeOffset = oSpec.TypeOffset
-            oFont.Underline = oSpec.Underline
-            If oSpec.RGB IsNot Nothing Then
-                CType(oFont, XSSFFont).SetColor(New XSSFColor(oSpec.RGB))
-            Else
-                oFont.Color = oSpec.Color
-            End If
-        End If
-        Return oFont
-    End Function
 
     Friend Sub SetName(ByVal value As Object)
         Dim sName As String = CStr(value)

@@ -199,26 +199,27 @@ Partial Public Class Range
         End Get
     End Property
 
+    ''' <summary>
+    ''' Excel's horizontal alignments with NPOI's; any other is General on both sides.
+    ''' </summary>
+    Private Shared ReadOnly moAlignments As New Dictionary(Of XlHAlign, NPOI.SS.UserModel.HorizontalAlignment) From { _
+        {XlHAlign.xlHAlignLeft, NPOI.SS.UserModel.HorizontalAlignment.Left}, _
+        {XlHAlign.xlHAlignCenter, NPOI.SS.UserModel.HorizontalAlignment.Center}, _
+        {XlHAlign.xlHAlignRight, NPOI.SS.UserModel.HorizontalAlignment.Right}, _
+        {XlHAlign.xlHAlignFill, NPOI.SS.UserModel.HorizontalAlignment.Fill}, _
+        {XlHAlign.xlHAlignJustify, NPOI.SS.UserModel.HorizontalAlignment.Justify}, _
+        {XlHAlign.xlHAlignCenterAcrossSelection, NPOI.SS.UserModel.HorizontalAlignment.CenterSelection}, _
+        {XlHAlign.xlHAlignDistributed, NPOI.SS.UserModel.HorizontalAlignment.Distributed}}
+
     Public Property HorizontalAlignment() As Object
         Get
-            Select Case FirstCellStyle().Alignment
-                Case NPOI.SS.UserModel.HorizontalAlignment.Left
-                    Return XlHAlign.xlHAlignLeft
-                Case NPOI.SS.UserModel.HorizontalAlignment.Center
-                    Return XlHAlign.xlHAlignCenter
-                Case NPOI.SS.UserModel.HorizontalAlignment.Right
-                    Return XlHAlign.xlHAlignRight
-                Case NPOI.SS.UserModel.HorizontalAlignment.Fill
-                    Return XlHAlign.xlHAlignFill
-                Case NPOI.SS.UserModel.HorizontalAlignment.Justify
-                    Return XlHAlign.xlHAlignJustify
-                Case NPOI.SS.UserModel.HorizontalAlignment.CenterSelection
-                    Return XlHAlign.xlHAlignCenterAcrossSelection
-                Case NPOI.SS.UserModel.HorizontalAlignment.Distributed
-                    Return XlHAlign.xlHAlignDistributed
-                Case Else
-                    Return XlHAlign.xlHAlignGeneral
-            End Select
+            Dim eAlign As NPOI.SS.UserModel.HorizontalAlignment = FirstCellStyle().Alignment
+            For Each oPair As KeyValuePair(Of XlHAlign, NPOI.SS.UserModel.HorizontalAlignment) In moAlignments
+                If oPair.Value = eAlign Then
+                    Return oPair.Key
+                End If
+            Next
+            Return XlHAlign.xlHAlignGeneral
         End Get
         Set(ByVal value As Object)
             SetHorizontalAlignment(value)
@@ -298,6 +299,15 @@ Partial Public Class Range
         Next
         Return oCells
     End Function
+
+    ''' <summary>
+    ''' Gives every cell of the range a style like its own with one change.
+    ''' </summary>
+    Friend Sub ChangeStyle(ByVal sChangeKey As String, ByVal oApply As Action(Of ICellStyle))
+        For Each oCell As ICell In CreatedCells()
+            oCell.CellStyle = moSheet.Workbook.DerivedStyle(oCell.CellStyle, sChangeKey, oApply)
+        Next
+    End Sub
 
     Private Sub SetValue(ByVal value As Object)
         For Each oCell As ICell In CreatedCells()
@@ -509,29 +519,69 @@ Partial Public Class Font
         End Get
         Set(ByVal value As Object)
             Dim bBold As Boolean = CBool(value)
-            For Each oCell As ICell In moRange.CreatedCells()
-                Dim oBase As IFont = oCell.CellStyle.GetFont(Book)
-                oCell.CellStyle = moRange.Sheet.Workbook.DerivedStyle(oCell.CellStyle, "bold=" & bBold, _
-                    Sub(oStyle) oStyle.SetFont(FontLike(oBase, bBold)))
-            Next
+            ChangeFont("bold=" & bBold, Sub(oSpec) oSpec.Bold = bBold)
         End Set
     End Property
 
     ''' <summary>
-    ''' A font of the workbook equal to oBase but for boldness, made when there is none.
+    ''' The properties of a font, to find or make a font of the workbook that has them.
     ''' </summary>
-    Private Function FontLike(ByVal oBase As IFont, ByVal bBold As Boolean) As IFont
-        Dim oFont As IFont = Book.FindFont(bBold, oBase.Color, CShort(oBase.FontHeight), oBase.FontName, oBase.IsItalic, oBase.IsStrikeout, oBase.TypeOffset, oBase.Underline)
+    Private Class FontSpec
+        Friend Name As String
+        Friend Height As Double
+        Friend Color As Short
+        Friend RGB() As Byte
+        Friend Bold As Boolean
+        Friend Italic As Boolean
+        Friend Strikeout As Boolean
+        Friend TypeOffset As FontSuperScript
+        Friend Underline As FontUnderlineType
+    End Class
+
+    ''' <summary>
+    ''' Gives every cell of the range a font like its own with one change.
+    ''' </summary>
+    Private Sub ChangeFont(ByVal sChangeKey As String, ByVal oChange As Action(Of FontSpec))
+        For Each oCell As ICell In moRange.CreatedCells()
+            Dim oBase As IFont = oCell.CellStyle.GetFont(Book)
+            oCell.CellStyle = moRange.Sheet.Workbook.DerivedStyle(oCell.CellStyle, "font:" & sChangeKey, _
+                Sub(oStyle) oStyle.SetFont(FontWith(oBase, oChange)))
+        Next
+    End Sub
+
+    Private Function FontWith(ByVal oBase As IFont, ByVal oChange As Action(Of FontSpec)) As IFont
+        Dim oSpec As New FontSpec
+        oSpec.Name = oBase.FontName
+        oSpec.Height = oBase.FontHeight
+        oSpec.Color = oBase.Color
+        oSpec.Bold = oBase.IsBold
+        oSpec.Italic = oBase.IsItalic
+        oSpec.Strikeout = oBase.IsStrikeout
+        oSpec.TypeOffset = oBase.TypeOffset
+        oSpec.Underline = oBase.Underline
+        If TypeOf oBase Is XSSFFont AndAlso CType(oBase, XSSFFont).GetXSSFColor() IsNot Nothing Then
+            oSpec.RGB = CType(oBase, XSSFFont).GetXSSFColor().RGB
+        End If
+        oChange(oSpec)
+
+        Dim oFont As IFont = Nothing
+        If oSpec.RGB Is Nothing Then
+            oFont = Book.FindFont(oSpec.Bold, oSpec.Color, CShort(oSpec.Height), oSpec.Name, oSpec.Italic, oSpec.Strikeout, oSpec.TypeOffset, oSpec.Underline)
+        End If
         If oFont Is Nothing Then
             oFont = Book.CreateFont()
-            oFont.FontName = oBase.FontName
-            oFont.FontHeight = oBase.FontHeight
-            oFont.Color = oBase.Color
-            oFont.IsItalic = oBase.IsItalic
-            oFont.IsStrikeout = oBase.IsStrikeout
-            oFont.TypeOffset = oBase.TypeOffset
-            oFont.Underline = oBase.Underline
-            oFont.IsBold = bBold
+            oFont.FontName = oSpec.Name
+            oFont.FontHeight = oSpec.Height
+            oFont.IsBold = oSpec.Bold
+            oFont.IsItalic = oSpec.Italic
+            oFont.IsStrikeout = oSpec.Strikeout
+            oFont.TypeOffset = oSpec.TypeOffset
+            oFont.Underline = oSpec.Underline
+            If oSpec.RGB IsNot Nothing Then
+                CType(oFont, XSSFFont).SetColor(New XSSFColor(oSpec.RGB))
+            Else
+                oFont.Color = oSpec.Color
+            End If
         End If
         Return oFont
     End Function
@@ -556,24 +606,16 @@ Partial Public Class Interior
     Public WriteOnly Property Color() As Object
         Set(ByVal value As Object)
             Dim iColor As Integer = CInt(value)
-            Dim bRGB() As Byte = {CByte(iColor And &HFF), CByte((iColor >> 8) And &HFF), CByte((iColor >> 16) And &HFF)}
-            Dim oBook As IWorkbook = moRange.Sheet.Workbook.Book
-            For Each oCell As ICell In moRange.CreatedCells()
-                oCell.CellStyle = moRange.Sheet.Workbook.DerivedStyle(oCell.CellStyle, "fill=" & iColor, _
-                    Sub(oStyle)
-                        If TypeOf oBook Is HSSFWorkbook Then
-                            Dim oPalette As HSSFPalette = CType(oBook, HSSFWorkbook).GetCustomPalette()
-                            Dim oColor As NPOI.HSSF.Util.HSSFColor = oPalette.FindColor(bRGB(0), bRGB(1), bRGB(2))
-                            If oColor Is Nothing Then
-                                oColor = oPalette.FindSimilarColor(bRGB(0), bRGB(1), bRGB(2))
-                            End If
-                            oStyle.FillForegroundColor = oColor.Indexed
-                        Else
-                            CType(oStyle, XSSFCellStyle).SetFillForegroundColor(New XSSFColor(bRGB))
-                        End If
-                        oStyle.FillPattern = FillPattern.SolidForeground
-                    End Sub)
-            Next
+            Dim oWorkbook As Workbook = moRange.Sheet.Workbook
+            moRange.ChangeStyle("fill=" & iColor, _
+                Sub(oStyle)
+                    If TypeOf oWorkbook.Book Is HSSFWorkbook Then
+                        oStyle.FillForegroundColor = oWorkbook.PaletteIndex(iColor)
+                    Else
+                        CType(oStyle, XSSFCellStyle).SetFillForegroundColor(New XSSFColor(Workbook.RGBOf(iColor)))
+                    End If
+                    oStyle.FillPattern = FillPattern.SolidForeground
+                End Sub)
         End Set
     End Property
 
