@@ -106,9 +106,8 @@ Public Class cGridNavigate
 
                     lNextRowIndex += 1
 
-                    ' The move is skipped when it would reach the final index. With 10 rows,
-                    ' MoveNext stops at index 8.
-                    If lNextRowIndex <> .Rows.Count - 1 Then
+                    ' From the last row the result is past the end, so the selection stays where it is.
+                    If lNextRowIndex <> .Rows.Count Then
                         .Refresh()
                         .CurrentCell = .Rows(lNextRowIndex).Cells(0)
                         .Rows(lNextRowIndex).Selected = True
@@ -126,8 +125,8 @@ Public Class cGridNavigate
     Public Sub MoveLast(ByVal grd As DataGridView)
         Try
             With grd
-                ' Only acts when the grid has three or more rows.
-                If .Rows.Count > 2 Then
+                ' Only acts when the grid has two or more rows.
+                If .Rows.Count > 1 Then
                     Dim lLastRowIndex As Integer
 
                     lLastRowIndex = .Rows.Count - 1
