@@ -624,7 +624,7 @@ Public Class frmReportSetup
         Dim sFileName As String
         Try
             With oFdlgSelectLogo
-                .Filter = "Logo Files(*.BMP;*.JPG;*.GIF)|*.BMP;*.JPG;*.GIF|All files (*.*)|*.*"""
+                .Filter = "Logo Files(*.BMP;*.JPG;*.GIF)|*.BMP;*.JPG;*.GIF|All files (*.*)|*.*"
                 .FileName = ""
                 ' Existence is not checked by the dialog. It is checked through
                 ' cReportSetup.CheckFileExists, which clears the path and shows language string

@@ -54,6 +54,40 @@ Public Class ReportSetupTests
     End Sub
 
     <Fact>
+    Public Sub LogoFileDialog_AllFilesListsTheFoldersFiles()
+        Dim sFolder As String = NewFolder()
+        Dim sListed As String = Nothing
+        File.WriteAllText(Path.Combine(sFolder, "logo.png"), "")
+        DriveModal(Of frmReportSetup)(
+            Sub() Call New cReportSetup().ShowEditor_ReportSetup(),
+            Sub(frm)
+                Dim iTicks As Integer = 0
+                ' Mono's file dialog lists a folder a moment after it is asked to
+                WithDialogs(Sub(oDialog)
+                                If oDialog Is frm Then Return
+                                Dim oList As ListView = oDialog.Controls.OfType(Of ListView)().Single()
+                                iTicks += 1
+                                If iTicks = 1 Then
+                                    ' the folder typed into the file name box, then Open goes there
+                                    oDialog.ActiveControl.Text = sFolder
+                                    CType(oDialog.AcceptButton, Button).PerformClick()
+                                ElseIf iTicks = 2 Then
+                                    ' the second file type, All files
+                                    oDialog.Controls.OfType(Of ComboBox)().First(Function(c) c.Text.StartsWith("Logo Files")).SelectedIndex = 1
+                                ElseIf oList.Items.Count > 0 OrElse iTicks > 10 Then
+                                    sListed = String.Join("|", oList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+                                    oDialog.Close()
+                                End If
+                            End Sub, Function()
+                                         frm.btnSelectLogoFile.PerformClick()
+                                         Return True
+                                     End Function)
+            End Sub)
+        Directory.Delete(sFolder, True)
+        Assert.Equal("logo.png", sListed)
+    End Sub
+
+    <Fact>
     Public Sub SaveReportSetup_KeepsTheSettingsInTheHostConfigurationFile()
         Dim sFontName As String = New Font(FontFamily.GenericSansSerif, 8).Name
         cReportSetup.UserName = "John Doe"
