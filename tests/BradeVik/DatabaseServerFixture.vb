@@ -99,12 +99,16 @@ Public Class DatabaseServerFixture
     End Function
 
     ''' <summary>
-    ''' Runs set-up SQL straight through SqlClient and returns the first value of its result.
+    ''' Runs set-up SQL straight through SqlClient, with oValues as its parameters @p0, @p1 ...,
+    ''' and returns the first value of its result.
     ''' </summary>
-    Public Function Run(ByVal sCatalog As String, ByVal sSql As String) As Object
+    Public Function Run(ByVal sCatalog As String, ByVal sSql As String, ByVal ParamArray oValues() As Object) As Object
         Using oConn As New SqlConnection("Data Source=" & Server & ";Initial Catalog=" & sCatalog & ";uid=sa;pwd=sa")
             oConn.Open()
             Using oCmd As New SqlCommand(sSql, oConn)
+                For iValue As Integer = 0 To oValues.Length - 1
+                    oCmd.Parameters.AddWithValue("@p" & iValue, oValues(iValue))
+                Next
                 Return oCmd.ExecuteScalar()
             End Using
         End Using

@@ -24,7 +24,7 @@ Public Class LoginTests
         Dim oLogin As New BradeVik.cLogin
 
         moServer.Run(sCatalog, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Users.sql")))
-        moServer.Run(sCatalog, "INSERT INTO [Users] VALUES ('admin', '" & msSecretEncoded & "', 'ALL')")
+        moServer.Run(sCatalog, "INSERT INTO [Users] VALUES (@p0, @p1, @p2)", "admin", msSecretEncoded, "ALL")
         With oLogin.DataBase
             .DatabaseType = BradeVik.DataSourceType.SQLServer
             .DatabaseServer = moServer.Server
