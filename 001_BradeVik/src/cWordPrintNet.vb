@@ -206,8 +206,8 @@ Public Class cWordPrintNet
         End Set
     End Property
 
-    Public WriteOnly Property DefaultSeparator() As Single
-        Set(ByVal Value As Single)
+    Public WriteOnly Property DefaultSeparator() As String
+        Set(ByVal Value As String)
             msDefaultSeparator = Value
         End Set
     End Property

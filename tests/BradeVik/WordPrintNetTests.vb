@@ -61,4 +61,18 @@ Public Class WordPrintNetTests
         Assert.Equal(New String() {"Body"}, SaveReport(oReport))
     End Sub
 
+    <Fact>
+    Public Sub EmptySeparatorFallsBackToSemicolon()
+        Dim oReport As New cWordPrintNet
+
+        oReport.InitWord()
+        oReport.DefaultSeparator = ""
+        oReport.StartTable()
+        oReport.AddColumn()
+        oReport.AddColumn()
+        oReport.SendDataToTable(New Object(,) {{"a", "b"}}, ReportDataType.Detail, True)
+
+        Assert.Equal(New String() {"a" & vbTab & "b"}, SaveReport(oReport))
+    End Sub
+
 End Class
