@@ -173,11 +173,12 @@ Public Class Paragraphs
 End Class
 
 ''' <summary>
-''' A place in a story (the caret's when it was made), or with mbWhole the whole story.
+''' A place in a story (the caret's when it was made), with mbWhole the whole story, or a table cell.
 ''' </summary>
 Public Class Range
     Friend moStory As cStory
     Friend mbWhole As Boolean
+    Friend moCell As Cell
     Friend miBlock As Integer
     Friend miRow As Integer
     Friend miCell As Integer
@@ -191,6 +192,40 @@ Public Class Range
         miCell = oStory.miCell
         miOffset = oStory.miOffset
     End Sub
+
+    Friend Sub New(ByVal oCell As Cell)
+        moCell = oCell
+    End Sub
+
+    ''' <summary>
+    ''' A cell's text and Word's end-of-cell mark (CR and character 7); setting it replaces the text.
+    ''' </summary>
+    Public Property Text() As String
+        Get
+            Return moCell.msText & vbCr & Chr(7)
+        End Get
+        Set(ByVal Value As String)
+            moCell.msText = Value
+        End Set
+    End Property
+
+    Public ReadOnly Property Font() As Font
+        Get
+            Return moCell.moFont
+        End Get
+    End Property
+
+    Public ReadOnly Property ParagraphFormat() As ParagraphFormat
+        Get
+            Return moCell.moParagraphFormat
+        End Get
+    End Property
+
+    Public ReadOnly Property InlineShapes() As InlineShapes
+        Get
+            Return New InlineShapes(moCell.maPictures)
+        End Get
+    End Property
 
     ''' <summary>
     ''' Puts the clipboard's text in place of the range.

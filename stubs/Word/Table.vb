@@ -1,6 +1,6 @@
 ' Stand-in for Microsoft Word (a host program; there is no COM here), used by BradeVik's cWordPrintNet:
-' tables of the plain text document. Cell texts are the content; style, widths, heights and borders are
-' kept and change nothing.
+' tables of the plain text document. Cell texts and pictures are the content (a picture shows as its file
+' name); cell fonts and alignments, style, widths, heights and borders are kept and change nothing.
 
 ''' <summary>
 ''' The tables of a document or of the selection, counted from 1.
@@ -52,6 +52,16 @@ Public Class Table
 
     Public Property Style() As Object
 
+    Public ReadOnly Property Rows() As Rows
+        Get
+            Return New Rows(maRows)
+        End Get
+    End Property
+
+    Public Function Cell(ByVal Row As Integer, ByVal Column As Integer) As Cell
+        Return maRows(Row - 1).maCells(Column - 1)
+    End Function
+
     Public ReadOnly Property Columns() As Columns
         Get
             Return moColumns
@@ -73,7 +83,7 @@ Public Class Table
 End Class
 
 ''' <summary>
-''' The rows of the selection; their height and heading settings are kept and change nothing.
+''' The rows of a table or of the selection; their height and heading settings are kept and change nothing.
 ''' </summary>
 Public Class Rows
     Private maRows As List(Of Row)
@@ -85,6 +95,12 @@ Public Class Rows
     Default Public ReadOnly Property Item(ByVal Index As Integer) As Row
         Get
             Return maRows(Index - 1)
+        End Get
+    End Property
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return maRows.Count
         End Get
     End Property
 
@@ -107,6 +123,64 @@ End Class
 
 Public Class Cell
     Friend msText As String = ""
+    Friend maPictures As New List(Of InlineShape)
+    Friend moFont As New Font
+    Friend moParagraphFormat As New ParagraphFormat
+
+    Public ReadOnly Property Range() As Range
+        Get
+            Return New Range(Me)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The cell as saved: its pictures' file names, then its text.
+    ''' </summary>
+    Friend Function Text() As String
+        Return String.Concat(maPictures.ConvertAll(Function(oPicture) Path.GetFileName(oPicture.msFileName))) & msText
+    End Function
+End Class
+
+''' <summary>
+''' The pictures of a cell, counted from 1.
+''' </summary>
+Public Class InlineShapes
+    Private maPictures As List(Of InlineShape)
+
+    Friend Sub New(ByVal aPictures As List(Of InlineShape))
+        maPictures = aPictures
+    End Sub
+
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As InlineShape
+        Get
+            Return maPictures(Index - 1)
+        End Get
+    End Property
+
+    Public Function AddPicture(ByVal FileName As String) As InlineShape
+        Dim oPicture As New InlineShape(FileName)
+
+        maPictures.Add(oPicture)
+        Return oPicture
+    End Function
+End Class
+
+''' <summary>
+''' A picture from a file, at first its own size in points; a file that is no picture is an error.
+''' </summary>
+Public Class InlineShape
+    Friend msFileName As String
+
+    Friend Sub New(ByVal sFileName As String)
+        msFileName = sFileName
+        Using oImage As System.Drawing.Image = System.Drawing.Image.FromFile(sFileName)
+            Width = oImage.Width * 72 / oImage.HorizontalResolution
+            Height = oImage.Height * 72 / oImage.VerticalResolution
+        End Using
+    End Sub
+
+    Public Property Width() As Single
+    Public Property Height() As Single
 End Class
 
 ''' <summary>

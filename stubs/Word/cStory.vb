@@ -311,7 +311,7 @@ Friend Class cStory
                 For Each oRow In CType(oBlock, Table).maRows
                     asCells = New List(Of String)
                     For Each oCell In oRow.maCells
-                        asCells.Add(oCell.msText)
+                        asCells.Add(oCell.Text)
                     Next
                     asLines.Add(String.Join(vbTab, asCells))
                 Next
