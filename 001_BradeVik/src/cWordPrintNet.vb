@@ -559,6 +559,12 @@ InitErr:
         End If
 
         sTextToPrint = ""
+        ' With PrintColHeaders the captions come first, so they make the table's first row.
+        If mbPrintColHeaders Then
+            For j = 1 To miColCt
+                sTextToPrint = sTextToPrint & muColInfo(j).sCaption & msDefaultSeparator
+            Next
+        End If
         'put text to be printed to var string
         For i = iLowestRow To iHighestRow
             For j = iLowestCol To iHighestCol
@@ -603,7 +609,7 @@ InitErr:
         'convert tabbed text into table
         mwrdApp.DefaultTableSeparator = msDefaultSeparator
 
-        mwrdApp.Selection.ConvertToTable(Separator:=word.WdTableFieldSeparator.wdSeparateByDefaultListSeparator, NumColumns:=miColCt)
+        wrdTable = mwrdApp.Selection.ConvertToTable(Separator:=word.WdTableFieldSeparator.wdSeparateByDefaultListSeparator, NumColumns:=miColCt)
 
 
         ' From here to the end of the routine every error is ignored, so styling, widths and
@@ -625,6 +631,35 @@ InitErr:
         For j = 1 To miColCt
             ' Widths are in inches; the AddColumn default of 0.5 inch becomes 36 points.
             mwrdApp.Selection.Tables(1).Columns(j).Width = mwrdApp.InchesToPoints(muColInfo(j).nWidth)
+        Next
+
+        ' Each cell gets its column's format and its "#ENTER#" markers back as line breaks; a
+        ' "#picture#row,col#" cell gets the picture whose path follows "#picture#" in
+        ' vTableData(row, col), at its column's picture size in inches.
+        For i = 1 To wrdTable.Rows.Count
+            For j = 1 To miColCt
+                wrdCell = wrdTable.Cell(i, j)
+                sCellText = Left(wrdCell.Range.Text, Len(wrdCell.Range.Text) - 2)  'without the end-of-cell mark
+                If InStr(sCellText, "#ENTER#") > 0 Then wrdCell.Range.Text = Replace(sCellText, "#ENTER#", vbCr)
+                With muColInfo(j).uFormatInfo
+                    wrdCell.Range.Font.Name = .sFont
+                    wrdCell.Range.Font.Size = .nSize
+                    wrdCell.Range.Font.Bold = .bBold
+                    wrdCell.Range.Font.Italic = .bItalic
+                    wrdCell.Range.Font.Color = .lColor
+                    wrdCell.Range.ParagraphFormat.Alignment = .iAlignment
+                    nWidth = mwrdApp.InchesToPoints(.nPicWidth)
+                    nHeight = mwrdApp.InchesToPoints(.nPicHeight)
+                End With
+                If Left(sCellText, 9) = "#picture#" Then
+                    sData = vTableData(Val(Mid(sCellText, 10)), Val(Mid(sCellText, InStr(sCellText, ",") + 1)))
+                    wrdCell.Range.Text = ""
+                    With wrdCell.Range.InlineShapes.AddPicture(Mid(sData, InStr(sData, "#picture#") + 9))
+                        .Width = nWidth
+                        .Height = nHeight
+                    End With
+                End If
+            Next
         Next
 
         ' The heading flag applies only to this table and is cleared after use.

@@ -62,6 +62,45 @@ Public Class WordPrintNetTests
     End Sub
 
     <Fact>
+    Public Sub TableKeepsSeparatorLineBreaksPicturesCaptionsAndColumnFormats()
+        Dim oReport As New cWordPrintNet
+        Dim sPicture As String = Path.Combine(Path.GetTempPath(), "Logo" & Guid.NewGuid().ToString("N") & ".png")
+
+        Call New Bitmap(4, 4).Save(sPicture, Imaging.ImageFormat.Png)
+        oReport.InitWord()
+        oReport.DefaultSeparator = "|"
+        oReport.PrintColHeaders = True
+        oReport.StartTable()
+        oReport.AddColumn()
+        oReport.AddColumn()
+        oReport.Column_Caption(1) = "Name"
+        oReport.Column_Caption(2) = "Address"
+        oReport.Column_Font(2) = "Courier New"
+        oReport.Column_Fontsize(2) = 8
+        oReport.Column_Bold(2) = True
+        oReport.Column_Italic(2) = True
+        oReport.Column_Color(2) = 255
+        oReport.Column_Alignment(2) = 2
+        oReport.Column_PicWidth(2) = 2
+        oReport.Column_PicHeight(2) = 1.5
+        oReport.SendDataToTable(New Object(,) {{"Smith; John", "1 High St" & vbCrLf & "Leeds"}, _
+            {"Jones", "#picture#" & sPicture}}, ReportDataType.Detail, True)
+        Dim oTable = oReport.WrdDoc.Tables(1)
+        Dim asSaved() As String = SaveReport(oReport)
+        File.Delete(sPicture)
+
+        Assert.Equal(New String() {"Name" & vbTab & "Address", "Smith; John" & vbTab & "1 High St", "Leeds", _
+            "Jones" & vbTab & Path.GetFileName(sPicture)}, asSaved)
+        With oTable.Cell(3, 2).Range
+            Assert.Equal(New Object() {144.0F, 108.0F, "Courier New", 8.0F, -1, -1, 255, 2}, New Object() {.InlineShapes(1).Width, _
+                .InlineShapes(1).Height, .Font.Name, .Font.Size, .Font.Bold, .Font.Italic, .Font.Color, .ParagraphFormat.Alignment})
+        End With
+        With oTable.Cell(3, 1).Range
+            Assert.Equal(New Object() {"Arial", 0, 0}, New Object() {.Font.Name, .Font.Bold, .ParagraphFormat.Alignment})
+        End With
+    End Sub
+
+    <Fact>
     Public Sub EmptySeparatorFallsBackToSemicolon()
         Dim oReport As New cWordPrintNet
 
