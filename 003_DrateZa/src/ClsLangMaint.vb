@@ -1045,8 +1045,8 @@ Public Class ClsLangMaint
                     CreateLangArrNew = True
                 End If
 
-                'Create 'AllLangMsg' datatable for the selected 'Language'
-                CreateDataTable(msLangId)
+                'Create 'AllLangMsg' datatable for the file's own 'Language', the end of its name
+                CreateDataTable(Right(System.IO.Path.GetFileNameWithoutExtension(msLangFile), 3))
                 'Size the Messge Array to Number of Messages in the file
                 ReDim mMessageRcd(miLangMsgCnt)
                 For i = 1 To miLangMsgCnt

@@ -153,7 +153,8 @@ Public Class frmLangMaint
 
                 If .SaveLanguageFile() Then
                     .mFillDataTable.AcceptChanges()
-                    lblDisplay.Text = .msDisplayString
+                    ' The label read at opening ends in the version, which becomes the one saved.
+                    lblDisplay.Text = lblDisplay.Text.Remove(lblDisplay.Text.LastIndexOf(" ") + 1) & Format(.VersionNo, "#0.00")
                 Else
                     MsgBox("Language file not saved", MsgBoxStyle.Exclamation, Me.Text)
                 End If
@@ -216,6 +217,14 @@ Public Class frmLangMaint
             loColors.ApplyColorSetting_ForGrid(grdMessages)
             loColors.ApplyColorSettings_ForReadOnlyColumn(grdMessages)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' A message the table refuses, such as a repeated English message, is reported with the
+    ''' table's reason; the cell stays in edit until it is corrected.
+    ''' </summary>
+    Private Sub grdMessages_DataError(ByVal sender As Object, ByVal e As DataGridViewDataErrorEventArgs) Handles grdMessages.DataError
+        MsgBox(e.Exception.Message, MsgBoxStyle.Exclamation, Me.Text)
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

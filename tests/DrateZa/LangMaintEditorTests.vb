@@ -6,44 +6,6 @@ Imports DrateZa
 <Collection("DrateZa")>
 Public Class LangMaintEditorTests
 
-    ''' <summary>
-    ''' Stands where a host hands in BradeVik's cSpellCheck, cColorSetting and cExcelClass: members
-    ''' of the same names and parameters, recording what the editor passes.
-    ''' </summary>
-    Public Class HostObjects
-        Public Enum ExportOptions
-            ShowOnly = 1
-        End Enum
-        Public ColoredGrid As DataGridView
-        Public ReadOnlyColoredGrid As DataGridView
-        Public ExportedSet As DataSet
-        Public ExportedOption As ExportOptions
-        Public ReadOnly Property ErrorMessage() As String
-            Get
-                Return ""
-            End Get
-        End Property
-        Public Shared Function SpellCheck(ByRef sStr As String) As Boolean
-            sStr = sStr.Replace("Fiel", "File") & vbCr
-            Return True
-        End Function
-        Public Sub ApplyColorSetting_ForGrid(ByVal grd As DataGridView)
-            ColoredGrid = grd
-        End Sub
-        Public Sub ApplyColorSettings_ForReadOnlyColumn(ByVal grd As DataGridView)
-            ReadOnlyColoredGrid = grd
-        End Sub
-        Public Function SendDataToExcel(ByVal oDataSet As DataSet, ByVal iStartRowIndex As Integer, ByVal iStartColIndex As Integer,
-                                        Optional ByVal uExportOption As ExportOptions = ExportOptions.ShowOnly,
-                                        Optional ByVal bPrintColumnName As Boolean = False,
-                                        Optional ByVal bColumnAutoFit As Boolean = False,
-                                        Optional ByVal bApplyDataType As Boolean = False) As Boolean
-            ExportedSet = oDataSet
-            ExportedOption = uExportOption
-            Return True
-        End Function
-    End Class
-
     Private Shared Sub OpenFile(ByVal oForm As frmLangMaint, ByVal sFile As String)
         Ctl(Of TextBox)(oForm, "txtLangFile").Text = sFile
         Ctl(Of Button)(oForm, "cmdOpen").PerformClick()
@@ -73,6 +35,7 @@ Public Class LangMaintEditorTests
                 Grid(oForm).Rows(1).Cells("Message").Value = "Change"
                 Ctl(Of NumericUpDown)(oForm, "nudVersion").Value = 1.5D
                 Ctl(Of Button)(oForm, "cmdSave").PerformClick()
+                Assert.EndsWith("Version: 1.50", Ctl(Of Label)(oForm, "lblDisplay").Text)
             End Sub)
 
         loLang = LoadLang(lsFolder, "ENG")
@@ -140,15 +103,55 @@ Public Class LangMaintEditorTests
                 OpenFile(oForm, lsFile)
                 Assert.Null(Grid(oForm).DataSource)
                 Assert.False(Ctl(Of Button)(oForm, "cmdSave").Enabled)
-            End Sub)
+            End Sub).Count
         Assert.Equal(1, liBoxes)
         Assert.Equal("ENG", loLang.LanguageID)
     End Sub
 
     <Fact>
+    Public Sub OpeningOrComparingATranslationLeavesItAsItWas()
+        Dim lsFolder As String = NewFolder()
+        Dim lsEnglish As String = WriteLangFile(lsFolder & "\GENUTENG.LANG", "Yes", "No", "None")
+        Dim lsFrench As String = WriteLangFile(lsFolder & "\GENUTFRE.LANG", "Oui", "Non", "Non")
+        Dim labFrench() As Byte = File.ReadAllBytes(lsFrench)
+        Dim loLang As New ClsLangMaint
+
+        loLang.LanguageID = "ENG"
+        Assert.Empty(DriveModal(Of frmLangMaint)(
+            Sub() loLang.ShowEditor(),
+            Sub(oForm)
+                OpenFile(oForm, lsFrench)
+                Assert.Equal("Non", Grid(oForm).Rows(2).Cells("Message").Value)
+                OpenFile(oForm, lsEnglish)
+                Ctl(Of TextBox)(oForm, "txtCompareFile").Text = lsFrench
+                Ctl(Of Button)(oForm, "cmdCompare").PerformClick()
+                Assert.Equal("Non", Grid(oForm).Rows(2).Cells("Compare Message").Value)
+            End Sub))
+        Assert.Equal(labFrench, File.ReadAllBytes(lsFrench))
+    End Sub
+
+    <Fact>
+    Public Sub RepeatedEnglishMessageIsRefusedWithTheTablesReason()
+        Dim lsFile As String = WriteLangFile(NewFolder() & "\GENUTENG.LANG", "File", "Edit")
+        Dim loLang As New ClsLangMaint
+        Dim loBoxes As List(Of String)
+
+        loLang.LanguageID = "ENG"
+        loBoxes = DriveModal(Of frmLangMaint)(
+            Sub() loLang.ShowEditor(),
+            Sub(oForm)
+                OpenFile(oForm, lsFile)
+                Grid(oForm).CurrentCell = Grid(oForm).Rows(1).Cells("Message")
+                Grid(oForm).BeginEdit(True)
+                Grid(oForm).EditingControl.Text = "File"
+                Grid(oForm).CurrentCell = Grid(oForm).Rows(0).Cells("Message")
+            End Sub)
+        Assert.Equal({"Column 'Message' is constrained to be unique.  Value 'File' is already present."}, loBoxes)
+    End Sub
+
+    <Fact>
     Public Sub HostActionsAreAbsentUnlessHandedIn()
-        Dim lsFile As String = WriteLangFile(NewFolder() & "\GENUTENG.LANG", "Fiel", "Edit")
-        Dim loHost As New HostObjects
+        Dim lsFile As String = WriteLangFile(NewFolder() & "\GENUTENG.LANG", "Thsi", "Edit")
         Dim loLang As New ClsLangMaint
 
         loLang.LanguageID = "ENG"
@@ -160,23 +163,27 @@ Public Class LangMaintEditorTests
             End Sub)
 
         Try
-            loLang.SpellCheck = loHost
-            loLang.ColorSettings = loHost
-            ClsLangMaint.ExcelExport = loHost
+            loLang.SpellCheck = New BradeVik.cSpellCheck
+            loLang.ColorSettings = New BradeVik.cColorSetting
+            ClsLangMaint.ExcelExport = New BradeVik.cExcelClass
             DriveModal(Of frmLangMaint)(
                 Sub() loLang.ShowEditor(),
                 Sub(oForm)
+                    Dim loExcel As Form
+
                     OpenFile(oForm, lsFile)
-                    Assert.Same(Grid(oForm), loHost.ColoredGrid)
-                    Assert.Same(Grid(oForm), loHost.ReadOnlyColoredGrid)
+                    Assert.Equal(BradeVik.cColorSetting.OddColor, Grid(oForm).DefaultCellStyle.BackColor)
+                    Assert.Equal(BradeVik.cColorSetting.ReadOnlyColumnBackColor, Grid(oForm).Columns("Id").DefaultCellStyle.BackColor)
 
                     Grid(oForm).CurrentCell = Grid(oForm).Rows(0).Cells("Message")
                     Ctl(Of Button)(oForm, "cmdSpellCheck").PerformClick()
-                    Assert.Equal("File", Grid(oForm).Rows(0).Cells("Message").Value)
+                    Assert.Equal("Thai", Grid(oForm).Rows(0).Cells("Message").Value)
 
+                    ' The export shows the messages, under their column names, in the Excel window.
                     Ctl(Of Button)(oForm, "cmdExport").PerformClick()
-                    Assert.Equal(HostObjects.ExportOptions.ShowOnly, loHost.ExportedOption)
-                    Assert.Equal("Edit", loHost.ExportedSet.Tables(0).Rows(1)("Message"))
+                    loExcel = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text.StartsWith("Excel"))
+                    Assert.Equal("Edit", CType(loExcel.Controls(0).Controls(0).Controls(0), DataGridView).Rows(2).Cells(2).Value)
+                    loExcel.Close()
                 End Sub)
         Finally
             loLang.SpellCheck = Nothing

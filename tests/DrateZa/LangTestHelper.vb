@@ -2,10 +2,12 @@ Imports DrateZa
 
 ''' <summary>
 ''' ClsLangMaint keeps the current language, the configuration path and the host objects in Shared
-''' fields, so every DrateZa test runs in this one collection.
+''' fields, so every DrateZa test runs in this one collection. The host's colour settings handed to
+''' the editor write the host's configuration file, which is put back as it was afterwards.
 ''' </summary>
 <CollectionDefinition("DrateZa")>
 Public Class DrateZaCollection
+    Implements ICollectionFixture(Of HostSettingsFixture)
 End Class
 
 ''' <summary>
@@ -102,14 +104,14 @@ Friend Module LangTestHelper
     ''' <summary>
     ''' Runs oShow, which shows a form of type T modally, and drives that form from a timer with
     ''' oDrive. The form is closed afterwards, and a failure inside oDrive is thrown here. Message
-    ''' boxes the code opens on the way, even inside oDrive, are answered OK, and their count is
+    ''' boxes the code opens on the way, even inside oDrive, are answered OK, and their texts are
     ''' returned. With bExpectForm False, oShow need not show the form.
     ''' </summary>
-    Friend Function DriveModal(Of T As Form)(ByVal oShow As Action, ByVal oDrive As Action(Of T), Optional ByVal bExpectForm As Boolean = True) As Integer
+    Friend Function DriveModal(Of T As Form)(ByVal oShow As Action, ByVal oDrive As Action(Of T), Optional ByVal bExpectForm As Boolean = True) As List(Of String)
         Dim loTimer As New Timer
         Dim loError As Exception = Nothing
         Dim lbDone As Boolean = False
-        Dim liBoxes As Integer
+        Dim loBoxes As List(Of String)
 
         loTimer.Interval = 50
         AddHandler loTimer.Tick,
@@ -132,14 +134,14 @@ Friend Module LangTestHelper
             End Sub
         loTimer.Start()
         Try
-            liBoxes = AnswerMessageBoxes(DialogResult.OK, oShow).Count
+            loBoxes = AnswerMessageBoxes(DialogResult.OK, oShow)
         Finally
             loTimer.Stop()
             loTimer.Dispose()
         End Try
         If loError IsNot Nothing Then Throw New Exception(loError.Message, loError)
         If bExpectForm Then Assert.True(lbDone, "The form was not shown")
-        Return liBoxes
+        Return loBoxes
     End Function
 
     ''' <summary>

@@ -60,7 +60,7 @@ Public Class LanguageSetupTests
 
         liBoxes = DriveModal(Of frmLangDefSetup)(
             Sub() loLang.LanguageSetup(),
-            Sub(oForm) AddLanguage(oForm, "French"))
+            Sub(oForm) AddLanguage(oForm, "French")).Count
 
         Assert.Equal(1, liBoxes)
         Assert.Null(ConfigValue(lsExe, "LangId3"))
