@@ -761,7 +761,6 @@ Public Class ClsLangMaint
             sFilename = UCase(moGlobalGen.GetFilename(msLangFilePath, _
                                 msAppProgID & msLangId & ".LNG"))
 
-            msLangFile = UCase(msLangFile)
             msLangFileID = msLangId
 
             If Dir(msLangFile) <> "" Then
@@ -914,11 +913,11 @@ Public Class ClsLangMaint
         If Trim(msLangFile) = "" Or Trim(msLangFileID) = "" Then Exit Function
 
         ' Saving always writes the new format. A name ending in .lng, matched without regard to
-        ' case, is changed to .lang, so C:\L\APPFRA.lng becomes C:\L\APPFRA.lang.
+        ' case, is changed to .LANG, so C:\L\APPFRA.lng becomes C:\L\APPFRA.LANG.
         nIdx = InStr(1, msLangFile, ".lng", CompareMethod.Text)
         If nIdx Then
             msLangFile = Mid(msLangFile, 1, nIdx - 1)
-            msLangFile = msLangFile & ".lang"
+            msLangFile = msLangFile & ".LANG"
         End If
         Try
             ' The file is deleted and then created again. A missing file is not an error here.
@@ -942,7 +941,7 @@ Public Class ClsLangMaint
                 End If
             Next iLoopIdx
             'EO:Check for last line to continue processing
-            If iLoopIdx < 0 Then
+            If iLoopIdx < 1 Then
                 FileClose(iFileNum)
                 Kill(msLangFile)
 

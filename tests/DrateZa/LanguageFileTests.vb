@@ -14,7 +14,7 @@ Public Class LanguageFileTests
     Private Const miRECORD As Integer = 170
 
     <Fact>
-    Public Sub SavedFileIsReadBackAndLngBecomesLang()
+    Public Sub SavedFileIsReadBack()
         Dim lsFolder As String = NewFolder()
         Dim lsFile As String
         Dim loLang As ClsLangMaint
@@ -28,11 +28,28 @@ Public Class LanguageFileTests
         Assert.StartsWith("GENUT :", loLang.msDisplayString)
         Assert.EndsWith("Version: 0.00", loLang.msDisplayString)
         Assert.Equal(New Date(2020, 1, 2), loLang.Messages(2).MessageDate)
+    End Sub
 
-        ' An old-format name is saved under .lang in the new format, the same bytes as above.
-        WriteLangFile(lsFolder & "\OLD.lng", "File", "Edit", "View")
-        Assert.False(File.Exists(Path.Combine(lsFolder, "OLD.lng")))
-        Assert.Equal(File.ReadAllBytes(lsFile), File.ReadAllBytes(Path.Combine(lsFolder, "OLD.lang")))
+    <Fact>
+    Public Sub OldLngFileIsReadFromAnyFolderAndSavedAsTheLangFileOfTheNextStart()
+        Dim lsFolder As String = NewFolder()
+        Dim lsFile As String = WriteLangFile(lsFolder & "\GENUTENG.LANG", "File", "Edit")
+        Dim labNew() As Byte = File.ReadAllBytes(lsFile)
+        Dim labOld As New List(Of Byte)(labNew)
+        Dim loLang As New ClsLangMaint
+
+        ' The old layout is the new one without the version label and number.
+        labOld.RemoveRange(10, 12)
+        File.Delete(lsFile)
+        File.WriteAllBytes(Path.Combine(lsFolder, "GENUTENG.lng"), labOld.ToArray)
+        loLang.ProgramID = "GENUT"
+        loLang.LanguageID = "ENG"
+        loLang.LanguageFilePath = lsFolder
+        Assert.Empty(AnswerMessageBoxes(DialogResult.OK, Sub() Assert.True(loLang.LoadLanguageFile())))
+        Assert.True(loLang.SaveLanguageFile())
+
+        Assert.Equal(labNew, File.ReadAllBytes(lsFile))
+        Assert.Equal("Edit", LoadLang(lsFolder, "ENG").GetLanguageString("2"))
     End Sub
 
     <Fact>
@@ -115,6 +132,20 @@ Public Class LanguageFileTests
         loLang = LoadLang(lsFolder, "ENG")
         Assert.Equal(New String("x"c, 80), loLang.GetLanguageString("1"))
         Assert.Equal("Two", loLang.GetLanguageString("3"))
+    End Sub
+
+    <Fact>
+    Public Sub SaveWithEveryMessageBlankLeavesNoFile()
+        Dim lsFile As String = WriteLangFile(NewFolder() & "\GENUTENG.LANG", "File")
+        Dim laMessages(2) As ClsLangMaint.MessageRcd
+        Dim loLang As New ClsLangMaint
+
+        laMessages(1).Message = "  ".ToCharArray
+        loLang.Messages = laMessages
+        loLang.LanguageFile = lsFile
+        loLang.LanguageFileID = "GENUT"
+        Assert.False(loLang.SaveLanguageFile())
+        Assert.False(File.Exists(lsFile))
     End Sub
 
     <Fact>
