@@ -505,7 +505,7 @@ Public Class cExcelClass
                     ' column-name line when names are printed. Otherwise it stays empty at the
                     ' bottom.
                     iTotalRows = 0
-                    ReDim iStringColIndex(iStringJCounter)
+                    ReDim iStringColIndex(-1)
 
                     If bPrintColumnName = True Then
                         For iColIndex = 0 To oCurrentTable.Columns.Count - 1
@@ -539,16 +539,17 @@ Public Class cExcelClass
                         iTotalRows = iTotalRows + 1
                     Next
 
-                    If oCurrentTable.Columns.Count > CharLen Then
+                    If iStartColIndex + oCurrentTable.Columns.Count - 1 > CharLen Then
 
-                        ' Two-letter end column, first letter. For 30 columns, (29 \ 26) - 1 =
-                        ' 0 gives "A". This step runs only above 26 columns.
-                        sOverLapStr = [Char].Substring(((oCurrentTable.Columns.Count - 1) \ CharLen) - 1, 1)
+                        ' Two-letter end column, first letter. For end column 30, (29 \ 26) - 1 =
+                        ' 0 gives "A". This step runs only past column 26.
+                        sOverLapStr = [Char].Substring(((iStartColIndex + oCurrentTable.Columns.Count - 2) \ CharLen) - 1, 1)
 
                     End If
-                    ' Last letter of the end column. For 30 columns, 29 Mod 26 = 3 gives "D",
-                    ' so the range ends in column AD. For 26 columns, 25 gives "Z".
-                    sOverLapStr = sOverLapStr & [Char].Substring((oCurrentTable.Columns.Count - 1) Mod CharLen, 1)
+                    ' Last letter of the end column, the start column plus the column count less
+                    ' one. For end column 30, 29 Mod 26 = 3 gives "D", so the range ends in
+                    ' column AD. For end column 26, 25 gives "Z".
+                    sOverLapStr = sOverLapStr & [Char].Substring((iStartColIndex + oCurrentTable.Columns.Count - 2) Mod CharLen, 1)
                     ' Chr(64 + n) turns a column number into one letter: 1 gives "A", 3 gives
                     ' "C".
                     sCol = Chr(64 + iStartColIndex)
@@ -583,9 +584,9 @@ Public Class cExcelClass
 
                     oArray = Nothing
                     sOverLapStr = ""
-                    ' The next table starts below this one. With 10 data rows the next start
-                    ' row is 11, or 12 when column names are printed.
-                    iStartRowIndex = oCurrentTable.Rows.Count + 1
+                    ' The next table starts below this one. With 10 data rows from row 1 the
+                    ' next start row is 11, or 12 when column names are printed.
+                    iStartRowIndex = iStartRowIndex + oCurrentTable.Rows.Count
                     If bPrintColumnName = True Then
                         iStartRowIndex = iStartRowIndex + 1
                     End If

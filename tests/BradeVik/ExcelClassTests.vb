@@ -73,22 +73,40 @@ Public Class ExcelClassTests
     End Function
 
     <Fact>
-    Public Sub SendDataToExcel_DataSetSaveOnly_WritesNamesValuesTextColumnsAndAutoFit()
+    Public Sub SendDataToExcel_DataSetSaveOnly_WritesTablesOneBelowTheOtherWithNamesTextColumnsAndAutoFit()
         Dim sPath As String = NewPath("export.xls")
+        Dim oData As DataSet = OneTable(New Object() {"007", 42}, New Object() {"A-1", 5})
+        ' A second table, which goes below the first.
+        Dim oSecond As DataTable = oData.Tables.Add("U")
+        oSecond.Columns.Add("Qty", GetType(Integer))
+        oSecond.Columns.Add("Price", GetType(Integer))
+        oSecond.Rows.Add(3, 7)
         Dim oExcel As New cExcelClass
         oExcel.ExcelExportPath = sPath
-        Assert.True(oExcel.SendDataToExcel(OneTable(New Object() {"007", 42}, New Object() {"A-1", 5}), 1, 1, _
-                                           cExcelClass.EnumExcelExportOptions.SaveOnly, True, True, True))
-        Assert.Equal(3, oExcel.LastRowNo)
+        Assert.True(oExcel.SendDataToExcel(oData, 3, 2, cExcelClass.EnumExcelExportOptions.SaveOnly, True, True, True))
 
         Dim oSheet As ISheet = OpenWorkbook(sPath).GetSheetAt(0)
-        Assert.Equal("Code     ", Cell(oSheet, 1, 1).StringCellValue)
+        Assert.Equal("Code     ", Cell(oSheet, 3, 2).StringCellValue)
         ' The string column keeps "007" as text; the numbers of the other column become numbers.
-        Assert.Equal("007", Cell(oSheet, 2, 1).StringCellValue)
-        Assert.Equal("@", Cell(oSheet, 2, 1).CellStyle.GetDataFormatString())
-        Assert.Equal(42.0, Cell(oSheet, 2, 2).NumericCellValue)
-        Assert.Equal("A-1", Cell(oSheet, 3, 1).StringCellValue)
-        Assert.NotEqual(oSheet.DefaultColumnWidth * 256, oSheet.GetColumnWidth(0))
+        Assert.Equal("007", Cell(oSheet, 4, 2).StringCellValue)
+        Assert.Equal("@", Cell(oSheet, 4, 2).CellStyle.GetDataFormatString())
+        Assert.Equal(42.0, Cell(oSheet, 4, 3).NumericCellValue)
+        Assert.Equal("A-1", Cell(oSheet, 5, 2).StringCellValue)
+        Assert.Equal("Qty     ", Cell(oSheet, 6, 2).StringCellValue)
+        Assert.Equal(7.0, Cell(oSheet, 7, 3).NumericCellValue)
+        Assert.NotEqual(oSheet.DefaultColumnWidth * 256, oSheet.GetColumnWidth(1))
+    End Sub
+
+    <Fact>
+    Public Sub SendDataToExcel_DataTypesWithoutATextColumn_WritesTheData()
+        Dim sPath As String = NewPath("numbers.xls")
+        Dim oData As New DataSet
+        oData.Tables.Add("N").Columns.Add("Qty", GetType(Integer))
+        oData.Tables(0).Rows.Add(3)
+        Dim oExcel As New cExcelClass
+        oExcel.ExcelExportPath = sPath
+        Assert.True(oExcel.SendDataToExcel(oData, 1, 1, cExcelClass.EnumExcelExportOptions.SaveOnly, False, False, True))
+        Assert.Equal(3.0, Cell(OpenWorkbook(sPath).GetSheetAt(0), 1, 1).NumericCellValue)
     End Sub
 
     <Fact>
