@@ -2011,15 +2011,15 @@ Public Class cExcelClass
 
                     Case mGlobal.RangeVrAlignment.xlVrCenter
 
-                        oRange.Cells.HorizontalAlignment = MSXL.XlHAlign.xlHAlignCenter
+                        oRange.Cells.VerticalAlignment = MSXL.XlVAlign.xlVAlignCenter
 
                     Case mGlobal.RangeVrAlignment.xlVrLeft
 
-                        oRange.Cells.HorizontalAlignment = MSXL.XlHAlign.xlHAlignLeft
+                        oRange.Cells.VerticalAlignment = MSXL.XlVAlign.xlVAlignTop
 
                     Case mGlobal.RangeVrAlignment.xlVrRight
 
-                        oRange.Cells.HorizontalAlignment = MSXL.XlHAlign.xlHAlignRight
+                        oRange.Cells.VerticalAlignment = MSXL.XlVAlign.xlVAlignBottom
 
                 End Select
 

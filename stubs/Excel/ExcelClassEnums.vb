@@ -20,6 +20,15 @@ Public Enum XlPaperSize
 End Enum
 
 ''' <summary>
+''' Vertical alignment of a cell.
+''' </summary>
+Public Enum XlVAlign
+    xlVAlignBottom = -4107
+    xlVAlignCenter = -4108
+    xlVAlignTop = -4160
+End Enum
+
+''' <summary>
 ''' State of the instance's window.
 ''' </summary>
 Public Enum XlWindowState

@@ -411,6 +411,24 @@ Partial Public Class Range
         End Set
     End Property
 
+    ''' <summary>
+    ''' The vertical alignment of every cell of the range: top, centre or bottom.
+    ''' </summary>
+    Public WriteOnly Property VerticalAlignment() As Object
+        Set(ByVal value As Object)
+            Dim eAlign As NPOI.SS.UserModel.VerticalAlignment
+            Select Case CType(CInt(value), XlVAlign)
+                Case XlVAlign.xlVAlignTop
+                    eAlign = NPOI.SS.UserModel.VerticalAlignment.Top
+                Case XlVAlign.xlVAlignCenter
+                    eAlign = NPOI.SS.UserModel.VerticalAlignment.Center
+                Case Else
+                    eAlign = NPOI.SS.UserModel.VerticalAlignment.Bottom
+            End Select
+            ChangeStyle("valign=" & eAlign.ToString(), Sub(oStyle) oStyle.VerticalAlignment = eAlign)
+        End Set
+    End Property
+
     Friend Sub SetHorizontalAlignment(ByVal value As Object)
         Dim eAlign As NPOI.SS.UserModel.HorizontalAlignment
         If Not moAlignments.TryGetValue(CType(CInt(value), XlHAlign), eAlign) Then

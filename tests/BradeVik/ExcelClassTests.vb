@@ -176,6 +176,7 @@ Public Class ExcelClassTests
         oExcel.RangeForeColor(2, 2) = System.Drawing.Color.Red
         oExcel.RangeBackColor(2, 2) = System.Drawing.Color.Yellow
         oExcel.RangeHzAlignment(2, 2) = mGlobal.RangeHzAlignment.xlHzRight
+        oExcel.RangeVrAlignment(2, 2) = mGlobal.RangeVrAlignment.xlVrCenter
         oExcel.RangeNumericFormat(2, 2) = "#0.00"
         oExcel.RangeBorderPattern(3, 3) = mGlobal.RangeBorderPattern.xlPatternGray50
         oExcel.RangeBorderStyle(5, 2, 6, 3) = mGlobal.RangeBorderStyle.xlDash
@@ -194,6 +195,7 @@ Public Class ExcelClassTests
         Assert.Equal(HSSFColor.Yellow.Index, oStyle.FillForegroundColor)
         Assert.Equal(FillPattern.SolidForeground, oStyle.FillPattern)
         Assert.Equal(HorizontalAlignment.Right, oStyle.Alignment)
+        Assert.Equal(VerticalAlignment.Center, oStyle.VerticalAlignment)
         Assert.Equal("3.14", New DataFormatter().FormatCellValue(Cell(oSheet, 2, 2)))
         Assert.Equal(FillPattern.FineDots, Cell(oSheet, 3, 3).CellStyle.FillPattern)
         For Each oCell As ICell In {Cell(oSheet, 5, 2), Cell(oSheet, 6, 3)}
