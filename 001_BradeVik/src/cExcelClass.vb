@@ -392,9 +392,10 @@ Public Class cExcelClass
         Dim iEndColumn As Integer
         Dim nLogoImage As MSXL.Shape
         iPixelPerInch = GetDefaultPixelPerInch()
-        ' The logo is taken to be the last shape on the sheet, so it must be added before this
-        ' call. With no shapes, Item(0) fails, and there is no Try here, so the exception
-        ' reaches the caller.
+        ' The logo from sLogoFilePath is added as the last shape on the sheet. A file that
+        ' cannot be read fails here, and there is no Try here, so the exception reaches the
+        ' caller.
+        moWorkSheet.Shapes.AddPicture(sLogoFilePath, False, True, 0, 0, nLogoWidth * 72, nLogoHeight * 72)
         iShapeCount = moWorkSheet.Shapes.Count
 
         ' Worked example: a 1 inch logo gives 1 * 72 / 12.5 = 5.76, which CInt rounds to 6.

@@ -232,27 +232,26 @@ Public Class ExcelClassTests
     End Sub
 
     <Fact>
-    Public Sub DisplayLogo_SizesAndCentresTheLastShapeOverAMergedBlock()
+    Public Sub DisplayLogo_AddsTheLogoSizedAndCentredOverAMergedBlock()
         Dim oExcel As cExcelClass = NewExcel()
-        Dim iRow As Integer = 1
-        Assert.ThrowsAny(Of Exception)(Sub() oExcel.DisplayLogo(1, 2, "", 3, iRow))
-
         Dim sLogo As String = NewPath("logo.png")
         Using oImage As New System.Drawing.Bitmap(4, 4)
             oImage.Save(sLogo, System.Drawing.Imaging.ImageFormat.Png)
         End Using
-        Dim oSheet As Object = oExcel.XlsApp.ActiveSheet
-        oSheet.Shapes.AddPicture(sLogo, False, True, 0, 0, 10, 10)
-        iRow = 1
+        Dim iRow As Integer = 1
         oExcel.DisplayLogo(1, 2, sLogo, 3, iRow)
 
         Assert.Equal(8, iRow)
+        Dim oSheet As Object = oExcel.XlsApp.ActiveSheet
+        Assert.Equal(1, oSheet.Shapes.Count)
         Dim oLogo As Object = oSheet.Shapes.Item(1)
         Dim dBlockWidth As Double = oSheet.Range(oSheet.Cells(1, 1), oSheet.Cells(1, 10)).Width
         Assert.InRange(CDbl(oLogo.Height), 70.0, 74.0)
         Assert.InRange(CDbl(oLogo.Width), 142.0, 146.0)
         Assert.InRange(CDbl(oLogo.Left), dBlockWidth / 2 - 74, dBlockWidth / 2 - 70)
-        Assert.Contains("A1:J7", SaveAndRead(oExcel).MergedRegions.Select(Function(a) a.FormatAsString()))
+        Dim oSaved As ISheet = SaveAndRead(oExcel)
+        Assert.Contains("A1:J7", oSaved.MergedRegions.Select(Function(a) a.FormatAsString()))
+        Assert.Equal(File.ReadAllBytes(sLogo), CType(oSaved.Workbook.GetAllPictures()(0), IPictureData).Data)
     End Sub
 
     <Fact>
