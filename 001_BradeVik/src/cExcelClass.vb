@@ -902,17 +902,16 @@ Public Class cExcelClass
 
                 oWorkSheet = oWorkBook.Sheets(iSheetNo)
 
-                ' 0 means up to the used-range row count. That count equals the last used row
-                ' only when row 1 is in use.
+                ' 0 means up to the used range's last row: its first row plus its row count
+                ' less one.
                 If iEndRowNo = 0 Then
-                    iEndRowNo = oWorkSheet.UsedRange.Rows.Count
+                    iEndRowNo = oWorkSheet.UsedRange.Row + oWorkSheet.UsedRange.Rows.Count - 1
                 End If
 
-                ' 0 means up to the used-range column count, which likewise assumes the used
-                ' area starts in column 1.
+                ' 0 means up to the used range's last column, likewise.
                 If iEndColumnNo = 0 Then
 
-                    iEndColumnNo = oWorkSheet.UsedRange.Columns.Count
+                    iEndColumnNo = oWorkSheet.UsedRange.Column + oWorkSheet.UsedRange.Columns.Count - 1
                 End If
 
 

@@ -298,17 +298,18 @@ Public Class ExcelClassTests
         Dim sPath As String = MakeWorkbook(NewPath("import.xls"),
             Sub(b)
                 AddSheet(b, "First", {New Object() {"not this"}})
-                AddSheet(b, "Second", {New Object() {"Name", "Qty"}, New Object() {"bolt", 12}})
+                AddSheet(b, "Second", {New Object() {}, New Object() {}, New Object() {Nothing, "Name", "Qty"}, New Object() {Nothing, "bolt", 12}})
             End Sub)
 
         Dim oSet As DataSet = Nothing
         Dim oExcel As New cExcelClass
         Assert.True(oExcel.FastImport(sPath, oSet, 2))
+        ' From A1 to the used range's end, C4.
         Dim oTable As DataTable = oSet.Tables(0)
-        Assert.Equal(2, oTable.Rows.Count)
-        Assert.Equal(2, oTable.Columns.Count)
-        Assert.Equal("Name", oTable.Rows(0)(0))
-        Assert.Equal("12", oTable.Rows(1)(1))
+        Assert.Equal(4, oTable.Rows.Count)
+        Assert.Equal(3, oTable.Columns.Count)
+        Assert.Equal("Name", oTable.Rows(2)(1))
+        Assert.Equal("12", oTable.Rows(3)(2))
 
         Assert.False(oExcel.FastImport(NewPath("missing.xls"), oSet))
     End Sub
