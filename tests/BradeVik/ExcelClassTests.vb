@@ -125,6 +125,7 @@ Public Class ExcelClassTests
     <Fact>
     Public Sub SendDataToExcel_ShowOnly_ShowsTheWindowAndSavesNothing()
         Dim oExcel As New cExcelClass
+        oExcel.ExcelExportPath = NewPath("shown.xls")
         Assert.True(oExcel.SendDataToExcel(OneTable(New Object() {"x", 1}), 1, 1))
         Dim frmView As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text.StartsWith("Excel"))
         Assert.True(frmView.Visible)
