@@ -115,10 +115,10 @@ Partial Public Class Worksheet
     End Property
 
     ''' <summary>
-    ''' Saves the sheet's workbook under Filename.
+    ''' Saves the sheet's workbook under Filename, as Workbook.SaveAs does.
     ''' </summary>
-    Public Sub SaveAs(ByVal Filename As String)
-        moWorkbook.SaveAs(Filename)
+    Public Sub SaveAs(ByVal Filename As String, Optional ByVal FileFormat As Object = Nothing)
+        moWorkbook.SaveAs(Filename, FileFormat)
     End Sub
 
     ''' <summary>

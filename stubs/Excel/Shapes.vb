@@ -67,7 +67,15 @@ Partial Public Class Shapes
             Case Else
                 eType = PictureType.PNG
         End Select
-        Dim iPicture As Integer = moSheet.Workbook.Book.AddPicture(File.ReadAllBytes(Filename), eType)
+        Return AddPictureData(File.ReadAllBytes(Filename), eType, Left, Top, Width, Height)
+    End Function
+
+    ''' <summary>
+    ''' Places a picture given as its bytes, as AddPicture does.
+    ''' </summary>
+    Friend Function AddPictureData(ByVal bData() As Byte, ByVal eType As PictureType, _
+                                   ByVal Left As Single, ByVal Top As Single, ByVal Width As Single, ByVal Height As Single) As Shape
+        Dim iPicture As Integer = moSheet.Workbook.Book.AddPicture(bData, eType)
         Dim oDrawing As IDrawing = If(moSheet.Sheet.DrawingPatriarch, moSheet.Sheet.CreateDrawingPatriarch())
         Dim oAnchor As IClientAnchor = moSheet.Workbook.Book.GetCreationHelper().CreateClientAnchor()
         oAnchor.AnchorType = AnchorType.DontMoveAndResize

@@ -160,10 +160,14 @@ Partial Public Class Workbook
     End Sub
 
     ''' <summary>
-    ''' Writes the workbook, in its own format, to Filename, which it is saved to from then on.
+    ''' Writes the workbook to Filename, which it is saved to from then on, in the format FileFormat
+    ''' or else the name's extension names (.xls or .xlsx).
     ''' </summary>
-    Public Sub SaveAs(ByVal Filename As Object)
+    Public Sub SaveAs(ByVal Filename As Object, Optional ByVal FileFormat As Object = Nothing)
         msPath = Path.GetFullPath(CStr(Filename))
+        If SavesAsXlsx(msPath, FileFormat) <> (TypeOf moBook Is NPOI.XSSF.UserModel.XSSFWorkbook) Then
+            ChangeFormat()
+        End If
         WriteTo(msPath)
     End Sub
 

@@ -110,6 +110,20 @@ Public Class ExcelClassTests
     End Sub
 
     <Fact>
+    Public Sub SendDataToExcel_XlsxPath_SavesAnXlsxWorkbook()
+        Dim sPath As String = NewPath("Report.xlsx")
+        Dim oExcel As New cExcelClass
+        oExcel.ExcelExportPath = sPath
+        Assert.True(oExcel.SendDataToExcel(OneTable(New Object() {"007", 42}), 2, 1, cExcelClass.EnumExcelExportOptions.SaveOnly, False, False, True))
+
+        Dim oBook As IWorkbook = OpenWorkbook(sPath)
+        Assert.IsType(Of NPOI.XSSF.UserModel.XSSFWorkbook)(oBook)
+        Assert.Equal("007", Cell(oBook.GetSheetAt(0), 2, 1).StringCellValue)
+        Assert.Equal("@", Cell(oBook.GetSheetAt(0), 2, 1).CellStyle.GetDataFormatString())
+        Assert.Equal(42.0, Cell(oBook.GetSheetAt(0), 2, 2).NumericCellValue)
+    End Sub
+
+    <Fact>
     Public Sub SendDataToExcel_Array_FillsTheRangeAtTheStartCell()
         Dim oExcel As cExcelClass = NewExcel()
         Dim oArray(,) As Object = {{"a", "b", "c"}, {"1", "2", "3"}}
