@@ -392,9 +392,10 @@ Public Class cExcelClass
         Dim iEndColumn As Integer
         Dim nLogoImage As MSXL.Shape
         iPixelPerInch = GetDefaultPixelPerInch()
-        ' The logo is taken to be the last shape on the sheet, so it must be added before this
-        ' call. With no shapes, Item(0) fails, and there is no Try here, so the exception
-        ' reaches the caller.
+        ' The logo from sLogoFilePath is added as the last shape on the sheet. A file that
+        ' cannot be read fails here, and there is no Try here, so the exception reaches the
+        ' caller.
+        moWorkSheet.Shapes.AddPicture(sLogoFilePath, False, True, 0, 0, nLogoWidth * 72, nLogoHeight * 72)
         iShapeCount = moWorkSheet.Shapes.Count
 
         ' Worked example: a 1 inch logo gives 1 * 72 / 12.5 = 5.76, which CInt rounds to 6.
@@ -505,7 +506,7 @@ Public Class cExcelClass
                     ' column-name line when names are printed. Otherwise it stays empty at the
                     ' bottom.
                     iTotalRows = 0
-                    ReDim iStringColIndex(iStringJCounter)
+                    ReDim iStringColIndex(-1)
 
                     If bPrintColumnName = True Then
                         For iColIndex = 0 To oCurrentTable.Columns.Count - 1
@@ -539,16 +540,17 @@ Public Class cExcelClass
                         iTotalRows = iTotalRows + 1
                     Next
 
-                    If oCurrentTable.Columns.Count > CharLen Then
+                    If iStartColIndex + oCurrentTable.Columns.Count - 1 > CharLen Then
 
-                        ' Two-letter end column, first letter. For 30 columns, (29 \ 26) - 1 =
-                        ' 0 gives "A". This step runs only above 26 columns.
-                        sOverLapStr = [Char].Substring(((oCurrentTable.Columns.Count - 1) \ CharLen) - 1, 1)
+                        ' Two-letter end column, first letter. For end column 30, (29 \ 26) - 1 =
+                        ' 0 gives "A". This step runs only past column 26.
+                        sOverLapStr = [Char].Substring(((iStartColIndex + oCurrentTable.Columns.Count - 2) \ CharLen) - 1, 1)
 
                     End If
-                    ' Last letter of the end column. For 30 columns, 29 Mod 26 = 3 gives "D",
-                    ' so the range ends in column AD. For 26 columns, 25 gives "Z".
-                    sOverLapStr = sOverLapStr & [Char].Substring((oCurrentTable.Columns.Count - 1) Mod CharLen, 1)
+                    ' Last letter of the end column, the start column plus the column count less
+                    ' one. For end column 30, 29 Mod 26 = 3 gives "D", so the range ends in
+                    ' column AD. For end column 26, 25 gives "Z".
+                    sOverLapStr = sOverLapStr & [Char].Substring((iStartColIndex + oCurrentTable.Columns.Count - 2) Mod CharLen, 1)
                     ' Chr(64 + n) turns a column number into one letter: 1 gives "A", 3 gives
                     ' "C".
                     sCol = Chr(64 + iStartColIndex)
@@ -583,9 +585,9 @@ Public Class cExcelClass
 
                     oArray = Nothing
                     sOverLapStr = ""
-                    ' The next table starts below this one. With 10 data rows the next start
-                    ' row is 11, or 12 when column names are printed.
-                    iStartRowIndex = oCurrentTable.Rows.Count + 1
+                    ' The next table starts below this one. With 10 data rows from row 1 the
+                    ' next start row is 11, or 12 when column names are printed.
+                    iStartRowIndex = iStartRowIndex + oCurrentTable.Rows.Count
                     If bPrintColumnName = True Then
                         iStartRowIndex = iStartRowIndex + 1
                     End If
@@ -900,17 +902,16 @@ Public Class cExcelClass
 
                 oWorkSheet = oWorkBook.Sheets(iSheetNo)
 
-                ' 0 means up to the used-range row count. That count equals the last used row
-                ' only when row 1 is in use.
+                ' 0 means up to the used range's last row: its first row plus its row count
+                ' less one.
                 If iEndRowNo = 0 Then
-                    iEndRowNo = oWorkSheet.UsedRange.Rows.Count
+                    iEndRowNo = oWorkSheet.UsedRange.Row + oWorkSheet.UsedRange.Rows.Count - 1
                 End If
 
-                ' 0 means up to the used-range column count, which likewise assumes the used
-                ' area starts in column 1.
+                ' 0 means up to the used range's last column, likewise.
                 If iEndColumnNo = 0 Then
 
-                    iEndColumnNo = oWorkSheet.UsedRange.Columns.Count
+                    iEndColumnNo = oWorkSheet.UsedRange.Column + oWorkSheet.UsedRange.Columns.Count - 1
                 End If
 
 
@@ -2010,15 +2011,15 @@ Public Class cExcelClass
 
                     Case mGlobal.RangeVrAlignment.xlVrCenter
 
-                        oRange.Cells.HorizontalAlignment = MSXL.XlHAlign.xlHAlignCenter
+                        oRange.Cells.VerticalAlignment = MSXL.XlVAlign.xlVAlignCenter
 
                     Case mGlobal.RangeVrAlignment.xlVrLeft
 
-                        oRange.Cells.HorizontalAlignment = MSXL.XlHAlign.xlHAlignLeft
+                        oRange.Cells.VerticalAlignment = MSXL.XlVAlign.xlVAlignTop
 
                     Case mGlobal.RangeVrAlignment.xlVrRight
 
-                        oRange.Cells.HorizontalAlignment = MSXL.XlHAlign.xlHAlignRight
+                        oRange.Cells.VerticalAlignment = MSXL.XlVAlign.xlVAlignBottom
 
                 End Select
 

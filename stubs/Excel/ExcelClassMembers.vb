@@ -115,10 +115,10 @@ Partial Public Class Worksheet
     End Property
 
     ''' <summary>
-    ''' Saves the sheet's workbook under Filename.
+    ''' Saves the sheet's workbook under Filename, as Workbook.SaveAs does.
     ''' </summary>
-    Public Sub SaveAs(ByVal Filename As String)
-        moWorkbook.SaveAs(Filename)
+    Public Sub SaveAs(ByVal Filename As String, Optional ByVal FileFormat As Object = Nothing)
+        moWorkbook.SaveAs(Filename, FileFormat)
     End Sub
 
     ''' <summary>
@@ -408,6 +408,24 @@ Partial Public Class Range
         Set(ByVal value As Object)
             Dim bWrap As Boolean = CBool(value)
             ChangeStyle("wrap=" & bWrap, Sub(oStyle) oStyle.WrapText = bWrap)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The vertical alignment of every cell of the range: top, centre or bottom.
+    ''' </summary>
+    Public WriteOnly Property VerticalAlignment() As Object
+        Set(ByVal value As Object)
+            Dim eAlign As NPOI.SS.UserModel.VerticalAlignment
+            Select Case CType(CInt(value), XlVAlign)
+                Case XlVAlign.xlVAlignTop
+                    eAlign = NPOI.SS.UserModel.VerticalAlignment.Top
+                Case XlVAlign.xlVAlignCenter
+                    eAlign = NPOI.SS.UserModel.VerticalAlignment.Center
+                Case Else
+                    eAlign = NPOI.SS.UserModel.VerticalAlignment.Bottom
+            End Select
+            ChangeStyle("valign=" & eAlign.ToString(), Sub(oStyle) oStyle.VerticalAlignment = eAlign)
         End Set
     End Property
 

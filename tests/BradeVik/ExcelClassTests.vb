@@ -73,22 +73,54 @@ Public Class ExcelClassTests
     End Function
 
     <Fact>
-    Public Sub SendDataToExcel_DataSetSaveOnly_WritesNamesValuesTextColumnsAndAutoFit()
+    Public Sub SendDataToExcel_DataSetSaveOnly_WritesTablesOneBelowTheOtherWithNamesTextColumnsAndAutoFit()
         Dim sPath As String = NewPath("export.xls")
+        Dim oData As DataSet = OneTable(New Object() {"007", 42}, New Object() {"A-1", 5})
+        ' A second table, which goes below the first.
+        Dim oSecond As DataTable = oData.Tables.Add("U")
+        oSecond.Columns.Add("Qty", GetType(Integer))
+        oSecond.Columns.Add("Price", GetType(Integer))
+        oSecond.Rows.Add(3, 7)
         Dim oExcel As New cExcelClass
         oExcel.ExcelExportPath = sPath
-        Assert.True(oExcel.SendDataToExcel(OneTable(New Object() {"007", 42}, New Object() {"A-1", 5}), 1, 1, _
-                                           cExcelClass.EnumExcelExportOptions.SaveOnly, True, True, True))
-        Assert.Equal(3, oExcel.LastRowNo)
+        Assert.True(oExcel.SendDataToExcel(oData, 3, 2, cExcelClass.EnumExcelExportOptions.SaveOnly, True, True, True))
 
         Dim oSheet As ISheet = OpenWorkbook(sPath).GetSheetAt(0)
-        Assert.Equal("Code     ", Cell(oSheet, 1, 1).StringCellValue)
+        Assert.Equal("Code     ", Cell(oSheet, 3, 2).StringCellValue)
         ' The string column keeps "007" as text; the numbers of the other column become numbers.
-        Assert.Equal("007", Cell(oSheet, 2, 1).StringCellValue)
-        Assert.Equal("@", Cell(oSheet, 2, 1).CellStyle.GetDataFormatString())
-        Assert.Equal(42.0, Cell(oSheet, 2, 2).NumericCellValue)
-        Assert.Equal("A-1", Cell(oSheet, 3, 1).StringCellValue)
-        Assert.NotEqual(oSheet.DefaultColumnWidth * 256, oSheet.GetColumnWidth(0))
+        Assert.Equal("007", Cell(oSheet, 4, 2).StringCellValue)
+        Assert.Equal("@", Cell(oSheet, 4, 2).CellStyle.GetDataFormatString())
+        Assert.Equal(42.0, Cell(oSheet, 4, 3).NumericCellValue)
+        Assert.Equal("A-1", Cell(oSheet, 5, 2).StringCellValue)
+        Assert.Equal("Qty     ", Cell(oSheet, 6, 2).StringCellValue)
+        Assert.Equal(7.0, Cell(oSheet, 7, 3).NumericCellValue)
+        Assert.NotEqual(oSheet.DefaultColumnWidth * 256, oSheet.GetColumnWidth(1))
+    End Sub
+
+    <Fact>
+    Public Sub SendDataToExcel_DataTypesWithoutATextColumn_WritesTheData()
+        Dim sPath As String = NewPath("numbers.xls")
+        Dim oData As New DataSet
+        oData.Tables.Add("N").Columns.Add("Qty", GetType(Integer))
+        oData.Tables(0).Rows.Add(3)
+        Dim oExcel As New cExcelClass
+        oExcel.ExcelExportPath = sPath
+        Assert.True(oExcel.SendDataToExcel(oData, 1, 1, cExcelClass.EnumExcelExportOptions.SaveOnly, False, False, True))
+        Assert.Equal(3.0, Cell(OpenWorkbook(sPath).GetSheetAt(0), 1, 1).NumericCellValue)
+    End Sub
+
+    <Fact>
+    Public Sub SendDataToExcel_XlsxPath_SavesAnXlsxWorkbook()
+        Dim sPath As String = NewPath("Report.xlsx")
+        Dim oExcel As New cExcelClass
+        oExcel.ExcelExportPath = sPath
+        Assert.True(oExcel.SendDataToExcel(OneTable(New Object() {"007", 42}), 2, 1, cExcelClass.EnumExcelExportOptions.SaveOnly, False, False, True))
+
+        Dim oBook As IWorkbook = OpenWorkbook(sPath)
+        Assert.IsType(Of NPOI.XSSF.UserModel.XSSFWorkbook)(oBook)
+        Assert.Equal("007", Cell(oBook.GetSheetAt(0), 2, 1).StringCellValue)
+        Assert.Equal("@", Cell(oBook.GetSheetAt(0), 2, 1).CellStyle.GetDataFormatString())
+        Assert.Equal(42.0, Cell(oBook.GetSheetAt(0), 2, 2).NumericCellValue)
     End Sub
 
     <Fact>
@@ -107,6 +139,7 @@ Public Class ExcelClassTests
     <Fact>
     Public Sub SendDataToExcel_ShowOnly_ShowsTheWindowAndSavesNothing()
         Dim oExcel As New cExcelClass
+        oExcel.ExcelExportPath = NewPath("shown.xls")
         Assert.True(oExcel.SendDataToExcel(OneTable(New Object() {"x", 1}), 1, 1))
         Dim frmView As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text.StartsWith("Excel"))
         Assert.True(frmView.Visible)
@@ -158,6 +191,7 @@ Public Class ExcelClassTests
         oExcel.RangeForeColor(2, 2) = System.Drawing.Color.Red
         oExcel.RangeBackColor(2, 2) = System.Drawing.Color.Yellow
         oExcel.RangeHzAlignment(2, 2) = mGlobal.RangeHzAlignment.xlHzRight
+        oExcel.RangeVrAlignment(2, 2) = mGlobal.RangeVrAlignment.xlVrCenter
         oExcel.RangeNumericFormat(2, 2) = "#0.00"
         oExcel.RangeBorderPattern(3, 3) = mGlobal.RangeBorderPattern.xlPatternGray50
         oExcel.RangeBorderStyle(5, 2, 6, 3) = mGlobal.RangeBorderStyle.xlDash
@@ -176,6 +210,7 @@ Public Class ExcelClassTests
         Assert.Equal(HSSFColor.Yellow.Index, oStyle.FillForegroundColor)
         Assert.Equal(FillPattern.SolidForeground, oStyle.FillPattern)
         Assert.Equal(HorizontalAlignment.Right, oStyle.Alignment)
+        Assert.Equal(VerticalAlignment.Center, oStyle.VerticalAlignment)
         Assert.Equal("3.14", New DataFormatter().FormatCellValue(Cell(oSheet, 2, 2)))
         Assert.Equal(FillPattern.FineDots, Cell(oSheet, 3, 3).CellStyle.FillPattern)
         For Each oCell As ICell In {Cell(oSheet, 5, 2), Cell(oSheet, 6, 3)}
@@ -212,27 +247,26 @@ Public Class ExcelClassTests
     End Sub
 
     <Fact>
-    Public Sub DisplayLogo_SizesAndCentresTheLastShapeOverAMergedBlock()
+    Public Sub DisplayLogo_AddsTheLogoSizedAndCentredOverAMergedBlock()
         Dim oExcel As cExcelClass = NewExcel()
-        Dim iRow As Integer = 1
-        Assert.ThrowsAny(Of Exception)(Sub() oExcel.DisplayLogo(1, 2, "", 3, iRow))
-
         Dim sLogo As String = NewPath("logo.png")
         Using oImage As New System.Drawing.Bitmap(4, 4)
             oImage.Save(sLogo, System.Drawing.Imaging.ImageFormat.Png)
         End Using
-        Dim oSheet As Object = oExcel.XlsApp.ActiveSheet
-        oSheet.Shapes.AddPicture(sLogo, False, True, 0, 0, 10, 10)
-        iRow = 1
+        Dim iRow As Integer = 1
         oExcel.DisplayLogo(1, 2, sLogo, 3, iRow)
 
         Assert.Equal(8, iRow)
+        Dim oSheet As Object = oExcel.XlsApp.ActiveSheet
+        Assert.Equal(1, oSheet.Shapes.Count)
         Dim oLogo As Object = oSheet.Shapes.Item(1)
         Dim dBlockWidth As Double = oSheet.Range(oSheet.Cells(1, 1), oSheet.Cells(1, 10)).Width
         Assert.InRange(CDbl(oLogo.Height), 70.0, 74.0)
         Assert.InRange(CDbl(oLogo.Width), 142.0, 146.0)
         Assert.InRange(CDbl(oLogo.Left), dBlockWidth / 2 - 74, dBlockWidth / 2 - 70)
-        Assert.Contains("A1:J7", SaveAndRead(oExcel).MergedRegions.Select(Function(a) a.FormatAsString()))
+        Dim oSaved As ISheet = SaveAndRead(oExcel)
+        Assert.Contains("A1:J7", oSaved.MergedRegions.Select(Function(a) a.FormatAsString()))
+        Assert.Equal(File.ReadAllBytes(sLogo), CType(oSaved.Workbook.GetAllPictures()(0), IPictureData).Data)
     End Sub
 
     <Fact>
@@ -279,17 +313,18 @@ Public Class ExcelClassTests
         Dim sPath As String = MakeWorkbook(NewPath("import.xls"),
             Sub(b)
                 AddSheet(b, "First", {New Object() {"not this"}})
-                AddSheet(b, "Second", {New Object() {"Name", "Qty"}, New Object() {"bolt", 12}})
+                AddSheet(b, "Second", {New Object() {}, New Object() {}, New Object() {Nothing, "Name", "Qty"}, New Object() {Nothing, "bolt", 12}})
             End Sub)
 
         Dim oSet As DataSet = Nothing
         Dim oExcel As New cExcelClass
         Assert.True(oExcel.FastImport(sPath, oSet, 2))
+        ' From A1 to the used range's end, C4.
         Dim oTable As DataTable = oSet.Tables(0)
-        Assert.Equal(2, oTable.Rows.Count)
-        Assert.Equal(2, oTable.Columns.Count)
-        Assert.Equal("Name", oTable.Rows(0)(0))
-        Assert.Equal("12", oTable.Rows(1)(1))
+        Assert.Equal(4, oTable.Rows.Count)
+        Assert.Equal(3, oTable.Columns.Count)
+        Assert.Equal("Name", oTable.Rows(2)(1))
+        Assert.Equal("12", oTable.Rows(3)(2))
 
         Assert.False(oExcel.FastImport(NewPath("missing.xls"), oSet))
     End Sub
