@@ -507,6 +507,7 @@ Public Class cExcelClass
                     ' bottom.
                     iTotalRows = 0
                     ReDim iStringColIndex(-1)
+                    iStringJCounter = 0
 
                     If bPrintColumnName = True Then
                         For iColIndex = 0 To oCurrentTable.Columns.Count - 1

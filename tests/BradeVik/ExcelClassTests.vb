@@ -98,15 +98,23 @@ Public Class ExcelClassTests
     End Sub
 
     <Fact>
-    Public Sub SendDataToExcel_DataTypesWithoutATextColumn_WritesTheData()
+    Public Sub SendDataToExcel_DataTypesWithAndWithoutTextColumns_WritesEachTable()
         Dim sPath As String = NewPath("numbers.xls")
         Dim oData As New DataSet
+        ' A table without a text column, then two tables whose only column is text.
         oData.Tables.Add("N").Columns.Add("Qty", GetType(Integer))
         oData.Tables(0).Rows.Add(3)
+        For Each sName As String In New String() {"T", "U"}
+            oData.Tables.Add(sName).Columns.Add("Code", GetType(String))
+            oData.Tables(sName).Rows.Add("0" & sName)
+        Next
         Dim oExcel As New cExcelClass
         oExcel.ExcelExportPath = sPath
         Assert.True(oExcel.SendDataToExcel(oData, 1, 1, cExcelClass.EnumExcelExportOptions.SaveOnly, False, False, True))
-        Assert.Equal(3.0, Cell(OpenWorkbook(sPath).GetSheetAt(0), 1, 1).NumericCellValue)
+        Dim oSheet As ISheet = OpenWorkbook(sPath).GetSheetAt(0)
+        Assert.Equal(3.0, Cell(oSheet, 1, 1).NumericCellValue)
+        Assert.Equal("0U", Cell(oSheet, 3, 1).StringCellValue)
+        Assert.Equal("@", Cell(oSheet, 3, 1).CellStyle.GetDataFormatString())
     End Sub
 
     <Fact>
