@@ -205,7 +205,7 @@ Partial Class frmLangMaint
         '
         'dlgOpen
         '
-        Me.dlgOpen.Filter = "Language Files (*.lang)|*.lang|All Files (*.*)|*.*"
+        Me.dlgOpen.Filter = "Language Files (*.LANG)|*.LANG;*.lang|All Files (*.*)|*.*"
         '
         'frmLangMaint
         '
