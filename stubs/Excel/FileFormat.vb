@@ -94,6 +94,9 @@ Partial Public Class Workbook
             oNewRow.ZeroHeight = oRow.ZeroHeight
             For Each oCell As ICell In oRow.Cells
                 CopyCell(oCell, oNewRow.CreateCell(oCell.ColumnIndex), oStyles)
+                If oCell.CellComment IsNot Nothing Then
+                    CType(oWorksheet.Cells(oRow.RowNum + 1, oCell.ColumnIndex + 1), Range).AddComment(oCell.CellComment.String.String)
+                End If
             Next
         Loop
         For i = 0 To oFrom.NumMergedRegions - 1
@@ -138,17 +141,6 @@ Partial Public Class Workbook
             oStyles.Add(oFrom.CellStyle.Index, StyleCopy(oFrom.CellStyle, oFrom.Sheet.Workbook))
         End If
         oTo.CellStyle = oStyles(oFrom.CellStyle.Index)
-        If oFrom.CellComment IsNot Nothing Then
-            Dim oHelper As ICreationHelper = oTo.Sheet.Workbook.GetCreationHelper()
-            Dim oAnchor As IClientAnchor = oHelper.CreateClientAnchor()
-            oAnchor.Col1 = oFrom.CellComment.ClientAnchor.Col1
-            oAnchor.Row1 = oFrom.CellComment.ClientAnchor.Row1
-            oAnchor.Col2 = oFrom.CellComment.ClientAnchor.Col2
-            oAnchor.Row2 = oFrom.CellComment.ClientAnchor.Row2
-            Dim oDrawing As IDrawing = If(oTo.Sheet.DrawingPatriarch, oTo.Sheet.CreateDrawingPatriarch())
-            oTo.CellComment = oDrawing.CreateCellComment(oAnchor)
-            oTo.CellComment.String = oHelper.CreateRichTextString(oFrom.CellComment.String.String)
-        End If
     End Sub
 
     ''' <summary>
