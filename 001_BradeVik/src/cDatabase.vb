@@ -431,8 +431,9 @@ Public Class cDatabase
     End Function
 
     Public Sub CloseConnection()
-      ' Only the connection matching the current DatabaseType is closed. The flag is cleared in
-      ' every case, so the next OpenConnection prepares a new connection.
+      ' Only the connection matching the current DatabaseType is closed. The flags are cleared in
+      ' every case, so the next OpenConnection prepares a new connection and a transaction still
+      ' pending ends with the connection.
       If muDataSourceType = DataSourceType.Access Then
         If Not moAccessConn Is Nothing Then
           If moAccessConn.State <> ConnectionState.Closed Then
@@ -448,6 +449,7 @@ Public Class cDatabase
 
       End If
       mbConnectionOpen = False
+      mbBeginTrans = False
     End Sub
 
     Private Function ValidateReqProperties() As Boolean

@@ -230,6 +230,12 @@ Public Class DatabaseTests
                 Assert.True(oDatabase.CommitTrans())
                 Assert.True(oDatabase.BeginTrans())
                 Assert.True(oDatabase.RollbackTrans())
+                ' closing ends a pending transaction: the reopened connection takes a new one
+                Assert.True(oDatabase.BeginTrans())
+                oDatabase.CloseConnection()
+                Assert.True(oDatabase.OpenConnection())
+                Assert.True(oDatabase.BeginTrans())
+                Assert.True(oDatabase.CommitTrans())
                 oDatabase.CloseConnection()
             End Sub)
     End Sub
