@@ -486,8 +486,8 @@ Public Class cDatabase
               msErrorMsg = GetLangString(6)
               bRetVal = False
             End If
-            ' The login is required only when neither SQLExpress nor TrustedConnection is set.
-            If bRetVal AndAlso Not mbSQLExpress AndAlso Not mbTrustedConn AndAlso msLoginId = "" Then
+            ' The SQL login is required only when neither SQLExpress nor TrustedConnection is set.
+            If bRetVal AndAlso Not mbSQLExpress AndAlso Not mbTrustedConn AndAlso msSQLLoginId = "" Then
               msErrorMsg = GetLangString(7)
               bRetVal = False
             End If

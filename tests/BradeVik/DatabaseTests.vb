@@ -56,6 +56,11 @@ Public Class DatabaseTests
                 Assert.False(oDatabase.OpenConnection())
                 Assert.Equal(LangText(7), oDatabase.ErrorMsg)
                 Assert.Null(oDatabase.SqlConnection)
+                ' the SQL login is the one the connection needs; LoginId (the program's user) is not
+                oDatabase.SQLLoginId = "sa"
+                oDatabase.SQLPassword = "sa"
+                Assert.True(oDatabase.OpenConnection(), oDatabase.ErrorMsg)
+                oDatabase.CloseConnection()
             End Sub)
     End Sub
 
