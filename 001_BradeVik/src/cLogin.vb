@@ -478,11 +478,11 @@ Public Class cLogin
                             bValid = False
                         End If
                     End If
-                    If (bDbConn = True) Then
-                        moDatabase.CloseConnection()
-                        bDbConn = False
-                    End If
 
+                End If
+                If (bDbConn = True) Then
+                    moDatabase.CloseConnection()
+                    bDbConn = False
                 End If
                 Return bValid
             Else

@@ -128,12 +128,13 @@ Public Class LoginTests
                 oLogin.UserId = "admin"
                 oLogin.UserPassword = "secret"
                 Assert.True(oLogin.LoginInToSystem())
-                oLogin.DataBase.CloseConnection()
+                ' the check closes the connection it opened
+                Assert.Null(oLogin.DataBase.SqlConnection)
 
                 oLogin.UserPassword = "Secret"
                 Assert.False(oLogin.LoginInToSystem())
                 Assert.Equal("Invalid Password.", oLogin.ErrorMessage.Trim())
-                oLogin.DataBase.CloseConnection()
+                Assert.Null(oLogin.DataBase.SqlConnection)
 
                 oLogin.UserId = "nobody"
                 Assert.False(oLogin.LoginInToSystem())
