@@ -214,6 +214,8 @@ Public Class frmLogin
     Private Sub chkRemPassword_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkRemPassword.CheckedChanged
         If chkRemPassword.Checked = True Then
             mbRememberPassword = True
+        Else
+            mbRememberPassword = False
         End If
     End Sub
 

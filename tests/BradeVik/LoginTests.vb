@@ -89,8 +89,21 @@ Public Class LoginTests
                 Dim sKept As String = File.ReadAllText(sConfigFile)
                 Try
                     Dim oLogin As BradeVik.cLogin = NewLogin("RememberPassword")
+                    Dim iShown As Integer = 0
+                    Dim sRetried As String = Nothing
                     oLogin.ShowRememberPassword = True
-                    Assert.True(WithDialogs(Sub(oForm) AcceptLogin(oForm, "secret", True), Function() oLogin.ShowLogin()))
+                    ' first the box is ticked, unticked again and a wrong password accepted: the
+                    ' declined password is not kept for the next try
+                    Assert.True(WithDialogs(Sub(oForm)
+                                                If oForm.Name <> "frmLogin" Then
+                                                    oForm.DialogResult = DialogResult.OK
+                                                    Return
+                                                End If
+                                                iShown += 1
+                                                If iShown = 1 Then Ctl(Of CheckBox)(oForm, "chkRemPassword").Checked = True Else sRetried = Ctl(Of TextBox)(oForm, "txtPassword").Text
+                                                AcceptLogin(oForm, If(iShown = 1, "wrong", "secret"), iShown > 1)
+                                            End Sub, Function() oLogin.ShowLogin()))
+                    Assert.Equal("", sRetried)
                     oLogin.DataBase.CloseConnection()
 
                     Dim oSettings As KeyValueConfigurationCollection = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).AppSettings.Settings
