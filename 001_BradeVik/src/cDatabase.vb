@@ -149,7 +149,7 @@ Public Class cDatabase
 
     Public ReadOnly Property AccessConnection() As OleDbConnection
       Get
-        If mbConnectionOpen Then
+        If mbConnectionOpen AndAlso Not moAccessConn Is Nothing Then
           If moAccessConn.State = ConnectionState.Open Then
             AccessConnection = moAccessConn
           Else
@@ -166,7 +166,7 @@ Public Class cDatabase
         ' Returns Nothing unless the flag is set and the SQL connection is actually open, so
         ' callers must check for Nothing.
         Dim oRetConnection As SqlConnection = Nothing
-        If mbConnectionOpen Then
+        If mbConnectionOpen AndAlso Not moSQLConnection Is Nothing Then
           If moSQLconnection.State = ConnectionState.Open Then
             SqlConnection = moSQLConnection
           Else
