@@ -179,11 +179,11 @@ Public Class cDatabase
 
     End Property
 
-    Public Property TimeOutSeconds() As Boolean
+    Public Property TimeOutSeconds() As Integer
       Get
         TimeOutSeconds = miTimeOutSeconds
       End Get
-      Set(ByVal Value As Boolean)
+      Set(ByVal Value As Integer)
         miTimeOutSeconds = Value
       End Set
     End Property
