@@ -346,6 +346,7 @@ Public Class cLogin
                                         If .optWindowsAuth.Checked Then
                                             WriteSettingToConfig(msKeyWindowsAuth, CStr(True))
                                         Else
+                                            WriteSettingToConfig(msKeyWindowsAuth, CStr(False))
                                             WriteSettingToConfig(msKeySqlServerAuth, CStr(True))
                                             WriteSettingToConfig(msKeySQLUserId, msSqlUserId)
                                             sEncSqlPassword = msSqlPassword
