@@ -641,15 +641,17 @@ Public Class cLogin
         Dim bReturn As Boolean
         Dim bSave As Boolean
         Dim sSqlQuery As String
+        Dim sEncPassword As String
 
         Try
-            EncryptPassword(msPassword)
+            sEncPassword = msPassword
+            EncryptPassword(sEncPassword)
 
             bSave = False
             bReturn = False
 
             If msUserId <> "" Then
-                sSqlQuery = "INSERT INTO [Users] VALUES('" & Replace(msUserId, "'", "''") & "','" & msPassword & "','" & Replace(msUserPermissions, "'", "''") & "')"
+                sSqlQuery = "INSERT INTO [Users] VALUES('" & Replace(msUserId, "'", "''") & "','" & sEncPassword & "','" & Replace(msUserPermissions, "'", "''") & "')"
                 If SetConnection() Then
                     bReturn = True
                     moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
