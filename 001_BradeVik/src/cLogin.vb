@@ -772,6 +772,7 @@ Public Class cLogin
                         sMsg = GetLangString(116) & " " & sConfigFile & " " & GetLangString(117)
                         MsgBox(sMsg, MsgBoxStyle.OkOnly, msCaption)
                         bReturn = False
+                        Exit Try
                     Else
                         bReturn = True
                     End If
