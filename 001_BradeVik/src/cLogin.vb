@@ -125,7 +125,7 @@ Public Class cLogin
 #Region "&Methods"
 
     Public Function ShowLogin() As Boolean
-        Dim objLogin As frmLogin
+        Dim objLogin As frmLogin = Nothing
         Dim bShowLogin As Boolean
         Dim bLogin As Boolean
         Dim iCount As Integer
@@ -135,7 +135,7 @@ Public Class cLogin
         Dim bExists As Boolean
         Dim bValue As Boolean
         Dim sConfigFile As String
-        Dim oImage As System.Drawing.Image
+        Dim oImage As System.Drawing.Image = Nothing
         Dim sValue As String
         Dim sAppPassword As String
         Dim sSqlPassword As String
@@ -380,6 +380,8 @@ Public Class cLogin
             moException.ShowMessage = True
             moException.HandleException(ex)
         Finally
+            If Not objLogin Is Nothing Then objLogin.Dispose()
+            If Not oImage Is Nothing Then oImage.Dispose()
             objLogin = Nothing
             ShowLogin = bLogin
         End Try
