@@ -656,10 +656,11 @@ Public Class cLogin
                 sSqlQuery = "INSERT INTO [Users] VALUES('" & Replace(msUserId, "'", "''") & "','" & sEncPassword & "','" & Replace(msUserPermissions, "'", "''") & "')"
                 If SetConnection() Then
                     bReturn = True
-                    moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
-                    bSave = True
-                    msErrorMsg = GetLangString(69)
-                    DisplayErrMsg(msErrorMsg)
+                    If Not moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery) Is Nothing Then
+                        bSave = True
+                        msErrorMsg = GetLangString(69)
+                        DisplayErrMsg(msErrorMsg)
+                    End If
                 End If
             End If
             If bReturn Then

@@ -161,14 +161,17 @@ Public Class LoginTests
             Sub()
                 Dim oLogin As BradeVik.cLogin = NewLogin("SavaUser")
                 Dim iMessages As Integer = 0
+                Dim fnSave As Func(Of Boolean) = Function() WithDialogs(Sub(oForm)
+                                                                            iMessages += 1
+                                                                            oForm.DialogResult = DialogResult.OK
+                                                                        End Sub, Function() oLogin.SavaUser())
 
                 oLogin.UserId = "clerk"
                 oLogin.UserPassword = "pw1"
                 oLogin.UserPermissions = "READ"
-                Assert.True(WithDialogs(Sub(oForm)
-                                            iMessages += 1
-                                            oForm.DialogResult = DialogResult.OK
-                                        End Sub, Function() oLogin.SavaUser()))
+                Assert.True(fnSave())
+                ' the user exists now: a second save fails and reports nothing
+                Assert.False(fnSave())
                 Assert.Equal(1, iMessages)
                 Assert.Equal("637#1428#1232", moServer.Run("SavaUser", "SELECT [Password] FROM [Users] WHERE [UserId] = 'clerk'"))
                 Assert.Equal("READ", moServer.Run("SavaUser", "SELECT [UserPermissions] FROM [Users] WHERE [UserId] = 'clerk'"))
