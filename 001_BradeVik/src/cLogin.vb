@@ -409,7 +409,7 @@ Public Class cLogin
             bReturn = False
             Dim sPass As String = GetExistingPassword(sUserId)
             DecryptPassword(sPass)
-            If StrComp(sPass, sOldPassword, CompareMethod.Text) = 0 Then
+            If StrComp(sPass, sOldPassword, CompareMethod.Binary) = 0 Then
                 If UpdateUserIdWithNewPassword(sUserId, sNewPassword) Then
                     bReturn = True
                     msErrorMsg = GetLangString(65)
@@ -729,8 +729,9 @@ Public Class cLogin
 
             If SetConnection() Then
                 bDbConn = True
-                moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
-                bReturn = True
+                If moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery) > 0 Then
+                    bReturn = True
+                End If
             End If
 
             If bDbConn Then

@@ -184,12 +184,16 @@ Public Class LoginTests
             Sub()
                 Dim oLogin As BradeVik.cLogin = NewLogin("ModifyPassword")
                 Dim iMessages As Integer = 0
+                Dim fnModify As Func(Of String, String, Boolean) = Function(sUserId, sOld) WithDialogs(Sub(oForm)
+                                                                                                          iMessages += 1
+                                                                                                          oForm.DialogResult = DialogResult.OK
+                                                                                                      End Sub, Function() oLogin.ModifyPassword(sUserId, sOld, "new1"))
 
-                Assert.False(oLogin.ModifyPassword("admin", "wrong", "new1"))
-                Assert.True(WithDialogs(Sub(oForm)
-                                            iMessages += 1
-                                            oForm.DialogResult = DialogResult.OK
-                                        End Sub, Function() oLogin.ModifyPassword("admin", "secret", "new1")))
+                Assert.False(fnModify("admin", "wrong"))
+                ' the old password counts with its case, and only a stored user is changed
+                Assert.False(fnModify("admin", "SECRET"))
+                Assert.False(fnModify("nobody", ""))
+                Assert.True(fnModify("admin", "secret"))
                 Assert.Equal(1, iMessages)
                 Dim sStored As String = oLogin.GetExistingPassword("admin")
                 oLogin.DecryptPassword(sStored)
