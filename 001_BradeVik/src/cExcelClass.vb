@@ -184,8 +184,8 @@ Public Class cExcelClass
     End Function
 
     ''' <summary>
-    ''' Releases the COM objects from the innermost (worksheet) up to the application.
-    ''' ReleaseObject sets each field to Nothing.
+    ''' Closes the workbook without saving, quits Excel and releases the COM objects from the
+    ''' innermost (worksheet) up to the application. ReleaseObject sets each field to Nothing.
     ''' </summary>
     Sub EndExcel()
         Try
@@ -199,12 +199,14 @@ Public Class cExcelClass
                     ReleaseObject(moWorksheets)
                 End If
                 If (Not moWorkBook Is Nothing) Then
+                    moWorkBook.Close()
                     ReleaseObject(moWorkBook)
                 End If
                 If (Not moWorkBooks Is Nothing) Then
                     ReleaseObject(moWorkBooks)
                 End If
                 If (Not moExcelApp Is Nothing) Then
+                    moExcelApp.Quit()
                     ReleaseObject(moExcelApp)
                 End If
                 ' Cleared so that the next InitExcel creates a new instance instead of using

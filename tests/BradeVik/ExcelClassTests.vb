@@ -81,9 +81,12 @@ Public Class ExcelClassTests
         oSecond.Columns.Add("Qty", GetType(Integer))
         oSecond.Columns.Add("Price", GetType(Integer))
         oSecond.Rows.Add(3, 7)
-        Dim oExcel As New cExcelClass
+        Dim oExcel As cExcelClass = NewExcel()
+        Dim oApp = oExcel.XlsApp
         oExcel.ExcelExportPath = sPath
         Assert.True(oExcel.SendDataToExcel(oData, 3, 2, cExcelClass.EnumExcelExportOptions.SaveOnly, True, True, True))
+        ' Saved only, so Excel has quit: no workbook is left open to give an active sheet.
+        Assert.ThrowsAny(Of Exception)(Function() oApp.ActiveSheet)
 
         Dim oSheet As ISheet = OpenWorkbook(sPath).GetSheetAt(0)
         Assert.Equal("Code     ", Cell(oSheet, 3, 2).StringCellValue)
