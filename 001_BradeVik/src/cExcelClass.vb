@@ -982,6 +982,13 @@ Public Class cExcelClass
         Catch ex As Exception
             FastImport = False
             msErrorMsg = GetLangString(121)
+            ' A failure before the close above leaves the file open and Excel running.
+            If (Not oWorkBook Is Nothing) Then
+                oWorkBook.Close()
+            End If
+            If (Not oExcel Is Nothing) Then
+                oExcel.Quit()
+            End If
 
 
             If moException.WriteToLog Then
