@@ -1188,7 +1188,7 @@ Public Class cExcelClass
 
     Public WriteOnly Property PageHeaderFontName() As System.String
         Set(ByVal Value As String)
-            msPageFooterFont = Value
+            msPageHeaderFont = Value
         End Set
     End Property
     Public WriteOnly Property PageHeaderFontBold() As Global.System.Drawing.FontStyle
