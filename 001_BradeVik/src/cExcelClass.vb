@@ -184,8 +184,8 @@ Public Class cExcelClass
     End Function
 
     ''' <summary>
-    ''' Releases the COM objects from the innermost (worksheet) up to the application.
-    ''' ReleaseObject sets each field to Nothing.
+    ''' Closes the workbook without saving, quits Excel and releases the COM objects from the
+    ''' innermost (worksheet) up to the application. ReleaseObject sets each field to Nothing.
     ''' </summary>
     Sub EndExcel()
         Try
@@ -199,12 +199,14 @@ Public Class cExcelClass
                     ReleaseObject(moWorksheets)
                 End If
                 If (Not moWorkBook Is Nothing) Then
+                    moWorkBook.Close()
                     ReleaseObject(moWorkBook)
                 End If
                 If (Not moWorkBooks Is Nothing) Then
                     ReleaseObject(moWorkBooks)
                 End If
                 If (Not moExcelApp Is Nothing) Then
+                    moExcelApp.Quit()
                     ReleaseObject(moExcelApp)
                 End If
                 ' Cleared so that the next InitExcel creates a new instance instead of using
@@ -980,6 +982,13 @@ Public Class cExcelClass
         Catch ex As Exception
             FastImport = False
             msErrorMsg = GetLangString(121)
+            ' A failure before the close above leaves the file open and Excel running.
+            If (Not oWorkBook Is Nothing) Then
+                oWorkBook.Close()
+            End If
+            If (Not oExcel Is Nothing) Then
+                oExcel.Quit()
+            End If
 
 
             If moException.WriteToLog Then
@@ -1179,7 +1188,7 @@ Public Class cExcelClass
 
     Public WriteOnly Property PageHeaderFontName() As System.String
         Set(ByVal Value As String)
-            msPageFooterFont = Value
+            msPageHeaderFont = Value
         End Set
     End Property
     Public WriteOnly Property PageHeaderFontBold() As Global.System.Drawing.FontStyle
