@@ -205,11 +205,13 @@ Public Class cLookup
     Default Public WriteOnly Property HiddenColumnName(ByVal iHiddenColIndex As Integer) As String
         Set(ByVal Value As String)
             If ValidateIndex(iHiddenColIndex) Then
-                ' Every accepted write adds one slot, which starts as Nothing. That new slot
-                ' becomes the spare at the end.
+                ' A write to the spare slot adds one slot, which starts as Nothing. That new slot
+                ' becomes the spare at the end. A write to a used index replaces its name.
                 msHidddenColumnName(iHiddenColIndex) = Value.Trim
-                miHiddenColIndex = miHiddenColIndex + 1
-                ReDim Preserve msHidddenColumnName(miHiddenColIndex)
+                If iHiddenColIndex = miHiddenColIndex Then
+                    miHiddenColIndex = miHiddenColIndex + 1
+                    ReDim Preserve msHidddenColumnName(miHiddenColIndex)
+                End If
             End If
 
         End Set

@@ -106,12 +106,14 @@ Public Class LookupTests
     End Sub
 
     ''' <summary>
-    ''' Index 5 and -1 are refused (only 0 to the count of names so far is taken), the name is
-    ''' trimmed, and a name the table lacks is not passed on.
+    ''' Index 5 and -1 are refused (only 0 to the count of names so far is taken), a name given
+    ''' again for an index replaces the one before, the name is trimmed, and a name the table lacks
+    ''' is not passed on.
     ''' </summary>
     <Fact>
     Public Sub HiddenColumnNameFollowsItsIndexRules()
         Dim oLookup As New cLookup With {.Caption = "People", .DataSet = People()}
+        oLookup.HiddenColumnName(0) = "Name"
         oLookup.HiddenColumnName(0) = "Code"
         oLookup.HiddenColumnName(5) = "Name"
         oLookup.HiddenColumnName(-1) = "Name"
