@@ -230,8 +230,6 @@ Public Class cLookup
             With moFrmLookup
 
 
-                AddHandler moFrmLookup.IndexChanged, AddressOf moFrmLookup_IndexChanged
-
                 ' In VB, Nothing = "" is True, so a caption that was never set also fails here.
                 If msCaption = "" Then
                     msErrorMsg = GetLangString(71)
@@ -323,6 +321,7 @@ Public Class cLookup
 
             ' The form is released after one use. Calling ShowLookup again on this instance fails
             ' inside the Try and returns False.
+            moFrmLookup.Dispose()
             moFrmLookup = Nothing
 
         Catch ex As Exception

@@ -82,8 +82,8 @@ Public Class LookupTests
                 oForm.btnOK.PerformClick()
             End Sub)
 
-        Assert.Contains("0 Fruit", oRaised)
-        Assert.Contains("1 Vegetables", oRaised)
+        ' once each
+        Assert.Equal(New String() {"0 Fruit", "1 Vegetables"}, oRaised)
         Assert.Equal("Bean", oLookup.SelectedDataSet.Tables(0).Rows(0)("Name"))
     End Sub
 
