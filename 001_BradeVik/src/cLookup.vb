@@ -258,11 +258,11 @@ Public Class cLookup
                 If Not ShowLookup Then Exit Function
 
                 If mbShowComboBox Then
-                    .SaveMenu = False
-                    .FilterMenu = False
-                    .ArchiveMenu = False
-                    .HelpMenu = False
-                    .AllowMultiSelect = False
+                    mbSaveMenu = False
+                    mbFilterMenu = False
+                    mbArchiveMenu = False
+                    mbHelpMenu = False
+                    mbAllowMultiSelect = False
                 End If
 
                 If ShowLookup Then

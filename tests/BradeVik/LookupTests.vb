@@ -87,6 +87,19 @@ Public Class LookupTests
         Assert.Equal("Bean", oLookup.SelectedDataSet.Tables(0).Rows(0)("Name"))
     End Sub
 
+    ''' <summary>
+    ''' Combo box mode turns multi-select off, though AllowMultiSelect is True by default.
+    ''' </summary>
+    <Fact>
+    Public Sub ComboBoxModeAllowsNoMultiSelect()
+        Dim oCombo As New ComboBox
+        oCombo.Items.Add("Fruit")
+        Dim oLookup As New cLookup With {.Caption = "Food", .ShowComboBox = True, .LookupComboBox = oCombo}
+        DriveModal(Of frmLookup)(
+            Sub() Assert.True(oLookup.ShowLookup()),
+            Sub(oForm) Assert.False(oForm.grdLookup.MultiSelect))
+    End Sub
+
     <Fact>
     Public Sub ShowLookupWithoutItsInputsFails()
         Dim oCases As New List(Of cLookup) From {
