@@ -111,7 +111,7 @@ Public Class cSearch
                 End If
             Next
 
-            If msFilterExpression IsNot Nothing Then
+            If msFilterExpression <> "" Then
                 moDataRowFound = moDataTable.Select(msFilterExpression)
 
                 If moDataRowFound.Length <> 0 Then
@@ -157,6 +157,9 @@ Public Class cSearch
                     mbNext = False
                     mbSearchFound = False
                 End If
+            Else
+                'Nothing to search for.
+                mbNext = False
             End If
 
         Catch oException As Exception
@@ -167,9 +170,9 @@ Public Class cSearch
 
     ''' <summary>
     ''' Builds msFilterExpression in DataTable.Select syntax from the column type. An empty search
-    ''' string, an unparsable date or any other type (Decimal, Boolean, ...) leaves it as "".
-    ''' Numbers go in unquoted. Strings become a substring match: searching O'Neil on column Name
-    ''' gives [Name] Like '%O''Neil%'.
+    ''' string, text that is no number for a number column, an unparsable date or any other type
+    ''' (Decimal, Boolean, ...) leaves it as "". Numbers go in unquoted. Strings become a substring
+    ''' match: searching O'Neil on column Name gives [Name] Like '%O''Neil%'.
     ''' </summary>
     Private Sub SelectDataType(ByVal sSearchString As String, ByVal sDataType As String)
 
@@ -178,7 +181,9 @@ Public Class cSearch
             If sSearchString <> "" Then
                 Select Case (sDataType)
                     Case "Int16", "Int32", "Int64", "Single", "Double"
-                        msFilterExpression = "[" & msSourceSortedColumn & "] = " & sSearchString & ""
+                        If IsNumeric(sSearchString) Then
+                            msFilterExpression = "[" & msSourceSortedColumn & "] = " & sSearchString & ""
+                        End If
                     Case "String"
                         ' Doubling single quotes keeps an apostrophe from ending the literal.
                         msFilterExpression = "[" & msSourceSortedColumn & "] Like '%" & Replace(sSearchString, "'", "''") & "%'"

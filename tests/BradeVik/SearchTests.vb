@@ -42,6 +42,10 @@ Public Class SearchTests
                    Find(oForm, "Zoe")
                    Assert.Empty(oGrid.SelectedRows)
                    Assert.False(oForm.tlsBtnFindNext.Enabled)
+                   ' an empty search finds nothing
+                   Find(oForm, "")
+                   Assert.Empty(oGrid.SelectedRows)
+                   Assert.False(oForm.tlsBtnFindNext.Enabled)
                End Sub)
     End Sub
 
