@@ -171,8 +171,9 @@ Public Class cSearch
     ''' <summary>
     ''' Builds msFilterExpression in DataTable.Select syntax from the column type. An empty search
     ''' string, text that is no number for a number column, an unparsable date or any other type
-    ''' (Decimal, Boolean, ...) leaves it as "". Numbers go in unquoted. Strings become a substring
-    ''' match: searching O'Neil on column Name gives [Name] Like '%O''Neil%'.
+    ''' (Decimal, Boolean, ...) leaves it as "". Numbers go in unquoted. A date is read in the
+    ''' current culture, as IsDate reads it, and written in the invariant form Select reads. Strings
+    ''' become a substring match: searching O'Neil on column Name gives [Name] Like '%O''Neil%'.
     ''' </summary>
     Private Sub SelectDataType(ByVal sSearchString As String, ByVal sDataType As String)
 
@@ -189,7 +190,7 @@ Public Class cSearch
                         msFilterExpression = "[" & msSourceSortedColumn & "] Like '%" & Replace(sSearchString, "'", "''") & "%'"
                     Case "DateTime"
                         If IsDate(sSearchString) Then
-                            msFilterExpression = "[" & msSourceSortedColumn & "] = #" & sSearchString & "#"
+                            msFilterExpression = "[" & msSourceSortedColumn & "] = #" & CDate(sSearchString).ToString(Globalization.CultureInfo.InvariantCulture) & "#"
                         End If
                 End Select
 

@@ -65,6 +65,16 @@ Public Class SearchTests
                    oForm.tlsBtnFindNext.PerformClick()
                    Assert.Equal(3, oGrid.CurrentCell.RowIndex)
                    Assert.False(oForm.tlsBtnFindNext.Enabled)
+
+                   ' a date as the user's day-first culture writes it: 3 February 2001
+                   Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+                   Try
+                       Find(oForm, "03/02/2001")
+                   Finally
+                       Threading.Thread.CurrentThread.CurrentCulture = oCulture
+                   End Try
+                   Assert.Equal(2, oGrid.CurrentCell.RowIndex)
                End Sub)
     End Sub
 End Class
