@@ -96,7 +96,7 @@ Public Class cSearch
             loBindingManagerBase.Refresh()
 
             'Deselect grid current row.
-            moSourceGrid.Rows(liGridLoopCounter).Selected = False
+            If moSourceGrid.CurrentRow IsNot Nothing Then moSourceGrid.CurrentRow.Selected = False
 
             moDataRowFound = Nothing
 
@@ -219,7 +219,7 @@ Public Class cSearch
 
             ' miGridLastRowIndex holds one past the last hit, so the previously selected row is at
             ' miGridLastRowIndex - 1.
-            If miGridLastRowIndex <> 0 And miGridLastRowIndex <> 1 Then 'If the row found is only 1 row then check for records above the selected row. 
+            If miGridLastRowIndex <> 0 Then 'A row was found before, so deselect that row.
                 'When search/Find next is pressed first deselect the previously selected row. 
                 'i.e. Selected deslect last selected row. When the current selected row is disselected then search for other records.
                 moSourceGrid.Rows(miGridLastRowIndex - 1).Selected = False
