@@ -130,8 +130,8 @@ Public Class cView
     End Property
 
     ''' <summary>
-    ''' Does nothing when no data set is set. Otherwise it passes every setting to frmLookup and
-    ''' shows it modally.
+    ''' Does nothing and returns False when no data set is set. Otherwise it passes every setting to
+    ''' frmLookup, shows it modally and returns True once it is closed.
     ''' </summary>
     Public Overloads Function ShowView() As Boolean
 
@@ -168,6 +168,8 @@ Public Class cView
 
                     .StartPosition = FormStartPosition.CenterScreen
                     .ShowDialog()
+                    .Dispose()
+                    ShowView = True
                 End With
             End If
         Catch oException As Exception
