@@ -205,11 +205,13 @@ Public Class cLookup
     Default Public WriteOnly Property HiddenColumnName(ByVal iHiddenColIndex As Integer) As String
         Set(ByVal Value As String)
             If ValidateIndex(iHiddenColIndex) Then
-                ' Every accepted write adds one slot, which starts as Nothing. That new slot
-                ' becomes the spare at the end.
+                ' A write to the spare slot adds one slot, which starts as Nothing. That new slot
+                ' becomes the spare at the end. A write to a used index replaces its name.
                 msHidddenColumnName(iHiddenColIndex) = Value.Trim
-                miHiddenColIndex = miHiddenColIndex + 1
-                ReDim Preserve msHidddenColumnName(miHiddenColIndex)
+                If iHiddenColIndex = miHiddenColIndex Then
+                    miHiddenColIndex = miHiddenColIndex + 1
+                    ReDim Preserve msHidddenColumnName(miHiddenColIndex)
+                End If
             End If
 
         End Set
@@ -227,8 +229,6 @@ Public Class cLookup
 
             With moFrmLookup
 
-
-                AddHandler moFrmLookup.IndexChanged, AddressOf moFrmLookup_IndexChanged
 
                 ' In VB, Nothing = "" is True, so a caption that was never set also fails here.
                 If msCaption = "" Then
@@ -258,11 +258,11 @@ Public Class cLookup
                 If Not ShowLookup Then Exit Function
 
                 If mbShowComboBox Then
-                    .SaveMenu = False
-                    .FilterMenu = False
-                    .ArchiveMenu = False
-                    .HelpMenu = False
-                    .AllowMultiSelect = False
+                    mbSaveMenu = False
+                    mbFilterMenu = False
+                    mbArchiveMenu = False
+                    mbHelpMenu = False
+                    mbAllowMultiSelect = False
                 End If
 
                 If ShowLookup Then
@@ -321,6 +321,7 @@ Public Class cLookup
 
             ' The form is released after one use. Calling ShowLookup again on this instance fails
             ' inside the Try and returns False.
+            moFrmLookup.Dispose()
             moFrmLookup = Nothing
 
         Catch ex As Exception

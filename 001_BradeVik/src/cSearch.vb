@@ -96,7 +96,7 @@ Public Class cSearch
             loBindingManagerBase.Refresh()
 
             'Deselect grid current row.
-            moSourceGrid.Rows(liGridLoopCounter).Selected = False
+            If moSourceGrid.CurrentRow IsNot Nothing Then moSourceGrid.CurrentRow.Selected = False
 
             moDataRowFound = Nothing
 
@@ -111,7 +111,7 @@ Public Class cSearch
                 End If
             Next
 
-            If msFilterExpression IsNot Nothing Then
+            If msFilterExpression <> "" Then
                 moDataRowFound = moDataTable.Select(msFilterExpression)
 
                 If moDataRowFound.Length <> 0 Then
@@ -157,6 +157,9 @@ Public Class cSearch
                     mbNext = False
                     mbSearchFound = False
                 End If
+            Else
+                'Nothing to search for.
+                mbNext = False
             End If
 
         Catch oException As Exception
@@ -167,9 +170,10 @@ Public Class cSearch
 
     ''' <summary>
     ''' Builds msFilterExpression in DataTable.Select syntax from the column type. An empty search
-    ''' string, an unparsable date or any other type (Decimal, Boolean, ...) leaves it as "".
-    ''' Numbers go in unquoted. Strings become a substring match: searching O'Neil on column Name
-    ''' gives [Name] Like '%O''Neil%'.
+    ''' string, text that is no number for a number column, an unparsable date or any other type
+    ''' (Decimal, Boolean, ...) leaves it as "". Numbers go in unquoted. A date is read in the
+    ''' current culture, as IsDate reads it, and written in the invariant form Select reads. Strings
+    ''' become a substring match: searching O'Neil on column Name gives [Name] Like '%O''Neil%'.
     ''' </summary>
     Private Sub SelectDataType(ByVal sSearchString As String, ByVal sDataType As String)
 
@@ -178,13 +182,15 @@ Public Class cSearch
             If sSearchString <> "" Then
                 Select Case (sDataType)
                     Case "Int16", "Int32", "Int64", "Single", "Double"
-                        msFilterExpression = "[" & msSourceSortedColumn & "] = " & sSearchString & ""
+                        If IsNumeric(sSearchString) Then
+                            msFilterExpression = "[" & msSourceSortedColumn & "] = " & sSearchString & ""
+                        End If
                     Case "String"
                         ' Doubling single quotes keeps an apostrophe from ending the literal.
                         msFilterExpression = "[" & msSourceSortedColumn & "] Like '%" & Replace(sSearchString, "'", "''") & "%'"
                     Case "DateTime"
                         If IsDate(sSearchString) Then
-                            msFilterExpression = "[" & msSourceSortedColumn & "] = #" & sSearchString & "#"
+                            msFilterExpression = "[" & msSourceSortedColumn & "] = #" & CDate(sSearchString).ToString(Globalization.CultureInfo.InvariantCulture) & "#"
                         End If
                 End Select
 
@@ -213,7 +219,7 @@ Public Class cSearch
 
             ' miGridLastRowIndex holds one past the last hit, so the previously selected row is at
             ' miGridLastRowIndex - 1.
-            If miGridLastRowIndex <> 0 And miGridLastRowIndex <> 1 Then 'If the row found is only 1 row then check for records above the selected row. 
+            If miGridLastRowIndex <> 0 Then 'A row was found before, so deselect that row.
                 'When search/Find next is pressed first deselect the previously selected row. 
                 'i.e. Selected deslect last selected row. When the current selected row is disselected then search for other records.
                 moSourceGrid.Rows(miGridLastRowIndex - 1).Selected = False

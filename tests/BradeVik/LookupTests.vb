@@ -82,9 +82,22 @@ Public Class LookupTests
                 oForm.btnOK.PerformClick()
             End Sub)
 
-        Assert.Contains("0 Fruit", oRaised)
-        Assert.Contains("1 Vegetables", oRaised)
+        ' once each
+        Assert.Equal(New String() {"0 Fruit", "1 Vegetables"}, oRaised)
         Assert.Equal("Bean", oLookup.SelectedDataSet.Tables(0).Rows(0)("Name"))
+    End Sub
+
+    ''' <summary>
+    ''' Combo box mode turns multi-select off, though AllowMultiSelect is True by default.
+    ''' </summary>
+    <Fact>
+    Public Sub ComboBoxModeAllowsNoMultiSelect()
+        Dim oCombo As New ComboBox
+        oCombo.Items.Add("Fruit")
+        Dim oLookup As New cLookup With {.Caption = "Food", .ShowComboBox = True, .LookupComboBox = oCombo}
+        DriveModal(Of frmLookup)(
+            Sub() Assert.True(oLookup.ShowLookup()),
+            Sub(oForm) Assert.False(oForm.grdLookup.MultiSelect))
     End Sub
 
     <Fact>
@@ -106,12 +119,14 @@ Public Class LookupTests
     End Sub
 
     ''' <summary>
-    ''' Index 5 and -1 are refused (only 0 to the count of names so far is taken), the name is
-    ''' trimmed, and a name the table lacks is not passed on.
+    ''' Index 5 and -1 are refused (only 0 to the count of names so far is taken), a name given
+    ''' again for an index replaces the one before, the name is trimmed, and a name the table lacks
+    ''' is not passed on.
     ''' </summary>
     <Fact>
     Public Sub HiddenColumnNameFollowsItsIndexRules()
         Dim oLookup As New cLookup With {.Caption = "People", .DataSet = People()}
+        oLookup.HiddenColumnName(0) = "Name"
         oLookup.HiddenColumnName(0) = "Code"
         oLookup.HiddenColumnName(5) = "Name"
         oLookup.HiddenColumnName(-1) = "Name"
