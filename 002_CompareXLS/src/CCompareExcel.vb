@@ -282,10 +282,14 @@ Public Class CCompareExcel
 
                     RaiseEvent HandleCompareStatus("Stopping XLS comparison", 0, 0)
 
-                    Marshal.ReleaseComObject(oExcelSheet1)
-                    oExcelSheet1 = Nothing
-                    Marshal.ReleaseComObject(oExcelSheet2)
-                    oExcelSheet1 = Nothing
+                    ' The sheets stay Nothing when no pair was compared (an empty table, or an
+                    ' empty name in the first row).
+                    If oExcelSheet1 IsNot Nothing Then
+                        Marshal.ReleaseComObject(oExcelSheet1)
+                        oExcelSheet1 = Nothing
+                        Marshal.ReleaseComObject(oExcelSheet2)
+                        oExcelSheet1 = Nothing
+                    End If
 
                     mobjExcel1.Quit()
 
@@ -300,7 +304,7 @@ Public Class CCompareExcel
                 End If
 
                 ' The report is saved and closed only after every pair. An exception earlier in
-                ' this Try goes straight to the Catch, and the report is neither saved nor closed.
+                ' this Try goes straight to the Catch, and the report is not saved.
                 Call CloseReportExcel()
 
                 bRetVal = True
@@ -308,6 +312,23 @@ Public Class CCompareExcel
 
         Catch exp As Exception
             mocException.HandleException(exp)
+            ' The instances still open are quit and released as on success, so no Excel stays
+            ' running. The report instance has alerts off, so its unsaved report is discarded.
+            If mobjExcel1 IsNot Nothing Then
+                mobjExcel1.Quit()
+                Marshal.ReleaseComObject(mobjExcel1)
+                mobjExcel1 = Nothing
+            End If
+            If mobjExcel2 IsNot Nothing Then
+                mobjExcel2.Quit()
+                Marshal.ReleaseComObject(mobjExcel2)
+                mobjExcel2 = Nothing
+            End If
+            If mobjReportExcel IsNot Nothing Then
+                mobjReportExcel.Quit()
+                Marshal.ReleaseComObject(mobjReportExcel)
+                mobjReportExcel = Nothing
+            End If
         End Try
         Return (bRetVal)
 
@@ -1582,6 +1603,12 @@ Public Class CCompareExcel
             GC.Collect()
         Catch exp As Exception
             mocException.HandleException(exp)
+            ' A failed save or close still quits the hidden report instance, as success does.
+            If mobjReportExcel IsNot Nothing Then
+                mobjReportExcel.Quit()
+                Marshal.ReleaseComObject(mobjReportExcel)
+                mobjReportExcel = Nothing
+            End If
         End Try
     End Sub
 

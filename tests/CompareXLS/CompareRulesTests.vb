@@ -85,6 +85,31 @@ Public Class CompareRulesTests
     End Sub
 
     <Fact>
+    Public Sub EmptyPairTable_StillSavesTheReport()
+        SetOptions(msFolder)
+        Compare(Book("a.xls", {Cells("a")}), Book("b.xls", {Cells("a")}))
+
+        Assert.Empty(ReportLines(msFolder))
+    End Sub
+
+    <Fact>
+    Public Sub MissingSheet_FailsAndQuitsTheExcelInstances()
+        SetOptions(msFolder)
+        Dim ocCompare As New CCompareExcel
+        Dim oPairs As New DataTable
+        oPairs.Columns.Add("SourceSheet", GetType(String))
+        oPairs.Columns.Add("CompareSheetWith", GetType(String))
+        oPairs.Rows.Add("S", "Missing")
+        ocCompare.FirstExcelFilePath = Book("a.xls", {Cells("a")})
+        ocCompare.SecondExcelFilePath = Book("b.xls", {Cells("a")})
+        ocCompare.SheetNamesToCompare = oPairs
+
+        Assert.False(ocCompare.StartComparing())
+        Assert.Null(ocCompare.ExcelObject_FirstExcelFile)
+        Assert.Null(ocCompare.ExcelObject_SecondtExcelFile)
+    End Sub
+
+    <Fact>
     Public Sub Fonts_AreComparedPropertyByProperty()
         SetOptions(msFolder, Sub(s) s.CompareFonts = True)
         Dim oRow As Object() = Cells("a", "b", "c", "d", "e", "f", "gg")
