@@ -207,10 +207,10 @@ Public Class CCompareExcel
                         ' title and headings overwrite this pair's, so a pair with no differences
                         ' leaves no block. Example: the first pair's title and headings sit on
                         ' rows 5 and 6 and data starts at row 7. With no differences the row goes
-                        ' back to 4, and the next pair writes its rows 5 and 6 over them. Only
-                        ' CompareCells raises miNoOfDifferences, so rows written for new rows,
-                        ' missing cells or blank sheets do not stop this step.
-                        If miNoOfDifferences = 0 Then
+                        ' back to 4, and the next pair writes its rows 5 and 6 over them. Every
+                        ' report row of the pair, also for new rows, missing cells or blank
+                        ' sheets, raises miNextSrNo from 1, so only a pair without rows steps back.
+                        If miNextSrNo = 1 Then
                             miCurrReportRow = miCurrReportRow - 3
                         End If
                         Try
@@ -255,7 +255,7 @@ Public Class CCompareExcel
                             oExcelSheet2 = oWorkBook2.Sheets(mtblSheetNamesToCompare.Rows(i).Item(1).ToString())
                             Call CompareSheets(oExcelSheet1, oExcelSheet2)
 
-                            If miNoOfDifferences = 0 Then
+                            If miNextSrNo = 1 Then
                                 miCurrReportRow = miCurrReportRow - 3
                             End If
                             Try

@@ -66,12 +66,15 @@ Public Class CompareRulesTests
         SetOptions(msFolder)
         Dim sFile1 As String = Book("a.xls", {Cells("a", "b"), Cells("c", "d")})
         Dim sFile2 As String = Book("b.xls", {Cells("a", "b", "e"), Cells("c", "d"), Cells("f"), Cells("g")})
-        Compare(sFile1, sFile2, "S", "S")
+        ' Twice: the next pair's block must not overwrite the first pair's rows.
+        Compare(sFile1, sFile2, "S", "S", "S", "S")
 
-        Assert.Equal({"1|1|3|||Cell Not in S", _
-                      "2|2|3|||Cell Not in S", _
-                      "3|3||||New Row in S", _
-                      "4|4||||New Row in S"}, ReportLines(msFolder).ToArray())
+        Dim sLines As New List(Of String)({"1|1|3|||Cell Not in S", _
+                                           "2|2|3|||Cell Not in S", _
+                                           "3|3||||New Row in S", _
+                                           "4|4||||New Row in S"})
+        sLines.AddRange(sLines.ToArray())
+        Assert.Equal(sLines, ReportLines(msFolder))
     End Sub
 
     <Fact>
