@@ -617,16 +617,16 @@ Public Class CCompareExcel
                     End If
 
                     ' A row is hidden in both sheets only when no difference cleared
-                    ' bMatchingRowCol. The row number is a sheet row, i + 1, not an offset inside
-                    ' UsedRange. A failure to hide is ignored.
+                    ' bMatchingRowCol. i is an offset inside each UsedRange, so the rows are taken
+                    ' from the used ranges. A failure to hide is ignored.
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
                             If 2 > 1 Then
-                                oRange = oExcelSheet1.Rows(i + 1)
+                                oRange = oRng1.Rows(i + 1)
                                 oRange.EntireRow.Hidden = True
 
 
-                                oRange = oExcelSheet2.Rows(i + 1)
+                                oRange = oRng2.Rows(i + 1)
                                 oRange.EntireRow.Hidden = True
                             End If
                         Catch exp As Exception
@@ -662,10 +662,10 @@ Public Class CCompareExcel
                             If 2 > 1 Then
 
 
-                                oRange = oExcelSheet1.Rows(i + 1)
+                                oRange = oRng1.Rows(i + 1)
                                 oRange.EntireRow.Hidden = True
 
-                                oRange = oExcelSheet2.Rows(i + 1)
+                                oRange = oRng2.Rows(i + 1)
                                 oRange.EntireRow.Hidden = True
                             End If
                         Catch exp As Exception
@@ -826,16 +826,17 @@ Public Class CCompareExcel
                     End If
 
                     ' A column is hidden in both sheets only when every compared cell matched.
-                    ' Blank columns skipped above count as matching.
+                    ' Blank columns skipped above count as matching. j is an offset inside each
+                    ' UsedRange, so the columns are taken from the used ranges.
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
                             If 2 > 1 Then
 
 
-                                oRange = oExcelSheet1.Columns(j + 1)
+                                oRange = oRng1.Columns(j + 1)
                                 oRange.EntireColumn.Hidden = True
 
-                                oRange = oExcelSheet2.Columns(j + 1)
+                                oRange = oRng2.Columns(j + 1)
                                 oRange.EntireColumn.Hidden = True
                             End If
                         Catch exp As Exception
@@ -870,10 +871,10 @@ Public Class CCompareExcel
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
 
-                            oRange = oExcelSheet1.Columns(j + 1)
+                            oRange = oRng1.Columns(j + 1)
                             oRange.EntireColumn.Hidden = True
 
-                            oRange = oExcelSheet2.Columns(j + 1)
+                            oRange = oRng2.Columns(j + 1)
                             oRange.EntireColumn.Hidden = True
 
                         Catch exp As Exception

@@ -203,13 +203,14 @@ Public Class CompareRulesTests
     <Fact>
     Public Sub HideMatchingRows_HidesThemInBothFiles()
         SetOptions(msFolder, Sub(s) s.HideMatchingRowCol = True)
-        Dim sFile1 As String = Book("a.xls", {Cells("x"), Cells("y"), Cells("z")})
-        Dim sFile2 As String = Book("b.xls", {Cells("x"), Cells("changed"), Cells("z")})
+        ' The data start on row 2.
+        Dim sFile1 As String = Book("a.xls", {Cells(), Cells("x"), Cells("y"), Cells("z")})
+        Dim sFile2 As String = Book("b.xls", {Cells(), Cells("x"), Cells("changed"), Cells("z")})
         Compare(sFile1, sFile2, "S", "S")
 
         For Each sFile As String In {sFile1, sFile2}
             Dim oSheet As ISheet = OpenWorkbook(sFile).GetSheet("S")
-            Assert.Equal({True, False, True}, {oSheet.GetRow(0).ZeroHeight, oSheet.GetRow(1).ZeroHeight, oSheet.GetRow(2).ZeroHeight})
+            Assert.Equal({False, True, False, True}, {oSheet.GetRow(0).ZeroHeight, oSheet.GetRow(1).ZeroHeight, oSheet.GetRow(2).ZeroHeight, oSheet.GetRow(3).ZeroHeight})
         Next
     End Sub
 
@@ -219,14 +220,15 @@ Public Class CompareRulesTests
                                  s.CompareRowWise = False
                                  s.HideMatchingRowCol = True
                              End Sub)
-        Dim sFile1 As String = Book("a.xls", {Cells("a", "b", "c"), Cells(1, 2, 3)})
-        Dim sFile2 As String = Book("b.xls", {Cells("a", "x", "c"), Cells(1, 2, 3)})
+        ' The data start in column B.
+        Dim sFile1 As String = Book("a.xls", {Cells(Nothing, "a", "b", "c"), Cells(Nothing, 1, 2, 3)})
+        Dim sFile2 As String = Book("b.xls", {Cells(Nothing, "a", "x", "c"), Cells(Nothing, 1, 2, 3)})
         Compare(sFile1, sFile2, "S", "S")
 
-        Assert.Equal({"1|1|2|b|x|Values are different"}, ReportLines(msFolder).ToArray())
+        Assert.Equal({"1|1|3|b|x|Values are different"}, ReportLines(msFolder).ToArray())
         For Each sFile As String In {sFile1, sFile2}
             Dim oSheet As ISheet = OpenWorkbook(sFile).GetSheet("S")
-            Assert.Equal({True, False, True}, {oSheet.IsColumnHidden(0), oSheet.IsColumnHidden(1), oSheet.IsColumnHidden(2)})
+            Assert.Equal({False, True, False, True}, {oSheet.IsColumnHidden(0), oSheet.IsColumnHidden(1), oSheet.IsColumnHidden(2), oSheet.IsColumnHidden(3)})
         Next
     End Sub
 
