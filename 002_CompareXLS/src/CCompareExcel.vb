@@ -550,6 +550,13 @@ Public Class CCompareExcel
 
             iRows2 = oExcelSheet2.UsedRange.Rows.Count
             iCols2 = oExcelSheet2.UsedRange.Columns.Count
+            ' Excel gives an empty sheet the used range A1, so that range without a value is blank.
+            If iRows1 = 1 And iCols1 = 1 And mobjExcel1.WorksheetFunction.CountA(oExcelSheet1.UsedRange) = 0 Then
+                iRows1 = 0
+            End If
+            If iRows2 = 1 And iCols2 = 1 And If(mobjExcel2, mobjExcel1).WorksheetFunction.CountA(oExcelSheet2.UsedRange) = 0 Then
+                iRows2 = 0
+            End If
 
             ' i is still 0 here, so the row column of these lines always shows 1.
             If iRows1 = 0 Or iRows2 = 0 Then
@@ -771,6 +778,13 @@ Public Class CCompareExcel
 
             iRows2 = oExcelSheet2.UsedRange.Rows.Count
             iCols2 = oExcelSheet2.UsedRange.Columns.Count
+            ' Excel gives an empty sheet the used range A1, so that range without a value is blank.
+            If iRows1 = 1 And iCols1 = 1 And mobjExcel1.WorksheetFunction.CountA(oExcelSheet1.UsedRange) = 0 Then
+                iCols1 = 0
+            End If
+            If iRows2 = 1 And iCols2 = 1 And If(mobjExcel2, mobjExcel1).WorksheetFunction.CountA(oExcelSheet2.UsedRange) = 0 Then
+                iCols2 = 0
+            End If
 
             ' j is still 0 here, so column 2 of these lines always shows 1.
             If iCols1 = 0 Or iCols2 = 0 Then
