@@ -226,6 +226,9 @@ Public Class CCompareExcel
                         Catch
                         End Try
 
+                        If mbStopComparing = True Then
+                            Exit For
+                        End If
                     Next
                     ' Quit closes the workbook without saving it again, so changes rely on the
                     ' Save inside the loop.
