@@ -417,6 +417,16 @@ Public Class CCompareExcel
             End Select
         Catch exp As Exception
             mocException.HandleException(exp)
+            ' When Open throws, the instance made above is quit as on success.
+            If mbExcelAddInMode = False And oWorkBook1 Is Nothing And iExcelNo = 1 And mobjExcel1 IsNot Nothing Then
+                mobjExcel1.Quit()
+                Marshal.ReleaseComObject(mobjExcel1)
+                mobjExcel1 = Nothing
+            ElseIf mbExcelAddInMode = False And oWorkBook1 Is Nothing And iExcelNo = 2 And mobjExcel2 IsNot Nothing Then
+                mobjExcel2.Quit()
+                Marshal.ReleaseComObject(mobjExcel2)
+                mobjExcel2 = Nothing
+            End If
         Finally
             ' The Finally always returns dtbl and releases the workbook wrapper, whether or not
             ' the listing succeeded.
@@ -1731,8 +1741,8 @@ Public Class CCompareExcel
     ''' mocException.
     ''' </summary>
     Public Function ShowComparionResult() As Boolean
-        Dim oExcelApp As Excel.Application
-        Dim oWorkbook As Excel.Workbook
+        Dim oExcelApp As Excel.Application = Nothing
+        Dim oWorkbook As Excel.Workbook = Nothing
         Dim oWorkbooks As Excel.Workbooks
 
 
@@ -1748,6 +1758,11 @@ Public Class CCompareExcel
 
         Catch exp As Exception
             mocException.HandleException(exp)
+            ' A failed Open leaves the new instance hidden, so it is quit.
+            If oWorkbook Is Nothing And oExcelApp IsNot Nothing Then
+                oExcelApp.Quit()
+                Marshal.ReleaseComObject(oExcelApp)
+            End If
         End Try
 
     End Function
