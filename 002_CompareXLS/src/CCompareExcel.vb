@@ -1755,6 +1755,7 @@ Public Class CCompareExcel
             Marshal.ReleaseComObject(oWorkbook)
             Marshal.ReleaseComObject(oWorkbooks)
             Marshal.ReleaseComObject(oExcelApp)
+            ShowComparionResult = True
 
         Catch exp As Exception
             mocException.HandleException(exp)
