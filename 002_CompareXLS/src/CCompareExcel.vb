@@ -207,10 +207,10 @@ Public Class CCompareExcel
                         ' title and headings overwrite this pair's, so a pair with no differences
                         ' leaves no block. Example: the first pair's title and headings sit on
                         ' rows 5 and 6 and data starts at row 7. With no differences the row goes
-                        ' back to 4, and the next pair writes its rows 5 and 6 over them. Only
-                        ' CompareCells raises miNoOfDifferences, so rows written for new rows,
-                        ' missing cells or blank sheets do not stop this step.
-                        If miNoOfDifferences = 0 Then
+                        ' back to 4, and the next pair writes its rows 5 and 6 over them. Every
+                        ' report row of the pair, also for new rows, missing cells or blank
+                        ' sheets, raises miNextSrNo from 1, so only a pair without rows steps back.
+                        If miNextSrNo = 1 Then
                             miCurrReportRow = miCurrReportRow - 3
                         End If
                         Try
@@ -226,6 +226,9 @@ Public Class CCompareExcel
                         Catch
                         End Try
 
+                        If mbStopComparing = True Then
+                            Exit For
+                        End If
                     Next
                     ' Quit closes the workbook without saving it again, so changes rely on the
                     ' Save inside the loop.
@@ -255,7 +258,7 @@ Public Class CCompareExcel
                             oExcelSheet2 = oWorkBook2.Sheets(mtblSheetNamesToCompare.Rows(i).Item(1).ToString())
                             Call CompareSheets(oExcelSheet1, oExcelSheet2)
 
-                            If miNoOfDifferences = 0 Then
+                            If miNextSrNo = 1 Then
                                 miCurrReportRow = miCurrReportRow - 3
                             End If
                             Try
@@ -282,10 +285,14 @@ Public Class CCompareExcel
 
                     RaiseEvent HandleCompareStatus("Stopping XLS comparison", 0, 0)
 
-                    Marshal.ReleaseComObject(oExcelSheet1)
-                    oExcelSheet1 = Nothing
-                    Marshal.ReleaseComObject(oExcelSheet2)
-                    oExcelSheet1 = Nothing
+                    ' The sheets stay Nothing when no pair was compared (an empty table, or an
+                    ' empty name in the first row).
+                    If oExcelSheet1 IsNot Nothing Then
+                        Marshal.ReleaseComObject(oExcelSheet1)
+                        oExcelSheet1 = Nothing
+                        Marshal.ReleaseComObject(oExcelSheet2)
+                        oExcelSheet1 = Nothing
+                    End If
 
                     mobjExcel1.Quit()
 
@@ -300,7 +307,7 @@ Public Class CCompareExcel
                 End If
 
                 ' The report is saved and closed only after every pair. An exception earlier in
-                ' this Try goes straight to the Catch, and the report is neither saved nor closed.
+                ' this Try goes straight to the Catch, and the report is not saved.
                 Call CloseReportExcel()
 
                 bRetVal = True
@@ -308,6 +315,23 @@ Public Class CCompareExcel
 
         Catch exp As Exception
             mocException.HandleException(exp)
+            ' The instances still open are quit and released as on success, so no Excel stays
+            ' running. The report instance has alerts off, so its unsaved report is discarded.
+            If mobjExcel1 IsNot Nothing Then
+                mobjExcel1.Quit()
+                Marshal.ReleaseComObject(mobjExcel1)
+                mobjExcel1 = Nothing
+            End If
+            If mobjExcel2 IsNot Nothing Then
+                mobjExcel2.Quit()
+                Marshal.ReleaseComObject(mobjExcel2)
+                mobjExcel2 = Nothing
+            End If
+            If mobjReportExcel IsNot Nothing Then
+                mobjReportExcel.Quit()
+                Marshal.ReleaseComObject(mobjReportExcel)
+                mobjReportExcel = Nothing
+            End If
         End Try
         Return (bRetVal)
 
@@ -393,6 +417,16 @@ Public Class CCompareExcel
             End Select
         Catch exp As Exception
             mocException.HandleException(exp)
+            ' When Open throws, the instance made above is quit as on success.
+            If mbExcelAddInMode = False And oWorkBook1 Is Nothing And iExcelNo = 1 And mobjExcel1 IsNot Nothing Then
+                mobjExcel1.Quit()
+                Marshal.ReleaseComObject(mobjExcel1)
+                mobjExcel1 = Nothing
+            ElseIf mbExcelAddInMode = False And oWorkBook1 Is Nothing And iExcelNo = 2 And mobjExcel2 IsNot Nothing Then
+                mobjExcel2.Quit()
+                Marshal.ReleaseComObject(mobjExcel2)
+                mobjExcel2 = Nothing
+            End If
         Finally
             ' The Finally always returns dtbl and releases the workbook wrapper, whether or not
             ' the listing succeeded.
@@ -529,6 +563,13 @@ Public Class CCompareExcel
 
             iRows2 = oExcelSheet2.UsedRange.Rows.Count
             iCols2 = oExcelSheet2.UsedRange.Columns.Count
+            ' Excel gives an empty sheet the used range A1, so that range without a value is blank.
+            If iRows1 = 1 And iCols1 = 1 And mobjExcel1.WorksheetFunction.CountA(oExcelSheet1.UsedRange) = 0 Then
+                iRows1 = 0
+            End If
+            If iRows2 = 1 And iCols2 = 1 And If(mobjExcel2, mobjExcel1).WorksheetFunction.CountA(oExcelSheet2.UsedRange) = 0 Then
+                iRows2 = 0
+            End If
 
             ' i is still 0 here, so the row column of these lines always shows 1.
             If iRows1 = 0 Or iRows2 = 0 Then
@@ -596,16 +637,16 @@ Public Class CCompareExcel
                     End If
 
                     ' A row is hidden in both sheets only when no difference cleared
-                    ' bMatchingRowCol. The row number is a sheet row, i + 1, not an offset inside
-                    ' UsedRange. A failure to hide is ignored.
+                    ' bMatchingRowCol. i is an offset inside each UsedRange, so the rows are taken
+                    ' from the used ranges. A failure to hide is ignored.
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
                             If 2 > 1 Then
-                                oRange = oExcelSheet1.Rows(i + 1)
+                                oRange = oRng1.Rows(i + 1)
                                 oRange.EntireRow.Hidden = True
 
 
-                                oRange = oExcelSheet2.Rows(i + 1)
+                                oRange = oRng2.Rows(i + 1)
                                 oRange.EntireRow.Hidden = True
                             End If
                         Catch exp As Exception
@@ -641,10 +682,10 @@ Public Class CCompareExcel
                             If 2 > 1 Then
 
 
-                                oRange = oExcelSheet1.Rows(i + 1)
+                                oRange = oRng1.Rows(i + 1)
                                 oRange.EntireRow.Hidden = True
 
-                                oRange = oExcelSheet2.Rows(i + 1)
+                                oRange = oRng2.Rows(i + 1)
                                 oRange.EntireRow.Hidden = True
                             End If
                         Catch exp As Exception
@@ -750,6 +791,13 @@ Public Class CCompareExcel
 
             iRows2 = oExcelSheet2.UsedRange.Rows.Count
             iCols2 = oExcelSheet2.UsedRange.Columns.Count
+            ' Excel gives an empty sheet the used range A1, so that range without a value is blank.
+            If iRows1 = 1 And iCols1 = 1 And mobjExcel1.WorksheetFunction.CountA(oExcelSheet1.UsedRange) = 0 Then
+                iCols1 = 0
+            End If
+            If iRows2 = 1 And iCols2 = 1 And If(mobjExcel2, mobjExcel1).WorksheetFunction.CountA(oExcelSheet2.UsedRange) = 0 Then
+                iCols2 = 0
+            End If
 
             ' j is still 0 here, so column 2 of these lines always shows 1.
             If iCols1 = 0 Or iCols2 = 0 Then
@@ -805,16 +853,17 @@ Public Class CCompareExcel
                     End If
 
                     ' A column is hidden in both sheets only when every compared cell matched.
-                    ' Blank columns skipped above count as matching.
+                    ' Blank columns skipped above count as matching. j is an offset inside each
+                    ' UsedRange, so the columns are taken from the used ranges.
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
                             If 2 > 1 Then
 
 
-                                oRange = oExcelSheet1.Columns(j + 1)
+                                oRange = oRng1.Columns(j + 1)
                                 oRange.EntireColumn.Hidden = True
 
-                                oRange = oExcelSheet2.Columns(j + 1)
+                                oRange = oRng2.Columns(j + 1)
                                 oRange.EntireColumn.Hidden = True
                             End If
                         Catch exp As Exception
@@ -849,10 +898,10 @@ Public Class CCompareExcel
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
 
-                            oRange = oExcelSheet1.Columns(j + 1)
+                            oRange = oRng1.Columns(j + 1)
                             oRange.EntireColumn.Hidden = True
 
-                            oRange = oExcelSheet2.Columns(j + 1)
+                            oRange = oRng2.Columns(j + 1)
                             oRange.EntireColumn.Hidden = True
 
                         Catch exp As Exception
@@ -1582,6 +1631,12 @@ Public Class CCompareExcel
             GC.Collect()
         Catch exp As Exception
             mocException.HandleException(exp)
+            ' A failed save or close still quits the hidden report instance, as success does.
+            If mobjReportExcel IsNot Nothing Then
+                mobjReportExcel.Quit()
+                Marshal.ReleaseComObject(mobjReportExcel)
+                mobjReportExcel = Nothing
+            End If
         End Try
     End Sub
 
@@ -1686,8 +1741,8 @@ Public Class CCompareExcel
     ''' mocException.
     ''' </summary>
     Public Function ShowComparionResult() As Boolean
-        Dim oExcelApp As Excel.Application
-        Dim oWorkbook As Excel.Workbook
+        Dim oExcelApp As Excel.Application = Nothing
+        Dim oWorkbook As Excel.Workbook = Nothing
         Dim oWorkbooks As Excel.Workbooks
 
 
@@ -1700,9 +1755,15 @@ Public Class CCompareExcel
             Marshal.ReleaseComObject(oWorkbook)
             Marshal.ReleaseComObject(oWorkbooks)
             Marshal.ReleaseComObject(oExcelApp)
+            ShowComparionResult = True
 
         Catch exp As Exception
             mocException.HandleException(exp)
+            ' A failed Open leaves the new instance hidden, so it is quit.
+            If oWorkbook Is Nothing And oExcelApp IsNot Nothing Then
+                oExcelApp.Quit()
+                Marshal.ReleaseComObject(oExcelApp)
+            End If
         End Try
 
     End Function

@@ -66,12 +66,15 @@ Public Class CompareRulesTests
         SetOptions(msFolder)
         Dim sFile1 As String = Book("a.xls", {Cells("a", "b"), Cells("c", "d")})
         Dim sFile2 As String = Book("b.xls", {Cells("a", "b", "e"), Cells("c", "d"), Cells("f"), Cells("g")})
-        Compare(sFile1, sFile2, "S", "S")
+        ' Twice: the next pair's block must not overwrite the first pair's rows.
+        Compare(sFile1, sFile2, "S", "S", "S", "S")
 
-        Assert.Equal({"1|1|3|||Cell Not in S", _
-                      "2|2|3|||Cell Not in S", _
-                      "3|3||||New Row in S", _
-                      "4|4||||New Row in S"}, ReportLines(msFolder).ToArray())
+        Dim sLines As New List(Of String)({"1|1|3|||Cell Not in S", _
+                                           "2|2|3|||Cell Not in S", _
+                                           "3|3||||New Row in S", _
+                                           "4|4||||New Row in S"})
+        sLines.AddRange(sLines.ToArray())
+        Assert.Equal(sLines, ReportLines(msFolder))
     End Sub
 
     <Fact>
@@ -82,6 +85,31 @@ Public Class CompareRulesTests
         Compare(sFile1, sFile2, "S", "Empty")
 
         Assert.Equal({"1|1||||Empty is blank hence Cell comparison not performed."}, ReportLines(msFolder).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub EmptyPairTable_StillSavesTheReport()
+        SetOptions(msFolder)
+        Compare(Book("a.xls", {Cells("a")}), Book("b.xls", {Cells("a")}))
+
+        Assert.Empty(ReportLines(msFolder))
+    End Sub
+
+    <Fact>
+    Public Sub MissingSheet_FailsAndQuitsTheExcelInstances()
+        SetOptions(msFolder)
+        Dim ocCompare As New CCompareExcel
+        Dim oPairs As New DataTable
+        oPairs.Columns.Add("SourceSheet", GetType(String))
+        oPairs.Columns.Add("CompareSheetWith", GetType(String))
+        oPairs.Rows.Add("S", "Missing")
+        ocCompare.FirstExcelFilePath = Book("a.xls", {Cells("a")})
+        ocCompare.SecondExcelFilePath = Book("b.xls", {Cells("a")})
+        ocCompare.SheetNamesToCompare = oPairs
+
+        Assert.False(ocCompare.StartComparing())
+        Assert.Null(ocCompare.ExcelObject_FirstExcelFile)
+        Assert.Null(ocCompare.ExcelObject_SecondtExcelFile)
     End Sub
 
     <Fact>
@@ -175,13 +203,14 @@ Public Class CompareRulesTests
     <Fact>
     Public Sub HideMatchingRows_HidesThemInBothFiles()
         SetOptions(msFolder, Sub(s) s.HideMatchingRowCol = True)
-        Dim sFile1 As String = Book("a.xls", {Cells("x"), Cells("y"), Cells("z")})
-        Dim sFile2 As String = Book("b.xls", {Cells("x"), Cells("changed"), Cells("z")})
+        ' The data start on row 2.
+        Dim sFile1 As String = Book("a.xls", {Cells(), Cells("x"), Cells("y"), Cells("z")})
+        Dim sFile2 As String = Book("b.xls", {Cells(), Cells("x"), Cells("changed"), Cells("z")})
         Compare(sFile1, sFile2, "S", "S")
 
         For Each sFile As String In {sFile1, sFile2}
             Dim oSheet As ISheet = OpenWorkbook(sFile).GetSheet("S")
-            Assert.Equal({True, False, True}, {oSheet.GetRow(0).ZeroHeight, oSheet.GetRow(1).ZeroHeight, oSheet.GetRow(2).ZeroHeight})
+            Assert.Equal({False, True, False, True}, {oSheet.GetRow(0).ZeroHeight, oSheet.GetRow(1).ZeroHeight, oSheet.GetRow(2).ZeroHeight, oSheet.GetRow(3).ZeroHeight})
         Next
     End Sub
 
@@ -191,14 +220,15 @@ Public Class CompareRulesTests
                                  s.CompareRowWise = False
                                  s.HideMatchingRowCol = True
                              End Sub)
-        Dim sFile1 As String = Book("a.xls", {Cells("a", "b", "c"), Cells(1, 2, 3)})
-        Dim sFile2 As String = Book("b.xls", {Cells("a", "x", "c"), Cells(1, 2, 3)})
+        ' The data start in column B.
+        Dim sFile1 As String = Book("a.xls", {Cells(Nothing, "a", "b", "c"), Cells(Nothing, 1, 2, 3)})
+        Dim sFile2 As String = Book("b.xls", {Cells(Nothing, "a", "x", "c"), Cells(Nothing, 1, 2, 3)})
         Compare(sFile1, sFile2, "S", "S")
 
-        Assert.Equal({"1|1|2|b|x|Values are different"}, ReportLines(msFolder).ToArray())
+        Assert.Equal({"1|1|3|b|x|Values are different"}, ReportLines(msFolder).ToArray())
         For Each sFile As String In {sFile1, sFile2}
             Dim oSheet As ISheet = OpenWorkbook(sFile).GetSheet("S")
-            Assert.Equal({True, False, True}, {oSheet.IsColumnHidden(0), oSheet.IsColumnHidden(1), oSheet.IsColumnHidden(2)})
+            Assert.Equal({False, True, False, True}, {oSheet.IsColumnHidden(0), oSheet.IsColumnHidden(1), oSheet.IsColumnHidden(2), oSheet.IsColumnHidden(3)})
         Next
     End Sub
 
