@@ -182,6 +182,7 @@ Public Class frmCompareSheetsinSingleXLS
             moCCompareExcel.ExcelAddInMode = False
             ' The compare button hands this table on; it stays Nothing until a file is chosen.
             moDT_ExcelSheetNames = moCCompareExcel.GetAllSheetsInExcel(1)
+            EnableCompareButton(True)
         End If
 
     End Sub

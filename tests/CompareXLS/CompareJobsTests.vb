@@ -36,6 +36,21 @@ Public Class CompareJobsTests
         frm.chkCompareAllSheets.Enabled = True
     End Sub
 
+    ''' <summary>
+    ''' Clicks btnPick and picks sFile in the file dialog it opens.
+    ''' </summary>
+    Private Shared Sub PickFile(ByVal btnPick As Button, ByVal sFile As String)
+        WithDialogs(Sub(oDialog)
+                        If oDialog.GetType().Name = "DialogForm" Then
+                            oDialog.ActiveControl.Text = sFile
+                            CType(oDialog.AcceptButton, Button).PerformClick()
+                        End If
+                    End Sub, Function()
+                                 btnPick.PerformClick()
+                                 Return True
+                             End Function)
+    End Sub
+
     Private Shared Function ItemsOf(ByVal oColumn As DataGridViewComboBoxColumn) As String()
         Dim sItems(oColumn.Items.Count - 1) As String
         oColumn.Items.CopyTo(sItems, 0)
@@ -87,6 +102,19 @@ Public Class CompareJobsTests
             End Sub)
 
         Assert.Equal({"1|1|1|same|changed|Values are different"}, ReportLines(msFolder).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SingleFile_PickingAWorkbook_EnablesCompare()
+        Dim frm As New frmCompareSheetsinSingleXLS
+        Dim bEnabled As Boolean
+        ShowAndDrive(frm, _
+            Sub()
+                PickFile(frm.btnSelectExcelFile, msFile1)
+                bEnabled = frm.btnCompareExcelSheets.Enabled
+            End Sub)
+
+        Assert.True(bEnabled)
     End Sub
 
     <Fact>
