@@ -63,17 +63,17 @@ Public Class frmCompareXLs
                 For i = 0 To iSheet1RowCnt
 
                     ' Each row beyond the shorter sheet is logged as a single mismatch line
-                    ' instead of one line per cell.
+                    ' instead of one line per cell, so it names no column.
                     If i > iSheet2RowCnt Then
-                        WriteLineIntoLogFile("Mismatch at Row " & (i + 1) & " And Col " & (j + 1))
+                        WriteLineIntoLogFile("Mismatch at Row " & (i + 1))
                         Continue For
                     End If
 
                     ' check for each column now
-                    For j = 0 To iSheet1ColCnt
+                    For j = 0 To Math.Max(iSheet1ColCnt, iSheet2ColCnt)
 
                         ' if the cols in excel less than 
-                        If j > iSheet2ColCnt Then
+                        If j > iSheet1ColCnt Or j > iSheet2ColCnt Then
                             WriteLineIntoLogFile("Mismatch at Row " & (i + 1) & " And Col " & (j + 1))
                             Continue For
                         End If
@@ -232,7 +232,7 @@ Public Class frmCompareXLs
         bResult = OpenFileDialogAndValidate(sFileFilter)
 
         If bResult Then
-            lblExcel2.Text = msExcelFilePath
+            lblExcel2.Text = sFileFilter
         Else
             lblExcel2.Text = ""
         End If
@@ -246,7 +246,7 @@ Public Class frmCompareXLs
         bResult = OpenFileDialogAndValidate(sFileFilter)
 
         If bResult Then
-            lblExcel1.Text = msExcelFilePath
+            lblExcel1.Text = sFileFilter
         Else
             lblExcel1.Text = ""
         End If

@@ -118,6 +118,25 @@ Public Class CompareJobsTests
     End Sub
 
     <Fact>
+    Public Sub CompareFirstSheets_LogsEachMismatch()
+        Dim sWide As String = MakeWorkbook(Path.Combine(msFolder, "Wide.xls"), _
+            Sub(b) AddSheet(b, "Data", {New Object() {"Name", "Qty", "Price"}, New Object() {"Pen", 10, 2}}))
+        Dim frm As New frmCompareXLs
+        Dim sLogPath As String = Path.Combine(msFolder, "Compare.log")
+        ' The log goes to the test's folder, not beside the test host.
+        GetType(frmCompareXLs).GetField("msLogFilePath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, sLogPath)
+        ShowAndDrive(frm, _
+            Sub()
+                PickFile(frm.btnSelectExcelFile1, msFile1)
+                PickFile(frm.btnSelectExcelFile2, sWide)
+                frm.btnStartCompare.PerformClick()
+            End Sub)
+
+        Dim sLog As String() = File.ReadAllLines(sLogPath)
+        Assert.Equal({"Mismatch at Row 1 And Col 3", "Mismatch at Row 2 And Col 3"}, Array.FindAll(sLog, Function(s) s.StartsWith("Mismatch")))
+    End Sub
+
+    <Fact>
     Public Sub CompareOptions_AreSavedAndShownAgain()
         SetOptions(msFolder)
         gbIsDemoVersion = False
