@@ -119,6 +119,10 @@ Public Class frmCompareXLs
     Private Sub btnStartCompare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStartCompare.Click
 
         mbLogFileOpened = Me.OpenLogFile
+        If Not mbLogFileOpened Then
+            If msErrMessage <> "" Then MsgBox(msErrMessage)
+            Exit Sub
+        End If
         Dim iSheetCounter As Integer = 1
         ' Only sheet 1 is compared; chkSheets and the sheet options are not read.
         For iSheetCounter = 1 To 1
@@ -154,8 +158,8 @@ Public Class frmCompareXLs
 
             If OpenLogFile Then
                 miLogFileNum = FreeFile()
-                ' Output mode truncates any existing log. mbLogHeaderWritten is never reset, so a
-                ' later run in the same session writes no header.
+                ' Output mode truncates any existing log. CloseLogFile resets mbLogHeaderWritten,
+                ' so each run's log gets its header.
                 FileOpen(miLogFileNum, msLogFilePath, OpenMode.Output)
                 mbLogFileOpened = True
                 If (Not mbLogHeaderWritten) Then
@@ -185,6 +189,7 @@ Public Class frmCompareXLs
         If mbLogFileOpened Then
             FileClose(miLogFileNum)
             mbLogFileOpened = False
+            mbLogHeaderWritten = False
         End If
     End Sub
 
