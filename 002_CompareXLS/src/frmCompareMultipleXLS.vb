@@ -357,7 +357,8 @@ Public Class frmCompareMultipleXLS
     Private Sub grdSheets_RowValidating(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles grdSheets.RowValidating
 
         ' Each cell must hold a sheet name. Cancelling keeps the user on the row until both are
-        ' chosen.
+        ' chosen. The untouched new-row placeholder is not a pair, so it is not checked.
+        If grdSheets.Rows(e.RowIndex).IsNewRow Then Exit Sub
         With grdSheets.Rows(e.RowIndex)
             'First Excel non empty check
             If .Cells(0).Value Is Nothing Then

@@ -93,14 +93,18 @@ Public Class CompareJobsTests
     Public Sub CompareChosenPairs_ComparesOnlyThose()
         SetOptions(msFolder)
         Dim frm As New frmCompareMultipleXLS
-        ShowAndDrive(frm, _
+        Dim oMessages As List(Of String) = ShowAndDrive(frm, _
             Sub()
                 ChooseFiles(frm)
                 frm.chkCompareAllSheets.Checked = False
                 frm.grdSheets.Rows.Add("Notes", "Notes2")
+                ' Focus leaves the untouched new-row placeholder for the Start button: Mono's grid
+                ' raises no RowValidating, so it is raised here as .NET's grid does.
+                GetType(DataGridView).GetMethod("OnRowValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.grdSheets, {New DataGridViewCellCancelEventArgs(0, 1)})
                 frm.cmdStartCompare.PerformClick()
             End Sub)
 
+        Assert.Equal({"Comparision process is completed successfully."}, oMessages)
         Assert.Equal({"1|1|1|same|changed|Values are different"}, ReportLines(msFolder).ToArray())
     End Sub
 
