@@ -99,7 +99,7 @@ Public Class frmCompareMultipleXLS
         Dim i As Integer
         Dim objWorkBook As Excel.Workbook
         Dim objWorkSheet As Excel.Worksheet
-        Dim objWorkXLS As Excel.Application
+        Dim objWorkXLS As Excel.Application = Nothing
 
         LoadSheets = False
 
@@ -148,6 +148,11 @@ Public Class frmCompareMultipleXLS
             End If
         Catch ex As Exception
             Me.moCException.HandleException(ex)
+            ' An instance left open by the failure is quit and released as above.
+            If objWorkXLS IsNot Nothing Then
+                objWorkXLS.Quit()
+                Marshal.ReleaseComObject(objWorkXLS)
+            End If
         End Try
 
     End Function
@@ -176,8 +181,9 @@ Public Class frmCompareMultipleXLS
         Try
             If chkCompareAllSheets.Checked = False Then
                 ' In chosen-sheets mode at least one pair must exist before the progress form is
-                ' shown.
-                If grdSheets.RowCount = 0 Then
+                ' shown. The new-row placeholder is always last, so a first row that is the
+                ' placeholder means no pair.
+                If grdSheets.RowCount = 0 OrElse grdSheets.Rows(0).IsNewRow Then
                     MsgBox("To compare select at least select 1 sheet from each excel ")
                     Exit Sub
                 End If
@@ -323,6 +329,10 @@ Public Class frmCompareMultipleXLS
 
         Catch ex As Exception
             Me.moCException.HandleException(ex)
+            If mfrmTemp IsNot Nothing Then
+                mfrmTemp.Close()
+            End If
+            mfrmTemp = Nothing
         End Try
     End Sub
 #End Region
