@@ -249,9 +249,9 @@ Public Class frmSetup
    End Sub
 
    Private Sub frmSetup_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
-      ' KeyPreview lets the form see keys from child controls. After the folder dialog, the first
-      ' key-up only clears mbDialogBoxOpened, so the Escape that dismissed that dialog does not
-      ' also close this form.
+      ' KeyPreview lets the form see keys from child controls. After the folder or colour dialog,
+      ' the first key-up only clears mbDialogBoxOpened, so the Escape that dismissed that dialog
+      ' does not also close this form.
       If e.KeyValue = Keys.Escape And mbDialogBoxOpened = False Then
          Me.Close()
       Else
@@ -306,6 +306,7 @@ Public Class frmSetup
          If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             lblFolderPath_Display.Text = FolderBrowserDialog1.SelectedPath
          End If
+         FolderBrowserDialog1.Dispose()
          FolderBrowserDialog1 = Nothing
          ' Save is enabled whether or not a folder was picked.
          EnableSaveButton(True)
@@ -342,6 +343,7 @@ Public Class frmSetup
    End Sub
 
    Private Sub btnColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnColor.Click
+      mbDialogBoxOpened = True
       If ColorDialog1.ShowDialog() = DialogResult.OK Then
          lblColor.BackColor = ColorDialog1.Color
          EnableSaveButton(True)

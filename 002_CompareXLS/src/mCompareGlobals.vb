@@ -81,6 +81,7 @@ Public Module mCompareGlobals
         Catch ex As Exception
             mocException.HandleException(ex)
         Finally
+            ocOpenFD.Dispose()
             ocOpenFD = Nothing
         End Try
     End Function
