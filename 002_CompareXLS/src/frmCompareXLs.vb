@@ -63,17 +63,17 @@ Public Class frmCompareXLs
                 For i = 0 To iSheet1RowCnt
 
                     ' Each row beyond the shorter sheet is logged as a single mismatch line
-                    ' instead of one line per cell.
+                    ' instead of one line per cell, so it names no column.
                     If i > iSheet2RowCnt Then
-                        WriteLineIntoLogFile("Mismatch at Row " & (i + 1) & " And Col " & (j + 1))
+                        WriteLineIntoLogFile("Mismatch at Row " & (i + 1))
                         Continue For
                     End If
 
                     ' check for each column now
-                    For j = 0 To iSheet1ColCnt
+                    For j = 0 To Math.Max(iSheet1ColCnt, iSheet2ColCnt)
 
                         ' if the cols in excel less than 
-                        If j > iSheet2ColCnt Then
+                        If j > iSheet1ColCnt Or j > iSheet2ColCnt Then
                             WriteLineIntoLogFile("Mismatch at Row " & (i + 1) & " And Col " & (j + 1))
                             Continue For
                         End If
@@ -119,6 +119,10 @@ Public Class frmCompareXLs
     Private Sub btnStartCompare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStartCompare.Click
 
         mbLogFileOpened = Me.OpenLogFile
+        If Not mbLogFileOpened Then
+            If msErrMessage <> "" Then MsgBox(msErrMessage)
+            Exit Sub
+        End If
         Dim iSheetCounter As Integer = 1
         ' Only sheet 1 is compared; chkSheets and the sheet options are not read.
         For iSheetCounter = 1 To 1
@@ -154,8 +158,8 @@ Public Class frmCompareXLs
 
             If OpenLogFile Then
                 miLogFileNum = FreeFile()
-                ' Output mode truncates any existing log. mbLogHeaderWritten is never reset, so a
-                ' later run in the same session writes no header.
+                ' Output mode truncates any existing log. CloseLogFile resets mbLogHeaderWritten,
+                ' so each run's log gets its header.
                 FileOpen(miLogFileNum, msLogFilePath, OpenMode.Output)
                 mbLogFileOpened = True
                 If (Not mbLogHeaderWritten) Then
@@ -185,6 +189,7 @@ Public Class frmCompareXLs
         If mbLogFileOpened Then
             FileClose(miLogFileNum)
             mbLogFileOpened = False
+            mbLogHeaderWritten = False
         End If
     End Sub
 
@@ -232,7 +237,7 @@ Public Class frmCompareXLs
         bResult = OpenFileDialogAndValidate(sFileFilter)
 
         If bResult Then
-            lblExcel2.Text = msExcelFilePath
+            lblExcel2.Text = sFileFilter
         Else
             lblExcel2.Text = ""
         End If
@@ -246,7 +251,7 @@ Public Class frmCompareXLs
         bResult = OpenFileDialogAndValidate(sFileFilter)
 
         If bResult Then
-            lblExcel1.Text = msExcelFilePath
+            lblExcel1.Text = sFileFilter
         Else
             lblExcel1.Text = ""
         End If

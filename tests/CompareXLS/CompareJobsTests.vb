@@ -36,6 +36,21 @@ Public Class CompareJobsTests
         frm.chkCompareAllSheets.Enabled = True
     End Sub
 
+    ''' <summary>
+    ''' Clicks btnPick and picks sFile in the file dialog it opens.
+    ''' </summary>
+    Private Shared Sub PickFile(ByVal btnPick As Button, ByVal sFile As String)
+        WithDialogs(Sub(oDialog)
+                        If oDialog.GetType().Name = "DialogForm" Then
+                            oDialog.ActiveControl.Text = sFile
+                            CType(oDialog.AcceptButton, Button).PerformClick()
+                        End If
+                    End Sub, Function()
+                                 btnPick.PerformClick()
+                                 Return True
+                             End Function)
+    End Sub
+
     Private Shared Function ItemsOf(ByVal oColumn As DataGridViewComboBoxColumn) As String()
         Dim sItems(oColumn.Items.Count - 1) As String
         oColumn.Items.CopyTo(sItems, 0)
@@ -78,15 +93,51 @@ Public Class CompareJobsTests
     Public Sub CompareChosenPairs_ComparesOnlyThose()
         SetOptions(msFolder)
         Dim frm As New frmCompareMultipleXLS
-        ShowAndDrive(frm, _
+        Dim oMessages As List(Of String) = ShowAndDrive(frm, _
             Sub()
                 ChooseFiles(frm)
                 frm.chkCompareAllSheets.Checked = False
                 frm.grdSheets.Rows.Add("Notes", "Notes2")
+                ' Focus leaves the untouched new-row placeholder for the Start button: Mono's grid
+                ' raises no RowValidating, so it is raised here as .NET's grid does.
+                GetType(DataGridView).GetMethod("OnRowValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.grdSheets, {New DataGridViewCellCancelEventArgs(0, 1)})
                 frm.cmdStartCompare.PerformClick()
             End Sub)
 
+        Assert.Equal({"Comparision process is completed successfully."}, oMessages)
         Assert.Equal({"1|1|1|same|changed|Values are different"}, ReportLines(msFolder).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SingleFile_PickingAWorkbook_EnablesCompare()
+        Dim frm As New frmCompareSheetsinSingleXLS
+        Dim bEnabled As Boolean
+        ShowAndDrive(frm, _
+            Sub()
+                PickFile(frm.btnSelectExcelFile, msFile1)
+                bEnabled = frm.btnCompareExcelSheets.Enabled
+            End Sub)
+
+        Assert.True(bEnabled)
+    End Sub
+
+    <Fact>
+    Public Sub CompareFirstSheets_LogsEachMismatch()
+        Dim sWide As String = MakeWorkbook(Path.Combine(msFolder, "Wide.xls"), _
+            Sub(b) AddSheet(b, "Data", {New Object() {"Name", "Qty", "Price"}, New Object() {"Pen", 10, 2}}))
+        Dim frm As New frmCompareXLs
+        Dim sLogPath As String = Path.Combine(msFolder, "Compare.log")
+        ' The log goes to the test's folder, not beside the test host.
+        GetType(frmCompareXLs).GetField("msLogFilePath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, sLogPath)
+        ShowAndDrive(frm, _
+            Sub()
+                PickFile(frm.btnSelectExcelFile1, msFile1)
+                PickFile(frm.btnSelectExcelFile2, sWide)
+                frm.btnStartCompare.PerformClick()
+            End Sub)
+
+        Dim sLog As String() = File.ReadAllLines(sLogPath)
+        Assert.Equal({"Mismatch at Row 1 And Col 3", "Mismatch at Row 2 And Col 3"}, Array.FindAll(sLog, Function(s) s.StartsWith("Mismatch")))
     End Sub
 
     <Fact>
