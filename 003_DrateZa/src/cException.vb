@@ -23,9 +23,10 @@ Public Class cException
             Dim ipos As Int32
             ' InStr is 1-based but Substring is 0-based, so ipos + Len + 1 skips the message and
             ' the two characters after it. For a message at position 12 with length 5, logging
-            ' starts at index 18.
+            ' starts at index 18. When nothing follows the message (no stack trace, no inner
+            ' exception) the start is held at the end of the text, so nothing more is added.
             ipos = InStr(ex.ToString, ex.Message)
-            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(ipos + Len(ex.Message) + 1))
+            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(Math.Min(ipos + Len(ex.Message) + 1, Len(ex.ToString))))
         End If
     End Sub
 

@@ -41,6 +41,15 @@ Public Class GlobalGenTests
         Assert.Contains(sLogged, sLog)
         Assert.Contains("HandleException_WritesTheLogOnlyWhenAsked", sLog)
         Assert.DoesNotContain(sQuiet, sLog)
+        ' DrateZa's handler logs an exception never thrown, whose text ends with its message.
+        Dim sUnthrown As String = "unthrown " & Guid.NewGuid.ToString("N")
+        Dim oWriter = DrateZa.My.MyProject.Application.Log.DefaultFileLogWriter
+        Call New DrateZa.cException().HandleException(New InvalidOperationException(sUnthrown))
+        oWriter.Flush()
+        Using oStream As New FileStream(oWriter.FullLogFileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite),
+              oReader As New StreamReader(oStream)
+            Assert.Contains(sUnthrown, oReader.ReadToEnd())
+        End Using
     End Sub
 
     <Fact>
