@@ -156,18 +156,18 @@ Public Class ClsLangMaint
         End Set
     End Property
     ''' <summary>
-    ''' The index is not used. This reads and writes the same shared charset as the property without
-    ''' an index.
+    ''' The charset of the language definition at the index, like FontName and FontSize with an
+    ''' index.
     ''' </summary>
     Friend Property FontCharSet(ByVal iIndex As Integer) As Short
         Get
-            FontCharSet = mnFontChar
+            FontCharSet = mLangDefinition(iIndex).nFontCharSet
         End Get
         Set(ByVal Value As Short)
             ' Values outside 0–255 are ignored without any error, and the previous charset is
             ' kept.
             If Value >= 0 And Value <= 255 Then
-                mnFontChar = Value
+                mLangDefinition(iIndex).nFontCharSet = Value
             End If
         End Set
     End Property

@@ -274,6 +274,7 @@ Public Class frmLangDefSetup
                             txtLangName.Text = .LanguageName(iLang)
                             lblFontNameDisplay.Text = .FontName(iLang)
                             lblFontSizeDisplay.Text = .FontSize(iLang)
+                            lblFontCharSet.Text = .FontCharSet(iLang)
                             Exit For
                         End If
                     Next iLang
@@ -397,8 +398,8 @@ Public Class frmLangDefSetup
                             .FontName = lblFontNameDisplay.Text
                         End If
 
-                        ' A blank charset means the font was never changed in this session, so 0
-                        ' is stored.
+                        ' A blank charset means a new language whose font was never changed, so 0
+                        ' is stored. An existing language keeps the charset read from its definition.
                         If Trim(lblFontCharSet.Text) = "" Then
                             .FontCharSet = 0 'Default Charset
                         Else

@@ -22,7 +22,9 @@ Public Class LanguageSetupTests
     <Fact>
     Public Sub SetupAddsChangesAndDeletesLanguagesInTheConfigurationFile()
         Dim lsExe As String = NewConfig("LangId1", "ENG", "LangName1", "English", "FontName1", "MS Sans Serif",
-                                        "FontSize1", "8", "FontCharSet1", "0")
+                                        "FontSize1", "8", "FontCharSet1", "0",
+                                        "LangId5", "RUS", "LangName5", "Russian", "FontName5", "Arial",
+                                        "FontSize5", "10", "FontCharSet5", "204")
         Dim loLang As New ClsLangMaint
 
         DriveModal(Of frmLangDefSetup)(
@@ -35,6 +37,11 @@ Public Class LanguageSetupTests
                 PickLanguage(oForm, "French")
                 oForm.ActiveControl = Ctl(Of TextBox)(oForm, "txtLangName")
                 Ctl(Of TextBox)(oForm, "txtLangName").Text = "Francais"
+                Ctl(Of Button)(oForm, "cmdAccept").PerformClick()
+
+                PickLanguage(oForm, "Russian")
+                oForm.ActiveControl = Ctl(Of TextBox)(oForm, "txtLangName")
+                Ctl(Of TextBox)(oForm, "txtLangName").Text = "Russkiy"
                 Ctl(Of Button)(oForm, "cmdAccept").PerformClick()
 
                 PickLanguage(oForm, "German")
@@ -50,6 +57,8 @@ Public Class LanguageSetupTests
         Assert.Equal("MS Sans Serif", ConfigValue(lsExe, "FontName2"))
         Assert.Null(ConfigValue(lsExe, "LangId3"))
         Assert.Null(ConfigValue(lsExe, "LangName3"))
+        Assert.Equal("Russkiy", ConfigValue(lsExe, "LangName5"))
+        Assert.Equal("204", ConfigValue(lsExe, "FontCharSet5"))
     End Sub
 
     <Fact>
