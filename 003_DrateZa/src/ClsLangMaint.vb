@@ -637,6 +637,7 @@ Public Class ClsLangMaint
 
                     mnCurLangPtr = i
                     msLangId = mLangDefinition(mnCurLangPtr).sLangID
+                    msLangName = mLangDefinition(mnCurLangPtr).sLangName
                     msSysFont = mLangDefinition(mnCurLangPtr).sFontName
                     mnFontSize = mLangDefinition(mnCurLangPtr).nFontSize
                     mnFontChar = mLangDefinition(mnCurLangPtr).nFontCharSet
