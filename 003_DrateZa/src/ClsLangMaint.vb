@@ -988,6 +988,7 @@ Public Class ClsLangMaint
             SaveLanguageFile = True
             Exit Function
         Catch loEx As Exception
+            moException.HandleException(loEx)
         End Try
 
     End Function
