@@ -452,105 +452,75 @@ Public Class cReportSetup
 
     Friend Shared Function SaveReportSetup() As Boolean
         Try
-            SaveReportSetup = False
+            ' Any write that fails makes the result False.
+            SaveReportSetup = True
 
             If Not WriteSettingToConfig(msKeyUserName, msUserName) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyHeaderInfo, msHeaderInfo) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyCustLogoFilePath, msCustomerLogoFilePath) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             ' CStr of the enum writes its number, which the CInt in GetReportSettings reads back.
             If Not WriteSettingToConfig(msKeyCustLogoAlignment, CStr(moCustomerLogoAlignment)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             ' HeaderFont and DetailFont must be set before saving. Name on Nothing throws, which
-            ' sends control to the Catch with the return still False.
+            ' sends control to the Catch, where the return becomes False.
             If Not WriteSettingToConfig(msKeyHeaderFontName, moHeaderFont.Name) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyHeaderFontSize, CStr(moHeaderFont.Size)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyHeaderFontStyle, CStr(moHeaderFont.Style)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             ' ToArgb packs alpha, red, green and blue into one Int32, so opaque black is stored as
             ' -16777216. Color.FromArgb on load reverses this.
             If Not WriteSettingToConfig(msKeyHeaderFontColor, CStr(moHeaderFontColor.ToArgb)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDetailFontName, moDetailFont.Name) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDetailFontSize, CStr(moDetailFont.Size)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDetailFontStyle, CStr(moDetailFont.Style)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDetailFontColor, CStr(moDetailFontColor.ToArgb)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDisplayPageNo, CStr(mbDisplayPageNo)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
-
-            SaveReportSetup = True
 
             If Not WriteSettingToConfig(msKeyDisplayDate, CStr(mbDisplayDate)) Then
                 SaveReportSetup = False
-            Else
-                SaveReportSetup = True
             End If
-
-            SaveReportSetup = True
 
             'remove the config variable
             moConfig = Nothing
 
         Catch oExcep As Exception
+            SaveReportSetup = False
             ' msErrorMsg, read through ErrorMsg, is set only here, when an exception is caught.
             msErrorMsg = "Error occured in saving report setup."
             If mocException.WriteToLog Then

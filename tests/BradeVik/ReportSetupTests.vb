@@ -121,6 +121,18 @@ Public Class ReportSetupTests
         Assert.True(cReportSetup.DisplayDate)
         Dim oSettings = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).AppSettings.Settings
         Assert.Equal("John Doe", oSettings("UserName").Value)
+
+        ' the first write meets a read-only file, which is writable again for the others
+        Dim sFile As String = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).FilePath
+        File.SetAttributes(sFile, FileAttributes.ReadOnly)
+        Try
+            Assert.False(WithDialogs(Sub(oBox)
+                                         File.SetAttributes(sFile, FileAttributes.Normal)
+                                         oBox.DialogResult = DialogResult.OK
+                                     End Sub, Function() cReportSetup.SaveReportSetup()))
+        Finally
+            File.SetAttributes(sFile, FileAttributes.Normal)
+        End Try
     End Sub
 
     <Fact>
