@@ -85,15 +85,24 @@ Public Class cGlobalGen
 
     Public Sub ClearCaptionsAndTooltips(ByRef currform As System.Windows.Forms.Form)
         Dim ctrl As System.Windows.Forms.Control
-        Dim ttip As System.Windows.Forms.ToolTip
-        ttip = New System.Windows.Forms.ToolTip
+        Dim oField As System.Reflection.FieldInfo
+        Dim oComponents As System.ComponentModel.IContainer = Nothing
+        Dim oComponent As System.ComponentModel.IComponent
         Try
             currform.Text = ""
+            ' The form's own tooltips are the ToolTip components that its designer code keeps in
+            ' its private components container; a form without that container has none.
+            oField = currform.GetType().GetField("components", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
+            If Not oField Is Nothing Then oComponents = oField.GetValue(currform)
             ' Only direct children of the form are cleared. Controls inside panels or group boxes
-            ' keep their text.
+            ' keep their text and tooltips.
             For Each ctrl In currform.Controls
                 ctrl.Text = ""
-                ttip.SetToolTip(ctrl, "")
+                If Not oComponents Is Nothing Then
+                    For Each oComponent In oComponents.Components
+                        If TypeOf oComponent Is System.Windows.Forms.ToolTip Then CType(oComponent, System.Windows.Forms.ToolTip).SetToolTip(ctrl, "")
+                    Next
+                End If
             Next
         Catch excep As Exception
             moException.HandleException(excep)

@@ -30,14 +30,24 @@ Public Class cGlobalGen
 
     Public Sub ClearCaptionsAndTooltips(ByRef currform As Windows.Forms.Form)
         Dim aControl As Windows.Forms.Control
-        Dim tooltip As New ToolTip
+        Dim oField As Reflection.FieldInfo
+        Dim oComponents As System.ComponentModel.IContainer = Nothing
+        Dim oComponent As System.ComponentModel.IComponent
         Try
             currform.Text = ""
+            ' The form's own tooltips are the ToolTip components that its designer code keeps in
+            ' its private components container; a form without that container has none.
+            oField = currform.GetType().GetField("components", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If Not oField Is Nothing Then oComponents = oField.GetValue(currform)
             ' Only the form's direct child controls are cleared; controls inside containers keep
-            ' their text.
+            ' their text and tooltips.
             For Each aControl In currform.Controls
                 aControl.Text = ""
-                tooltip.SetToolTip(aControl, "")
+                If Not oComponents Is Nothing Then
+                    For Each oComponent In oComponents.Components
+                        If TypeOf oComponent Is ToolTip Then CType(oComponent, ToolTip).SetToolTip(aControl, "")
+                    Next
+                End If
             Next
         Catch ex As Exception
             moException.HandleException(ex)

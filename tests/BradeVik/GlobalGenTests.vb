@@ -157,7 +157,23 @@ Public Class GlobalGenTests
             Assert.Equal("", btnTop.Text)
             Assert.Equal("inner", lblInner.Text)
         End Using
+        ' DrateZa's twin clears the tooltips of the form's own ToolTip
+        Using oTipForm As New TipForm, btnTip As New Button
+            oTipForm.Controls.Add(btnTip)
+            oTipForm.oTip.SetToolTip(btnTip, "hint")
+            Call New DrateZa.cGlobalGen().ClearCaptionsAndTooltips(oTipForm)
+            Assert.Equal("", oTipForm.oTip.GetToolTip(btnTip))
+        End Using
     End Sub
+
+    ''' <summary>
+    ''' A form as its designer makes it: the ToolTip sits in the private components container.
+    ''' </summary>
+    Private Class TipForm
+        Inherits Form
+        Private components As New System.ComponentModel.Container
+        Friend ReadOnly oTip As New ToolTip(components)
+    End Class
 
     <Fact>
     Public Sub GetFilename_AddsABackslashOnlyWhenMissing()
