@@ -395,7 +395,7 @@ Public Class cColorSetting
 
             oDisplayfrm.ShowDialog()
 
-            oDisplayfrm = Nothing
+            oDisplayfrm.Dispose()
 
         Catch ex As Exception
             moException.HandleException(ex)

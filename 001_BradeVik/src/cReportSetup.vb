@@ -116,7 +116,7 @@ Public Class cReportSetup
                 .ShowInTaskbar = False
                 .ShowDialog()
             End With
-            oReportSetup = Nothing
+            oReportSetup.Dispose()
         Catch oExcep As Exception
             mocException.HandleException(oExcep)
         End Try
