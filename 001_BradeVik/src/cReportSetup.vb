@@ -274,13 +274,13 @@ Public Class cReportSetup
                 ' had.
                 If System.IO.File.Exists(sFilePath) Then
                     'determine if the configuration file (app.config) is write protected (ReadOnly)
-                    'if it is, then show a msg
+                    'if it is, then show a msg; the settings are still read
                     If (System.IO.File.GetAttributes(sFilePath) And (System.IO.FileAttributes.ReadOnly)) = System.IO.FileAttributes.ReadOnly Then
                         ' This message, built from language strings 116 and 117 around the path,
                         ' is also shown by SetValues and WriteSettingToConfig.
                         sMsg = GetLangString(116) & " " & sFilePath & " " & GetLangString(117)
                         MsgBox(sMsg, MsgBoxStyle.OkOnly, msCaption)
-                        GetReportSettings = False
+                        GetReportSettings = True
                     Else
                         GetReportSettings = True
                     End If
