@@ -16,8 +16,8 @@ Public Class cSpellCheck
     ''' missing, shows a message and returns False. Clipboard calls need an STA thread.
     ''' </summary>
     Public Shared Function SpellCheck(ByRef sStr As String) As Boolean
+        Dim oWordApp As Object = Nothing
         Try
-            Dim oWordApp As New Object
             Dim oDoc As Object
             Dim doHTMLText As IDataObject
 
@@ -54,7 +54,6 @@ Public Class cSpellCheck
 
             SpellCheck = True
 
-            oWordApp.Quit()
             Exit Function
 
         Catch NoWordException As COMException
@@ -64,6 +63,9 @@ Public Class cSpellCheck
             MessageBox.Show("An error has occured.", "Spell Checker")
 
             Exit Function
+        Finally
+            ' Once Word has started it is quit on every way out, so no hidden Word stays running.
+            If Not oWordApp Is Nothing Then oWordApp.Quit(False)
         End Try
     End Function
 
@@ -72,8 +74,8 @@ Public Class cSpellCheck
     ''' </summary>
     Public Shared Function EntireSpellCheck(ByRef sStr As String) As Boolean
 
+        Dim oWordApp As Object = Nothing
         Try
-            Dim oWordApp As New Object
             Dim oDoc As Object
             Dim doHTMLText As IDataObject
 
@@ -106,7 +108,6 @@ Public Class cSpellCheck
 
             EntireSpellCheck = True
 
-            oWordApp.Quit()
             Exit Function
 
         Catch NoWordException As COMException
@@ -116,6 +117,9 @@ Public Class cSpellCheck
             MessageBox.Show("An error has occured.", "Spell Checker")
 
             Exit Function
+        Finally
+            ' Once Word has started it is quit on every way out, so no hidden Word stays running.
+            If Not oWordApp Is Nothing Then oWordApp.Quit(False)
         End Try
     End Function
 End Class
