@@ -396,6 +396,7 @@ Public Class cColorSetting
             oDisplayfrm.ShowDialog()
 
             oDisplayfrm.Dispose()
+            oDisplayfrm = Nothing
 
         Catch ex As Exception
             moException.HandleException(ex)

@@ -117,6 +117,7 @@ Public Class cReportSetup
                 .ShowDialog()
             End With
             oReportSetup.Dispose()
+            oReportSetup = Nothing
         Catch oExcep As Exception
             mocException.HandleException(oExcep)
         End Try
@@ -451,70 +452,104 @@ Public Class cReportSetup
     'saves report settings
 
     Friend Shared Function SaveReportSetup() As Boolean
+        Dim bWriteFailed As Boolean
         Try
-            ' Any write that fails makes the result False.
-            SaveReportSetup = True
+            SaveReportSetup = False
 
             If Not WriteSettingToConfig(msKeyUserName, msUserName) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyHeaderInfo, msHeaderInfo) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyCustLogoFilePath, msCustomerLogoFilePath) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             ' CStr of the enum writes its number, which the CInt in GetReportSettings reads back.
             If Not WriteSettingToConfig(msKeyCustLogoAlignment, CStr(moCustomerLogoAlignment)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             ' HeaderFont and DetailFont must be set before saving. Name on Nothing throws, which
             ' sends control to the Catch, where the return becomes False.
             If Not WriteSettingToConfig(msKeyHeaderFontName, moHeaderFont.Name) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyHeaderFontSize, CStr(moHeaderFont.Size)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyHeaderFontStyle, CStr(moHeaderFont.Style)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             ' ToArgb packs alpha, red, green and blue into one Int32, so opaque black is stored as
             ' -16777216. Color.FromArgb on load reverses this.
             If Not WriteSettingToConfig(msKeyHeaderFontColor, CStr(moHeaderFontColor.ToArgb)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDetailFontName, moDetailFont.Name) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDetailFontSize, CStr(moDetailFont.Size)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDetailFontStyle, CStr(moDetailFont.Style)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDetailFontColor, CStr(moDetailFontColor.ToArgb)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
             If Not WriteSettingToConfig(msKeyDisplayPageNo, CStr(mbDisplayPageNo)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
 
+            SaveReportSetup = True
+
             If Not WriteSettingToConfig(msKeyDisplayDate, CStr(mbDisplayDate)) Then
-                SaveReportSetup = False
+                bWriteFailed = True
+            Else
+                SaveReportSetup = True
             End If
+
+            SaveReportSetup = True
+            ' A setting that could not be written makes the whole save fail.
+            If bWriteFailed Then SaveReportSetup = False
 
             'remove the config variable
             moConfig = Nothing
