@@ -18,11 +18,12 @@ Public Class cException
             ' Loc is 1-based but Substring is 0-based, so Loc + Len(message) + 1 starts two
             ' characters past the end of the message, skipping the line break before the stack
             ' trace. Example: for "E: ab" followed by CRLF, Loc = 4, Len = 2, and the logged text
-            ' starts at index 7.
+            ' starts at index 7. When nothing follows the message (no stack trace, no inner
+            ' exception) the start is held at the end of the text, so nothing more is added.
             Dim Loc As Integer = InStr(ex.ToString, ex.Message)
             My.Application.Log.WriteException(ex, _
             TraceEventType.Error, _
-            ex.ToString.Substring(Loc + Len(ex.Message) + 1))
+            ex.ToString.Substring(Math.Min(Loc + Len(ex.Message) + 1, Len(ex.ToString))))
         End If
 
     End Sub

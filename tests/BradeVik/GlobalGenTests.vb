@@ -41,8 +41,11 @@ Public Class GlobalGenTests
         Assert.Contains(sLogged, sLog)
         Assert.Contains("HandleException_WritesTheLogOnlyWhenAsked", sLog)
         Assert.DoesNotContain(sQuiet, sLog)
-        ' DrateZa's handler logs an exception never thrown, whose text ends with its message.
+        ' Both handlers log an exception never thrown, whose text ends with its message.
         Dim sUnthrown As String = "unthrown " & Guid.NewGuid.ToString("N")
+        oException.WriteToLog = True
+        oException.HandleException(New InvalidOperationException(sUnthrown))
+        Assert.Contains(sUnthrown, LogText())
         Dim oWriter = DrateZa.My.MyProject.Application.Log.DefaultFileLogWriter
         Call New DrateZa.cException().HandleException(New InvalidOperationException(sUnthrown))
         oWriter.Flush()
