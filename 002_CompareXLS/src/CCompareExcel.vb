@@ -317,21 +317,9 @@ Public Class CCompareExcel
             mocException.HandleException(exp)
             ' The instances still open are quit and released as on success, so no Excel stays
             ' running. The report instance has alerts off, so its unsaved report is discarded.
-            If mobjExcel1 IsNot Nothing Then
-                mobjExcel1.Quit()
-                Marshal.ReleaseComObject(mobjExcel1)
-                mobjExcel1 = Nothing
-            End If
-            If mobjExcel2 IsNot Nothing Then
-                mobjExcel2.Quit()
-                Marshal.ReleaseComObject(mobjExcel2)
-                mobjExcel2 = Nothing
-            End If
-            If mobjReportExcel IsNot Nothing Then
-                mobjReportExcel.Quit()
-                Marshal.ReleaseComObject(mobjReportExcel)
-                mobjReportExcel = Nothing
-            End If
+            QuitExcel(mobjExcel1)
+            QuitExcel(mobjExcel2)
+            QuitExcel(mobjReportExcel)
         End Try
         Return (bRetVal)
 
@@ -418,14 +406,9 @@ Public Class CCompareExcel
         Catch exp As Exception
             mocException.HandleException(exp)
             ' When Open throws, the instance made above is quit as on success.
-            If mbExcelAddInMode = False And oWorkBook1 Is Nothing And iExcelNo = 1 And mobjExcel1 IsNot Nothing Then
-                mobjExcel1.Quit()
-                Marshal.ReleaseComObject(mobjExcel1)
-                mobjExcel1 = Nothing
-            ElseIf mbExcelAddInMode = False And oWorkBook1 Is Nothing And iExcelNo = 2 And mobjExcel2 IsNot Nothing Then
-                mobjExcel2.Quit()
-                Marshal.ReleaseComObject(mobjExcel2)
-                mobjExcel2 = Nothing
+            If mbExcelAddInMode = False And oWorkBook1 Is Nothing Then
+                If iExcelNo = 1 Then QuitExcel(mobjExcel1)
+                If iExcelNo = 2 Then QuitExcel(mobjExcel2)
             End If
         Finally
             ' The Finally always returns dtbl and releases the workbook wrapper, whether or not
@@ -1632,12 +1615,20 @@ Public Class CCompareExcel
         Catch exp As Exception
             mocException.HandleException(exp)
             ' A failed save or close still quits the hidden report instance, as success does.
-            If mobjReportExcel IsNot Nothing Then
-                mobjReportExcel.Quit()
-                Marshal.ReleaseComObject(mobjReportExcel)
-                mobjReportExcel = Nothing
-            End If
+            QuitExcel(mobjReportExcel)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Quits and releases an Excel instance that is still open, and clears the variable, for the
+    ''' error paths.
+    ''' </summary>
+    Private Sub QuitExcel(ByRef oExcelApp As Excel.Application)
+        If oExcelApp IsNot Nothing Then
+            oExcelApp.Quit()
+            Marshal.ReleaseComObject(oExcelApp)
+            oExcelApp = Nothing
+        End If
     End Sub
 
     ''' <summary>
@@ -1760,10 +1751,7 @@ Public Class CCompareExcel
         Catch exp As Exception
             mocException.HandleException(exp)
             ' A failed Open leaves the new instance hidden, so it is quit.
-            If oWorkbook Is Nothing And oExcelApp IsNot Nothing Then
-                oExcelApp.Quit()
-                Marshal.ReleaseComObject(oExcelApp)
-            End If
+            If oWorkbook Is Nothing Then QuitExcel(oExcelApp)
         End Try
 
     End Function
