@@ -10,10 +10,10 @@ Public Class GlobalGenTests
     End Sub
 
     ''' <summary>
-    ''' What this thread's BradeVik log holds so far.
+    ''' What this thread's BradeVik log, or the log of the writer given, holds so far.
     ''' </summary>
-    Private Shared Function LogText() As String
-        Dim oWriter = BradeVik.My.MyProject.Application.Log.DefaultFileLogWriter
+    Private Shared Function LogText(Optional ByVal oWriter As Microsoft.VisualBasic.Logging.FileLogTraceListener = Nothing) As String
+        If oWriter Is Nothing Then oWriter = BradeVik.My.MyProject.Application.Log.DefaultFileLogWriter
         oWriter.Flush()
         Using oStream As New FileStream(oWriter.FullLogFileName, FileMode.OpenOrCreate, FileAccess.Read, FileShare.ReadWrite),
               oReader As New StreamReader(oStream)
@@ -46,13 +46,8 @@ Public Class GlobalGenTests
         oException.WriteToLog = True
         oException.HandleException(New InvalidOperationException(sUnthrown))
         Assert.Contains(sUnthrown, LogText())
-        Dim oWriter = DrateZa.My.MyProject.Application.Log.DefaultFileLogWriter
         Call New DrateZa.cException().HandleException(New InvalidOperationException(sUnthrown))
-        oWriter.Flush()
-        Using oStream As New FileStream(oWriter.FullLogFileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite),
-              oReader As New StreamReader(oStream)
-            Assert.Contains(sUnthrown, oReader.ReadToEnd())
-        End Using
+        Assert.Contains(sUnthrown, LogText(DrateZa.My.MyProject.Application.Log.DefaultFileLogWriter))
     End Sub
 
     <Fact>
