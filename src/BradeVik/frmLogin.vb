@@ -172,7 +172,7 @@ Public Class frmLogin
 
     End Sub
 
-    Private Sub GroupBox2_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fraSystemPassword.Enter
+    Private Sub fraSystemPassword_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fraSystemPassword.Enter
 
     End Sub
 
