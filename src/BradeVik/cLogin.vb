@@ -470,11 +470,11 @@ Public Class cLogin
                     End If
                 Else
                     If msPassword = "" Then
-                        Dim sGetType As String = msUserId
+                        Dim sStoredUserId As String = msUserId
                         Dim sPass As String = msPassword
-                        moGlobalGen.DataSet_GetFieldValue(sGetType, moDs, 0, 0)
+                        moGlobalGen.DataSet_GetFieldValue(sStoredUserId, moDs, 0, 0)
                         moGlobalGen.DataSet_GetFieldValue(sPass, moDs, 0, 1)
-                        If (msUserId = sGetType) And (msPassword = sPass) Then
+                        If (msUserId = sStoredUserId) And (msPassword = sPass) Then
                             bValid = True
                         Else
                             msErrorMsg = Space(10) & GetLangString("Invalid Password.")
