@@ -575,12 +575,12 @@ Public Class cLogin
     End Sub
 
     Public Function DeleteUser() As Boolean
-        Dim bReturn As Boolean
+        Dim bDbConn As Boolean
         Dim bDelete As Boolean
         Dim sSqlQuery As String
 
         Try
-            bReturn = False
+            bDbConn = False
             bDelete = False
             msErrorMsg = GetLangString(66) & " " & msUserId
 
@@ -588,7 +588,7 @@ Public Class cLogin
 
                 If ValidateUser() Then
                     If SetConnection() Then
-                        bReturn = True
+                        bDbConn = True
                         sSqlQuery = "DELETE FROM [USERS] WHERE [UserId]='" & Replace(msUserId, "'", "''") & "'"
                         moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
                         bDelete = True
@@ -596,15 +596,15 @@ Public Class cLogin
                         DisplayErrMsg(msErrorMsg)
                     End If
                 End If
-                If bReturn Then
+                If bDbConn Then
                     moDatabase.CloseConnection()
-                    bReturn = False
+                    bDbConn = False
                 End If
             End If
         Catch ex As Exception
-            If bReturn Then
+            If bDbConn Then
                 moDatabase.CloseConnection()
-                bReturn = False
+                bDbConn = False
             End If
             bDelete = False
             moException.ShowMessage = True
@@ -640,7 +640,7 @@ Public Class cLogin
     End Function
 
     Public Function SavaUser() As Boolean
-        Dim bReturn As Boolean
+        Dim bDbConn As Boolean
         Dim bSave As Boolean
         Dim sSqlQuery As String
         Dim sEncPassword As String
@@ -650,12 +650,12 @@ Public Class cLogin
             EncryptPassword(sEncPassword)
 
             bSave = False
-            bReturn = False
+            bDbConn = False
 
             If msUserId <> "" Then
                 sSqlQuery = "INSERT INTO [Users] VALUES('" & Replace(msUserId, "'", "''") & "','" & sEncPassword & "','" & Replace(msUserPermissions, "'", "''") & "')"
                 If SetConnection() Then
-                    bReturn = True
+                    bDbConn = True
                     If Not moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery) Is Nothing Then
                         bSave = True
                         msErrorMsg = GetLangString(69)
@@ -663,14 +663,14 @@ Public Class cLogin
                     End If
                 End If
             End If
-            If bReturn Then
+            If bDbConn Then
                 moDatabase.CloseConnection()
-                bReturn = False
+                bDbConn = False
             End If
         Catch ex As Exception
-            If bReturn Then
+            If bDbConn Then
                 moDatabase.CloseConnection()
-                bReturn = False
+                bDbConn = False
             End If
             bSave = False
             moException.ShowMessage = True
