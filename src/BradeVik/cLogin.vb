@@ -771,8 +771,7 @@ Public Class cLogin
                 bReturn = False
 
                 If File.Exists(sConfigFile) = True Then
-                    Dim attributes As FileAttributes = File.GetAttributes(sConfigFile)
-                    If (attributes And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
+                    If (File.GetAttributes(sConfigFile) And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
                         sMsg = GetLangString(116) & " " & sConfigFile & " " & GetLangString(117)
                         MsgBox(sMsg, MsgBoxStyle.OkOnly, msCaption)
                         bReturn = False
