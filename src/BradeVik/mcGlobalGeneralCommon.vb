@@ -308,8 +308,7 @@ Public Class cGlobalGen
         Const QUOTE As String = "'"
 
         If Not sStr Is Nothing Then
-            Dim s As String = sStr.Trim
-            If String.IsNullOrEmpty(s) Then
+            If String.IsNullOrEmpty(sStr.Trim) Then
                 sTemp = "Null"
             ElseIf IsNumeric(sStr) Or IsDate(sStr) Then
                 sTemp = QUOTE & sStr & QUOTE
