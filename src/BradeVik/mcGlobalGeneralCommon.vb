@@ -303,15 +303,15 @@ Public Class cGlobalGen
     ''' Builds SQL literal text. Nothing or all-blank text gives the unquoted keyword Null.
     ''' </summary>
     Public Function QuotedString(ByVal sStr As String, Optional ByVal bDoNotStrip As Boolean = False) As String
-        Dim sTemp As String, sTemp2 As String
+        Dim sLiteral As String, sEscaped As String
         Dim i As Integer, sChar As String
         Const QUOTE As String = "'"
 
         If Not sStr Is Nothing Then
             If String.IsNullOrEmpty(sStr.Trim) Then
-                sTemp = "Null"
+                sLiteral = "Null"
             ElseIf IsNumeric(sStr) Or IsDate(sStr) Then
-                sTemp = QUOTE & sStr & QUOTE
+                sLiteral = QUOTE & sStr & QUOTE
             Else
                 ' Leading and trailing spaces are removed unless bDoNotStrip is True.
                 If bDoNotStrip Then
@@ -319,7 +319,7 @@ Public Class cGlobalGen
                     sStr = sStr.Trim
                 End If
 
-                sTemp2 = ""
+                sEscaped = ""
                 ''replace each quote with 2 quotes, so that the sql runs and does not give error.
                 If InStr(1, sStr, QUOTE) > 0 Then
                     For i = 1 To Len(sStr)
@@ -327,20 +327,20 @@ Public Class cGlobalGen
                         If sChar = QUOTE Then
                             sChar = sChar & sChar
                         End If
-                        sTemp2 = sTemp2 & sChar
+                        sEscaped = sEscaped & sChar
                     Next i
                 Else
-                    sTemp2 = sStr
+                    sEscaped = sStr
                 End If
 
                 ' Example: O'Brien gives 'O''Brien'.
-                sTemp = QUOTE & sTemp2 & QUOTE
+                sLiteral = QUOTE & sEscaped & QUOTE
             End If
         Else
-            sTemp = "Null"
+            sLiteral = "Null"
         End If
 
-        QuotedString = sTemp
+        QuotedString = sLiteral
 
     End Function
 
