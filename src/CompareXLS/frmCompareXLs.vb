@@ -14,7 +14,7 @@ Public Class frmCompareXLs
     Private mbLogHeaderWritten As Boolean
     Private msExcelFilePath As String
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCompareXLs_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mocException = New cException
         mocGlobalGen = New cGlobalGen
     End Sub
