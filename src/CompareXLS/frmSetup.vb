@@ -424,7 +424,7 @@ Public Class frmSetup
       End Try
    End Function
 
-   Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblMessage.Click
+   Private Sub lblMessage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblMessage.Click
 
    End Sub
 End Class
