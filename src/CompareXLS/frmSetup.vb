@@ -88,9 +88,9 @@ Public Class frmSetup
 
             ' 1 is the same sheet and 2 is separate sheets in the same workbook. Any other value
             ' falls through to the separate-workbook option.
-            If moCompareXLSSettings.OutPutReportOn = 1 Then
+            If moCompareXLSSettings.OutPutReportOn = eReportOutputOn.eReportPutSameSheet Then
                rdbOnSameSheet.Checked = True
-            ElseIf moCompareXLSSettings.OutPutReportOn = 2 Then
+            ElseIf moCompareXLSSettings.OutPutReportOn = eReportOutputOn.eReportPutNewSheetForEachLoop Then
                rdbOnDifferentSheetInSameExcel.Checked = True
             Else
                ' This option is hidden in the designer, yet it is still selected here for values
@@ -175,11 +175,11 @@ Public Class frmSetup
             ' Inverse of the mapping in LoadSettings: same sheet is 1, separate workbook is 3, and
             ' anything else is 2.
             If rdbOnSameSheet.Checked = True Then
-               moCompareXLSSettings.OutPutReportOn = 1
+               moCompareXLSSettings.OutPutReportOn = eReportOutputOn.eReportPutSameSheet
             ElseIf rdbOnDifferentExcel.Checked = True Then
-               moCompareXLSSettings.OutPutReportOn = 3
+               moCompareXLSSettings.OutPutReportOn = eReportOutputOn.eReportPutNewExcel
             Else
-               moCompareXLSSettings.OutPutReportOn = 2
+               moCompareXLSSettings.OutPutReportOn = eReportOutputOn.eReportPutNewSheetForEachLoop
             End If
 
             moCompareXLSSettings.ChangeColor = lblColor.BackColor
