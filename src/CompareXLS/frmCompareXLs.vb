@@ -231,13 +231,10 @@ Public Class frmCompareXLs
     End Sub
 
     Private Sub btnSelectExcelFile2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectExcelFile2.Click
-        Dim sFileFilter As String = ""
-        Dim bResult As Boolean
+        Dim sFilePath As String = ""
 
-        bResult = OpenFileDialogAndValidate(sFileFilter)
-
-        If bResult Then
-            lblExcel2.Text = sFileFilter
+        If OpenFileDialogAndValidate(sFilePath) Then
+            lblExcel2.Text = sFilePath
         Else
             lblExcel2.Text = ""
         End If
@@ -245,13 +242,10 @@ Public Class frmCompareXLs
     End Sub
 
     Private Sub btnSelectExcelFile1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectExcelFile1.Click
-        Dim sFileFilter As String = ""
-        Dim bResult As Boolean
+        Dim sFilePath As String = ""
 
-        bResult = OpenFileDialogAndValidate(sFileFilter)
-
-        If bResult Then
-            lblExcel1.Text = sFileFilter
+        If OpenFileDialogAndValidate(sFilePath) Then
+            lblExcel1.Text = sFilePath
         Else
             lblExcel1.Text = ""
         End If
