@@ -134,7 +134,7 @@ Public Class frmCompareXLs
     End Sub
 
     Private Function OpenLogFile() As Boolean
-        Dim sErrMsg As String = ""
+        Dim sLogHeader As String = ""
         Dim sLogFileName As String
         Dim sMsg, sHORs, sCaption As String
         sCaption = ""
@@ -166,8 +166,8 @@ Public Class frmCompareXLs
                     sHORs = StrDup(100, "-")
                     sMsg = Trim(Application.ProductName)
                     sMsg = sMsg & vbCrLf & "Start Date and Time : " & Now() & vbCrLf & "Excel File Name 1: " & lblExcel1.Text & " Excel File Name 2: " & lblExcel2.Text
-                    sErrMsg = sErrMsg & sHORs & vbCrLf & sMsg & vbCrLf & sHORs
-                    PrintLine(miLogFileNum, sErrMsg)
+                    sLogHeader = sLogHeader & sHORs & vbCrLf & sMsg & vbCrLf & sHORs
+                    PrintLine(miLogFileNum, sLogHeader)
                     mbLogHeaderWritten = True
                 End If
             End If
