@@ -47,11 +47,8 @@ Public Class frmMain
         If IO.File.Exists(Application.StartupPath & "\InternalVersion.txt") = True Then
 
             Dim sr As IO.StreamReader = New IO.StreamReader(Application.StartupPath & "\InternalVersion.txt")
-            Dim sString As String
 
-            sString = sr.ReadLine
-
-            Me.Text = Me.Text & "--- " & sString
+            Me.Text = Me.Text & "--- " & sr.ReadLine
             sr.Close()
             sr = Nothing
 
