@@ -3,7 +3,7 @@ Public Class frmCompareMultipleXLS
 #Region " Structure and Member Variables of frmCompareMultipleXLS"
 
     Dim WithEvents mobjCompare As New CCompareExcel
-    Dim mfrmTemp As frmShowProgress
+    Dim mfrmProgress As frmShowProgress
     Dim moCException As New BradeVik.cException
     Dim mbDialogOpen As Boolean
 #End Region
@@ -189,10 +189,10 @@ Public Class frmCompareMultipleXLS
                 End If
             End If
             Application.DoEvents()
-            mfrmTemp = New frmShowProgress
-            AddHandler mfrmTemp.StopCompareEvent, AddressOf StopCompareEvent
-            AddHandler mfrmTemp.StartCompareEvent, AddressOf StartCompareEvent
-            mfrmTemp.ShowDialog()
+            mfrmProgress = New frmShowProgress
+            AddHandler mfrmProgress.StopCompareEvent, AddressOf StopCompareEvent
+            AddHandler mfrmProgress.StartCompareEvent, AddressOf StartCompareEvent
+            mfrmProgress.ShowDialog()
         Catch ex As Exception
             moCException.HandleException(ex)
         End Try
@@ -206,15 +206,15 @@ Public Class frmCompareMultipleXLS
             ' A row count above zero means a sheet is being compared, so Stop is enabled only
             ' then. Zero or less clears the size text and disables Stop.
             If iMaxRows > 0 Then
-                mfrmTemp.MessageForRowsAndCols = "Max Rows to compare " & iMaxRows & " Max columns to compare " & iMaxCols
-                mfrmTemp.btnStop.Enabled = True
+                mfrmProgress.MessageForRowsAndCols = "Max Rows to compare " & iMaxRows & " Max columns to compare " & iMaxCols
+                mfrmProgress.btnStop.Enabled = True
             Else
-                mfrmTemp.MessageForRowsAndCols = ""
-                mfrmTemp.btnStop.Enabled = False
+                mfrmProgress.MessageForRowsAndCols = ""
+                mfrmProgress.btnStop.Enabled = False
             End If
 
-            mfrmTemp.Message = sMsg
-            mfrmTemp.Refresh()
+            mfrmProgress.Message = sMsg
+            mfrmProgress.Refresh()
         Catch ex As Exception
             moCException.HandleException(ex)
         End Try
@@ -224,8 +224,8 @@ Public Class frmCompareMultipleXLS
         Try
             mobjCompare.StopComparing()
             ' Closing the progress form ends its ShowDialog in cmdStartCompare_Click.
-            mfrmTemp.Close()
-            mfrmTemp = Nothing
+            mfrmProgress.Close()
+            mfrmProgress = Nothing
         Catch ex As Exception
             moCException.HandleException(ex)
         End Try
@@ -268,10 +268,10 @@ Public Class frmCompareMultipleXLS
                 ' file. Both files must have the same number of sheets.
                 If oDTExcel1.Rows.Count <> oDTExcel2.Rows.Count Then
                     MsgBox("Number of sheets in selected xls files is not same. Cannot continue. You may choose individual sheets to compare")
-                    If mfrmTemp IsNot Nothing Then
-                        mfrmTemp.Close()
+                    If mfrmProgress IsNot Nothing Then
+                        mfrmProgress.Close()
                     End If
-                    mfrmTemp = Nothing
+                    mfrmProgress = Nothing
                     Exit Sub
                 End If
 
@@ -322,17 +322,17 @@ Public Class frmCompareMultipleXLS
             ' CompareResult is True.
             Me.cmdShowCpmparison.Enabled = True
 
-            If mfrmTemp IsNot Nothing Then
-                mfrmTemp.Close()
+            If mfrmProgress IsNot Nothing Then
+                mfrmProgress.Close()
             End If
-            mfrmTemp = Nothing
+            mfrmProgress = Nothing
 
         Catch ex As Exception
             Me.moCException.HandleException(ex)
-            If mfrmTemp IsNot Nothing Then
-                mfrmTemp.Close()
+            If mfrmProgress IsNot Nothing Then
+                mfrmProgress.Close()
             End If
-            mfrmTemp = Nothing
+            mfrmProgress = Nothing
         End Try
     End Sub
 #End Region
