@@ -537,7 +537,7 @@ Public Class CCompareExcel
         Dim oRng2 As Excel.Range = Nothing
         Dim bMatchingRowCol As Boolean = True
         Dim oRange As Excel.Range = Nothing
-        Dim oTplString As String
+        Dim sStatusMsg As String
         RowWiseCompare = False
         Try
 
@@ -601,9 +601,9 @@ Public Class CCompareExcel
                         ' rows; the branch where the first sheet is longer compares them cell by
                         ' cell.
                         If mobjExcel1.WorksheetFunction.CountA(oRng1.Rows(i + 1)) = 0 And If(mobjExcel2, mobjExcel1).WorksheetFunction.CountA(oRng2.Rows(i + 1)) = 0 Then
-                            oTplString = "Skiping blank row " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & i
+                            sStatusMsg = "Skiping blank row " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & i
 
-                            RaiseEvent HandleCompareStatus(oTplString, iRows2, iCols2)
+                            RaiseEvent HandleCompareStatus(sStatusMsg, iRows2, iCols2)
 
                         Else
 
@@ -701,7 +701,7 @@ Public Class CCompareExcel
     Private Sub HandleColumnsInRowWiseCompare(ByVal oExcelSheet1 As Excel.Worksheet, ByVal oExcelSheet2 As Excel.Worksheet, ByVal oRange1 As Excel.Range, ByVal oRange2 As Excel.Range, ByVal iRowIndex1 As Integer, ByRef bMatchingRowCol As Boolean, ByVal iTotalRows2 As Integer, ByVal iTotalColCt2 As Integer, ByVal iTotalColCt1 As Integer)
         Dim j As Integer
 
-        Dim oTplString As String
+        Dim sStatusMsg As String
         If iTotalColCt2 > iTotalColCt1 Then
             For j = 0 To iTotalColCt2 - 1
                 If j >= iTotalColCt1 Then
@@ -719,8 +719,8 @@ Public Class CCompareExcel
                     Call CompareCells(oRange1.Cells(iRowIndex1 + 1, j + 1), oRange2.Cells(iRowIndex1 + 1, j + 1), bMatchingRowCol)
                 End If
 
-                oTplString = "Comparing Sheets " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & iRowIndex1 & " Col " & j
-                RaiseEvent HandleCompareStatus(oTplString, iTotalRows2, iTotalColCt2)
+                sStatusMsg = "Comparing Sheets " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & iRowIndex1 & " Col " & j
+                RaiseEvent HandleCompareStatus(sStatusMsg, iTotalRows2, iTotalColCt2)
             Next j
 
             System.Windows.Forms.Application.DoEvents()
@@ -742,8 +742,8 @@ Public Class CCompareExcel
                     Call CompareCells(oRange1.Cells(iRowIndex1 + 1, j + 1), oRange2.Cells(iRowIndex1 + 1, j + 1), bMatchingRowCol)
                 End If
 
-                oTplString = "Comparing Sheets " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & iRowIndex1 & " Col " & j
-                RaiseEvent HandleCompareStatus(oTplString, iTotalRows2, iTotalColCt1)
+                sStatusMsg = "Comparing Sheets " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & iRowIndex1 & " Col " & j
+                RaiseEvent HandleCompareStatus(sStatusMsg, iTotalRows2, iTotalColCt1)
             Next j
 
             System.Windows.Forms.Application.DoEvents()
@@ -766,7 +766,7 @@ Public Class CCompareExcel
         Dim oRng2 As Excel.Range = Nothing
         Dim bMatchingRowCol As Boolean = True
         Dim oRange As Excel.Range = Nothing
-        Dim oTplString As String
+        Dim sStatusMsg As String
         ColumnWiseCompare = False
         Try
             iRows1 = oExcelSheet1.UsedRange.Rows.Count
@@ -821,8 +821,8 @@ Public Class CCompareExcel
                         ' Both columns blank in the used range means the column is skipped and
                         ' left marked as matching. Only this branch skips blank columns.
                         If mobjExcel1.WorksheetFunction.CountA(oRng1.Columns(j + 1)) = 0 And If(mobjExcel2, mobjExcel1).WorksheetFunction.CountA(oRng2.Columns(j + 1)) = 0 Then
-                            oTplString = "Skiping blank column" & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Column " & j
-                            RaiseEvent HandleCompareStatus(oTplString, iRows2, iCols2)
+                            sStatusMsg = "Skiping blank column" & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Column " & j
+                            RaiseEvent HandleCompareStatus(sStatusMsg, iRows2, iCols2)
 
                         Else
                             Call HandleRowsInColumnwiseCompare(oExcelSheet1, oExcelSheet2, oRng1, oRng2, j, bMatchingRowCol, iCols2, iRows2, iRows1)
@@ -918,7 +918,7 @@ Public Class CCompareExcel
     ''' </summary>
     Private Sub HandleRowsInColumnwiseCompare(ByVal oExcelSheet1 As Excel.Worksheet, ByVal oExcelSheet2 As Excel.Worksheet, ByVal oRange1 As Excel.Range, ByVal oRange2 As Excel.Range, ByVal iColIndex As Integer, ByRef bMatchingRowCol As Boolean, ByVal iTotalColCt2 As Integer, ByVal iTotalRows2 As Integer, ByVal iTotalRows1 As Integer)
         Dim i As Integer
-        Dim oTplString As String
+        Dim sStatusMsg As String
 
         If iTotalRows2 > iTotalRows1 Then
             For i = 0 To iTotalRows2 - 1
@@ -936,8 +936,8 @@ Public Class CCompareExcel
                     Call CompareCells(oRange1.Cells(i + 1, iColIndex + 1), oRange2.Cells(i + 1, iColIndex + 1), bMatchingRowCol)
                 End If
 
-                oTplString = "Comparing Sheets " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & i & " Col " & iColIndex
-                RaiseEvent HandleCompareStatus(oTplString, iTotalRows2, iTotalColCt2)
+                sStatusMsg = "Comparing Sheets " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & i & " Col " & iColIndex
+                RaiseEvent HandleCompareStatus(sStatusMsg, iTotalRows2, iTotalColCt2)
             Next
         Else
 
@@ -959,8 +959,8 @@ Public Class CCompareExcel
 
                 End If
 
-                oTplString = "Comparing Sheets " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & i & " Col " & iColIndex
-                RaiseEvent HandleCompareStatus(oTplString, iTotalRows2, iTotalColCt2)
+                sStatusMsg = "Comparing Sheets " & oExcelSheet1.Name & " And " & oExcelSheet2.Name & " Row " & i & " Col " & iColIndex
+                RaiseEvent HandleCompareStatus(sStatusMsg, iTotalRows2, iTotalColCt2)
 
             Next i
 
