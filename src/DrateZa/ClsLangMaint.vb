@@ -720,7 +720,7 @@ Public Class ClsLangMaint
     End Sub
 
     Public Function GetLanguageString(ByRef valSearch As String) As String
-        Dim iMsgCnt As Short
+        Dim iMsgNo As Short
         Dim sMsgString As String = ""
 
         ' Text that is not a number is returned unchanged, so literal strings can be passed where
@@ -729,13 +729,13 @@ Public Class ClsLangMaint
             sMsgString = valSearch
         Else
             ' The number must fit in a Short, which is at most 32767.
-            iMsgCnt = CType(valSearch, Short)
+            iMsgNo = CType(valSearch, Short)
             ' When no count is set, the upper bound of the array is used instead. Numbers above
             ' the count return an empty string.
             If miLangMsgCnt = 0 Then
                 miLangMsgCnt = UBound(mMessageRcd)
             End If
-            If iMsgCnt <= miLangMsgCnt Then
+            If iMsgNo <= miLangMsgCnt Then
                 sMsgString = Trim(mMessageRcd(valSearch).Message)
             End If
         End If
