@@ -1000,7 +1000,7 @@ Public Class ClsLangMaint
         Dim iMsgCtr As Integer
         Dim iMsgCtr1 As Integer
         Dim Record As String
-        Dim sFilename As String
+        Dim sVersion As String
         Dim i As Short
         Dim iDmyLangFileId As Short
         Dim dMsgDate As Date
@@ -1030,9 +1030,9 @@ Public Class ClsLangMaint
                 Record = Space(8)
                 FileGet(iFileNum, Record)
                 FileGet(iFileNum, VersionNo)
-                ' sFilename here holds the version number as text, for example 1.5 becomes "1.50".
-                sFilename = Format(VersionNo, "#0.00")
-                msDisplayString = UCase(msLangFileID) & " :" & msLangFile & " " & Record & " " & sFilename
+                ' sVersion here holds the version number as text, for example 1.5 becomes "1.50".
+                sVersion = Format(VersionNo, "#0.00")
+                msDisplayString = UCase(msLangFileID) & " :" & msLangFile & " " & Record & " " & sVersion
                 FileGet(iFileNum, iMsgCtr)
                 miLangMsgCnt = iMsgCtr
                 If miLangMsgCnt = 0 Then
