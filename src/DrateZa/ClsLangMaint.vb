@@ -378,7 +378,7 @@ Public Class ClsLangMaint
             Array.Sort(lasAllSettings)
             iIdx = Array.BinarySearch(lasAllSettings, msSTARTLANGSECTION)
             If iIdx >= 0 Then
-                lsTmp = CType(loConfigSettings.Item(msSTARTLANGSECTION).Value, String)
+                lsTmp = loConfigSettings.Item(msSTARTLANGSECTION).Value
             Else
                 lsTmp = ""
             End If
@@ -393,7 +393,7 @@ Public Class ClsLangMaint
                 lsKey = msLANGNAMEKEY & CType(i, String)
                 iIdx = Array.BinarySearch(lasAllSettings, lsKey)
                 If iIdx >= 0 Then
-                    lsLangName = CType(loConfigSettings.Item(lsKey).Value, String)
+                    lsLangName = loConfigSettings.Item(lsKey).Value
                 Else
                     lsLangName = ""
                 End If
@@ -404,14 +404,14 @@ Public Class ClsLangMaint
                     lsKey = msFONTNAMEKEY & CType(i, String)
                     iIdx = Array.BinarySearch(lasAllSettings, lsKey)
                     If iIdx >= 0 Then
-                        lsFontName = CType(loConfigSettings.Item(lsKey).Value, String)
+                        lsFontName = loConfigSettings.Item(lsKey).Value
                     Else
                         lsFontName = ""
                     End If
                     lsKey = msFONTCHARSETKEY & CType(i, String)
                     iIdx = Array.BinarySearch(lasAllSettings, lsKey)
                     If iIdx >= 0 Then
-                        lsTmp = CType(loConfigSettings.Item(lsKey).Value, String)
+                        lsTmp = loConfigSettings.Item(lsKey).Value
                         If lsTmp <> "" Then
                             nFontChar = CType(loConfigSettings.Item(lsKey).Value, Single)
                         Else
@@ -424,7 +424,7 @@ Public Class ClsLangMaint
                     lsKey = msFONTSIZEKEY & CType(i, String)
                     iIdx = Array.BinarySearch(lasAllSettings, lsKey)
                     If iIdx >= 0 Then
-                        lsTmp = CType(loConfigSettings.Item(lsKey).Value, String)
+                        lsTmp = loConfigSettings.Item(lsKey).Value
                         If lsTmp <> "" Then
                             nFontSize = CType(lsTmp, Single)
                         Else
@@ -438,7 +438,7 @@ Public Class ClsLangMaint
                     lsKey = msLANGIDKEY & CType(i, String)
                     iIdx = Array.BinarySearch(lasAllSettings, lsKey)
                     If iIdx >= 0 Then
-                        lsLangID = CType(loConfigSettings.Item(lsKey).Value, String)
+                        lsLangID = loConfigSettings.Item(lsKey).Value
                     Else
                         lsLangID = ""
                     End If
