@@ -1066,9 +1066,9 @@ Public Class ClsLangMaint
                             mMessageRcd(i).MessageID = i
                             mMessageRcd(i).Message = CType(Record, Char())
                             mMessageRcd(i).MessageDate = dMsgDate
-                            dRow("Id") = CType(i, Int16)
-                            dRow("Date") = CType(dMsgDate, DateTime)
-                            dRow("Message") = CType(Trim(Record), String)
+                            dRow("Id") = i
+                            dRow("Date") = dMsgDate
+                            dRow("Message") = Trim(Record)
                             mFillDataTable.Rows.Add(dRow)
                         End With
                     Catch loe As Exception
@@ -1130,9 +1130,9 @@ Public Class ClsLangMaint
                                             mMessageRcd(i).MessageID = i
                                             mMessageRcd(i).Message = CType(Record, Char())
                                             mMessageRcd(i).MessageDate = ldtMsgDate
-                                            dRow("Id") = CType(i, Int16)
-                                            dRow("Date") = CType(ldtMsgDate, DateTime)
-                                            dRow("Message") = CType(Trim(Record), String)
+                                            dRow("Id") = i
+                                            dRow("Date") = ldtMsgDate
+                                            dRow("Message") = Trim(Record)
                                             mFillDataTable.Rows.Add(dRow)
                                             bOccurred = True
                                         End With
