@@ -356,7 +356,7 @@ Public Class ClsLangMaint
     End Sub
     Public Sub LoadLangDefinitions()
         ' Index 0 is never used. Slots run from 1 to 11, the same as miTOTALLANGUAGES.
-        ReDim mLangDefinition(11)
+        ReDim mLangDefinition(miTOTALLANGUAGES)
         Try
             Dim i As Integer, iIdx As Integer
             Dim nFontChar As Single, nFontSize As Single
