@@ -821,12 +821,12 @@ Public Class ClsLangMaint
                 ' Any language but the first slot falls back to the English file and stores that
                 ' choice. When English itself is missing, this returns False rather than trying
                 ' again.
-                If mnCurLangPtr <> 1 Then
+                If mnCurLangPtr <> miLANG_DEFINITION Then
                     'enforce language file requirement for english language file
                     'but defaults to english language if language file is
                     'missing
                     MsgBox(msLangFile & vbCrLf & "Language file not found. English file will be used")
-                    mnCurLangPtr = 1
+                    mnCurLangPtr = miLANG_DEFINITION
                     msLangId = "ENG"
                     If LoadLanguageFile() Then
                         SetCurrentLangPointer(msLangId)
@@ -1171,7 +1171,7 @@ Public Class ClsLangMaint
                     'but defaults to english language if language file is
                     'missing
 
-                    mnCurLangPtr = 1
+                    mnCurLangPtr = miLANG_DEFINITION
                     msLangId = "ENG"
                     If LoadLanguageFileNewFormat() Then
                         SetCurrentLangPointer(msLangId)
