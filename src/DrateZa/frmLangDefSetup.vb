@@ -121,7 +121,7 @@ Public Class frmLangDefSetup
             mobjLangMaint = New ClsLangMaint
             miModeOfOperation = mobjLangMaint.ModeOfOperation
 
-            If miModeOfOperation = 1 Then
+            If miModeOfOperation = ClsLangMaint.OperationMode.iSelection Then
                 Me.Text = "Language Selection"
                 fraLangDefinition.Visible = False
                 cmdAdd.Visible = False
@@ -143,7 +143,7 @@ Public Class frmLangDefSetup
 
             ' This has to run after SetInitialState, because ClearAllValues blanks
             ' cboLanguage.Text.
-            If miModeOfOperation = 1 Then
+            If miModeOfOperation = ClsLangMaint.OperationMode.iSelection Then
                 cboLanguage.Text = msCurrentLanguage
             End If
 
@@ -266,7 +266,7 @@ Public Class frmLangDefSetup
             sLangId = oLanguage.LangId
 
             ' Mode 2 fills the edit fields. Selection mode only remembers the id for Accept.
-            If miModeOfOperation = 2 Then
+            If miModeOfOperation = ClsLangMaint.OperationMode.iSetup Then
                 With mobjLangMaint
                     For iLang = 1 To .TotalLanguages
                         If sLangId = .LanguageID(iLang) Then
@@ -359,7 +359,7 @@ Public Class frmLangDefSetup
 
         Try
             'to add, update language
-            If miModeOfOperation = 2 Then
+            If miModeOfOperation = ClsLangMaint.OperationMode.iSetup Then
                 bProceed = True
 
                 ' The duplicate check only runs when adding. IsDupliate shows its own message, so
@@ -507,7 +507,7 @@ Public Class frmLangDefSetup
         txtLangName.Enabled = False
         cmdChangeFont.Enabled = False
 
-        If miModeOfOperation = 1 Then
+        If miModeOfOperation = ClsLangMaint.OperationMode.iSelection Then
             cmdAccept.Enabled = True
         End If
     End Sub
