@@ -158,7 +158,7 @@ Public Class frmLangDefSetup
     ''' </summary>
     Private Sub FillLanguages()
         Dim iPointer As Integer
-        Dim iLangCount As Integer
+        Dim iLang As Integer
         Dim sLanguageId As String
         Dim sLanguageName As String
         Dim oLngList As New System.Collections.ArrayList
@@ -174,16 +174,16 @@ Public Class frmLangDefSetup
             ' Indexes into ClsLangMaint start at 1. Entries with an empty name are skipped, so
             ' list positions do not match those indexes, and entries are looked up by LangId
             ' instead.
-            For iLangCount = 1 To mobjLangMaint.TotalLanguages
-                If mobjLangMaint.LanguageName(iLangCount) <> "" Then
-                    sLanguageName = mobjLangMaint.LanguageName(iLangCount)
-                    sLanguageId = mobjLangMaint.LanguageID(iLangCount)
+            For iLang = 1 To mobjLangMaint.TotalLanguages
+                If mobjLangMaint.LanguageName(iLang) <> "" Then
+                    sLanguageName = mobjLangMaint.LanguageName(iLang)
+                    sLanguageId = mobjLangMaint.LanguageID(iLang)
                     oLngList.Add(New LangDef(sLanguageName, sLanguageId))
-                    If iLangCount = iPointer Then
+                    If iLang = iPointer Then
                         msCurrentLanguage = sLanguageName
                     End If
                 End If
-            Next iLangCount
+            Next iLang
 
         Catch ex As Exception
             moException.HandleException(ex)
