@@ -19,7 +19,7 @@ Public Class cSpellCheck
         Dim oWordApp As Object = Nothing
         Try
             Dim oDoc As Object
-            Dim doHTMLText As IDataObject
+            Dim doClipboardData As IDataObject
 
             If sStr = "" Then Exit Function
 
@@ -41,10 +41,10 @@ Public Class cSpellCheck
                 .CheckSpelling()
 
                 .Content.Copy()
-                doHTMLText = Clipboard.GetDataObject
+                doClipboardData = Clipboard.GetDataObject
                 ' Without a text format on the clipboard, sStr keeps its original value.
-                If doHTMLText.GetDataPresent(DataFormats.Text) Then
-                    sStr = doHTMLText.GetData(DataFormats.Text)
+                If doClipboardData.GetDataPresent(DataFormats.Text) Then
+                    sStr = doClipboardData.GetData(DataFormats.Text)
                 End If
 
                 ' Marking the document saved lets Close run without a save prompt.
@@ -77,7 +77,7 @@ Public Class cSpellCheck
         Dim oWordApp As Object = Nothing
         Try
             Dim oDoc As Object
-            Dim doHTMLText As IDataObject
+            Dim doClipboardData As IDataObject
 
             If sStr = "" Then Exit Function
 
@@ -97,9 +97,9 @@ Public Class cSpellCheck
                 .CheckSpelling()
 
                 .Content.Copy()
-                doHTMLText = Clipboard.GetDataObject
-                If doHTMLText.GetDataPresent(DataFormats.Text) Then
-                    sStr = doHTMLText.GetData(DataFormats.Text)
+                doClipboardData = Clipboard.GetDataObject
+                If doClipboardData.GetDataPresent(DataFormats.Text) Then
+                    sStr = doClipboardData.GetData(DataFormats.Text)
                 End If
 
                 .Saved = True
