@@ -28,7 +28,7 @@ Public Class cSpellCheck
             oDoc = oWordApp.Documents.Add
 
             oWordApp.Visible = False
-            oWordApp.WindowState = 0
+            oWordApp.WindowState = Word.WdWindowState.wdWindowStateNormal
             ' Places the Word window off screen.
             oWordApp.Top = -3000
 
@@ -85,7 +85,7 @@ Public Class cSpellCheck
             oDoc = oWordApp.Documents.Add
 
             oWordApp.Visible = False
-            oWordApp.WindowState = 0
+            oWordApp.WindowState = Word.WdWindowState.wdWindowStateNormal
             oWordApp.Top = -3000
 
             Clipboard.SetDataObject(sStr)
