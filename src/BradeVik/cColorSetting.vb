@@ -518,12 +518,12 @@ Public Class cColorSetting
     ''' </summary>
     Public Sub ApplyColor_ForValueChange(ByVal Container As Control)
         Dim oControl As Control
-        Dim al2 As New System.EventHandler(AddressOf ValueChangeColor)
+        Dim oValueChangeHandler As New System.EventHandler(AddressOf ValueChangeColor)
 
         Try
             For Each oControl In Container.Controls
                 If TypeOf oControl Is TextBox Then
-                    AddHandler oControl.TextChanged, al2
+                    AddHandler oControl.TextChanged, oValueChangeHandler
                 End If
                 If oControl.Controls.Count <> 0 Then
                     ApplyColor_ForValueChange(oControl)
