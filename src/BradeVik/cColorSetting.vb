@@ -552,7 +552,7 @@ Public Class cColorSetting
         ' First-run values as signed ARGB integers, in index order. For example,
         ' Color.White.ToArgb() is -1 (0xFFFFFFFF) and Color.Black.ToArgb() is -16777216
         ' (0xFF000000).
-        Dim miSetColors() As Integer = {Color.White.ToArgb(), Color.FromArgb(239, 237, 222).ToArgb(), _
+        Dim iFirstRunColors() As Integer = {Color.White.ToArgb(), Color.FromArgb(239, 237, 222).ToArgb(), _
                            Color.White.ToArgb(), Color.FromArgb(49, 106, 197).ToArgb(), _
                             Color.Black.ToArgb(), Color.FromArgb(255, 255, 204).ToArgb(), _
                             Color.White.ToArgb(), Color.FromArgb(239, 237, 222).ToArgb(), _
@@ -579,14 +579,14 @@ Public Class cColorSetting
                     j = Array.BinarySearch(ArrAllKeys, msDefaultColorKey(i))
                     If j < 0 Then
                         ' The Integer is stored as its text, so white is written as "-1".
-                        colorKey.Add(msDefaultColorKey(i), miSetColors(i))
+                        colorKey.Add(msDefaultColorKey(i), iFirstRunColors(i))
                     End If
                 Next
                 For i = 0 To miTotalColor - 1
                     ' If a key did not exist: add it, with default color.
                     j = Array.BinarySearch(ArrAllKeys, msColorKey(i))
                     If j < 0 Then
-                        colorKey.Add(msColorKey(i), miSetColors(i))
+                        colorKey.Add(msColorKey(i), iFirstRunColors(i))
                     End If
                 Next
                 'Save and then retrieve the new settings
