@@ -255,7 +255,7 @@ Public Class frmColorSettings
                 For iCount = 0 To cColorSetting.NoOfColorSet - 1
                     ' Column 2 is the colour column (miColor). Colours are stored as ARGB
                     ' integers.
-                    cColorSetting.SetColors(iCount) = .Rows(iCount).Cells(2).Style.BackColor.ToArgb
+                    cColorSetting.SetColors(iCount) = .Rows(iCount).Cells(miColor).Style.BackColor.ToArgb
                 Next
             End With
             ' When the save fails, mbColorSettingChanged stays True. FormClosing relies on this to
