@@ -422,9 +422,9 @@ Public Class cExcelClass
 
         ' 1 puts the logo on the left and 2 on the right. Any other value centres it. These
         ' match miLeftAlign and miRightAlign.
-        If iLogoAlignment = 1 Then
+        If iLogoAlignment = miLeftAlign Then
             moWorkSheet.Shapes.Item(iShapeCount).Left = nRow.Left
-        ElseIf iLogoAlignment = 2 Then
+        ElseIf iLogoAlignment = miRightAlign Then
             ' The block always starts at column 1, so its width is measured from the sheet's
             ' left edge.
             moWorkSheet.Shapes.Item(iShapeCount).Left = nRow.Width - moWorkSheet.Shapes.Item(iShapeCount).Width
