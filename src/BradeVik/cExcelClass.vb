@@ -1138,16 +1138,16 @@ Public Class cExcelClass
             Select Case value
 
                 ' 2 is Excel's text format.
-                Case 2
+                Case Format.String_Format
 
                     msFormat = "@"
 
-                Case 1
+                Case Format.Numeric_Format
 
                     ' 1 shows two decimals: 3.14159 displays as 3.14.
                     msFormat = "#0.00"
 
-                Case 3
+                Case Format.Date_Format
 
                     ' 3 stores the current date as text, not a format pattern. Any other value
                     ' leaves msFormat as it was.
