@@ -67,7 +67,7 @@ Public Class cExcelClass
     Dim miRangeIndex As Integer
     Dim moRangeBackColor As Color
     Dim moRangeForeColor As Color
-    Dim moObject As Object
+    Dim moRangeValue As Object
 
     Dim msPageHeader As String ' For The Page Header Text
     Dim miPageHeaderAlignment As Windows.Forms.HorizontalAlignment 'Index for the window header aligntment
@@ -688,7 +688,7 @@ Public Class cExcelClass
             oNewRange.Cells.HorizontalAlignment = MSXL.XlHAlign.xlHAlignCenter
             ' A single value assigned to a multi-cell range fills every cell with it, and
             ' RangeValue supplies that value.
-            oNewRange.Value = moObject
+            oNewRange.Value = moRangeValue
 
         Catch ex As Exception
 
@@ -1128,7 +1128,7 @@ Public Class cExcelClass
     End Property
     Public WriteOnly Property RangeValue() As Object  '  specifying range of data
         Set(ByVal value As Object)
-            moObject = value
+            moRangeValue = value
         End Set
     End Property
 
