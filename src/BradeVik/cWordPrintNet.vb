@@ -518,7 +518,7 @@ InitErr:
         Dim sCellText As String
         Dim vPasteText As Object
         Dim iDelminatorPos As Short
-        Dim bPassedPictDel As Boolean
+        Dim bTableSplit As Boolean
         Dim iEndCharPos As Short
         Dim bAborted As Boolean
         Dim sData As String
@@ -582,12 +582,12 @@ InitErr:
         'append text to doc
         mwrdApp.Selection.EndKey(Unit:=word.WdUnits.wdStory)
         ' When the document already ends inside a table, the split gives a paragraph outside it to
-        ' insert into; bPassedPictDel records this so the extra character is deleted after
+        ' insert into; bTableSplit records this so the extra character is deleted after
         ' conversion.
         If mwrdApp.Selection.Information(word.WdInformation.wdWithInTable) Then
             'already in table, add new row at end of table
             mwrdApp.Selection.SplitTable()
-            bPassedPictDel = True
+            bTableSplit = True
         Else
             mwrdApp.Selection.TypeParagraph()
         End If
@@ -687,7 +687,7 @@ InitErr:
 
         End If
         If Not mwrdApp.Selection.Information(word.WdInformation.wdWithInTable) Or _
-                bPassedPictDel Then
+                bTableSplit Then
             ' This removes the extra character left by the paragraph break or the split; borders
             ' are then cleared again on the last table of the selection.
             mwrdApp.Selection.Delete(Unit:=word.WdUnits.wdCharacter, Count:=1)
