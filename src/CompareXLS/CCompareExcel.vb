@@ -624,14 +624,12 @@ Public Class CCompareExcel
                     ' from the used ranges. A failure to hide is ignored.
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
-                            If 2 > 1 Then
-                                oRange = oRng1.Rows(i + 1)
-                                oRange.EntireRow.Hidden = True
+                            oRange = oRng1.Rows(i + 1)
+                            oRange.EntireRow.Hidden = True
 
 
-                                oRange = oRng2.Rows(i + 1)
-                                oRange.EntireRow.Hidden = True
-                            End If
+                            oRange = oRng2.Rows(i + 1)
+                            oRange.EntireRow.Hidden = True
                         Catch exp As Exception
                         End Try
                     End If
@@ -662,15 +660,11 @@ Public Class CCompareExcel
 
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
-                            If 2 > 1 Then
+                            oRange = oRng1.Rows(i + 1)
+                            oRange.EntireRow.Hidden = True
 
-
-                                oRange = oRng1.Rows(i + 1)
-                                oRange.EntireRow.Hidden = True
-
-                                oRange = oRng2.Rows(i + 1)
-                                oRange.EntireRow.Hidden = True
-                            End If
+                            oRange = oRng2.Rows(i + 1)
+                            oRange.EntireRow.Hidden = True
                         Catch exp As Exception
                         End Try
                     End If
@@ -840,15 +834,11 @@ Public Class CCompareExcel
                     ' UsedRange, so the columns are taken from the used ranges.
                     If bMatchingRowCol And moCompareXLSSettings.HideMatchingRowCol = True Then
                         Try
-                            If 2 > 1 Then
+                            oRange = oRng1.Columns(j + 1)
+                            oRange.EntireColumn.Hidden = True
 
-
-                                oRange = oRng1.Columns(j + 1)
-                                oRange.EntireColumn.Hidden = True
-
-                                oRange = oRng2.Columns(j + 1)
-                                oRange.EntireColumn.Hidden = True
-                            End If
+                            oRange = oRng2.Columns(j + 1)
+                            oRange.EntireColumn.Hidden = True
                         Catch exp As Exception
                         End Try
                     End If
