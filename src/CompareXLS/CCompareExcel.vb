@@ -1074,7 +1074,6 @@ Public Class CCompareExcel
                 If ocell1.Font.Name.Equals(DBNull.Value) Or ocell2.Font.Name.Equals(DBNull.Value) Then
                     If ocell1.Font.Name.Equals(DBNull.Value) Then
 
-                        miCurrReportRow = miCurrReportRow
                         moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                         moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                         moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1092,7 +1091,6 @@ Public Class CCompareExcel
                     End If
 
                     If ocell2.Font.Name.Equals(DBNull.Value) Then
-                        miCurrReportRow = miCurrReportRow
                         moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                         moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                         moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1156,7 +1154,6 @@ Public Class CCompareExcel
 
                     If ocell1.Font.Size.Equals(DBNull.Value) Or ocell2.Font.Size.Equals(DBNull.Value) Then
                         If ocell1.Font.Size.Equals(DBNull.Value) Then
-                            miCurrReportRow = miCurrReportRow
                             moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                             moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                             moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1175,7 +1172,6 @@ Public Class CCompareExcel
                         End If
 
                         If ocell2.Font.Size.Equals(DBNull.Value) Then
-                            miCurrReportRow = miCurrReportRow
                             moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                             moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                             moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1219,7 +1215,6 @@ Public Class CCompareExcel
                     If ocell1.Font.Italic.Equals(DBNull.Value) Or ocell2.Font.Italic.Equals(DBNull.Value) Then
                         If ocell1.Font.Italic.Equals(DBNull.Value) Then
 
-                            miCurrReportRow = miCurrReportRow
                             moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                             moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                             moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1238,7 +1233,6 @@ Public Class CCompareExcel
                         End If
 
                         If ocell2.Font.Italic.Equals(DBNull.Value) Then
-                            miCurrReportRow = miCurrReportRow
                             moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                             moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                             moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1279,7 +1273,6 @@ Public Class CCompareExcel
 
                     If ocell1.Font.Bold.Equals(DBNull.Value) Or ocell2.Font.Bold.Equals(DBNull.Value) Then
                         If ocell1.Font.Bold.Equals(DBNull.Value) Then
-                            miCurrReportRow = miCurrReportRow
                             moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                             moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                             moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1298,7 +1291,6 @@ Public Class CCompareExcel
                         End If
 
                         If ocell2.Font.Bold.Equals(DBNull.Value) Then
-                            miCurrReportRow = miCurrReportRow
                             moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                             moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                             moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1339,7 +1331,6 @@ Public Class CCompareExcel
 
                     If ocell1.Font.Underline.Equals(DBNull.Value) Or ocell2.Font.Underline.Equals(DBNull.Value) Then
                         If ocell1.Font.Underline.Equals(DBNull.Value) Then
-                            miCurrReportRow = miCurrReportRow
                             moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                             moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                             moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
@@ -1358,7 +1349,6 @@ Public Class CCompareExcel
                         End If
 
                         If ocell2.Font.Underline.Equals(DBNull.Value) Then
-                            miCurrReportRow = miCurrReportRow
                             moReportSheet.Cells(miCurrReportRow, 1) = miNextSrNo
                             moReportSheet.Cells(miCurrReportRow, 2) = ocell1.Row()
                             moReportSheet.Cells(miCurrReportRow, 3) = ocell1.Column()
