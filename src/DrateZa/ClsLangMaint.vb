@@ -342,7 +342,6 @@ Public Class ClsLangMaint
     Friend Sub UpdateMessageId()
         ' Resizes the array to the current count. Records above the count are dropped.
         ReDim Preserve mMessageRcd(miLangMsgCnt)
-        miLangMsgCnt = miLangMsgCnt
     End Sub
 
     Public Sub ShowEditor()
