@@ -387,13 +387,13 @@ Public Class cExcelClass
                            ByVal iLogoAlignment As Integer, _
                            ByRef iCurrentRow As Integer, _
                            Optional ByVal iEndColIndex As Integer = 0)
-        Dim iPixelPerInch As Integer
+        Dim iPointsPerInch As Integer
         Dim iShapeCount As Integer
         Dim iRowIndex As Integer
         Dim nRow As MSXL.Range
         Dim iEndColumn As Integer
         Dim nLogoImage As MSXL.Shape
-        iPixelPerInch = GetDefaultPixelPerInch()
+        iPointsPerInch = GetDefaultPointsPerInch()
         ' The logo from sLogoFilePath is added as the last shape on the sheet. A file that
         ' cannot be read fails here, and there is no Try here, so the exception reaches the
         ' caller.
@@ -402,7 +402,7 @@ Public Class cExcelClass
 
         ' Worked example: a 1 inch logo gives 1 * 72 / 12.5 = 5.76, which CInt rounds to 6.
         ' The merged block then spans 7 rows, the current row plus 6.
-        iRowIndex = CInt(nLogoHeight * iPixelPerInch / 12.5)
+        iRowIndex = CInt(nLogoHeight * iPointsPerInch / 12.5)
         If iEndColIndex <> 0 Then
             ' Without an end column the block spans columns 1 to 10.
             nRow = moWorkSheet.Range(moWorkSheet.Cells(iCurrentRow, 1), moWorkSheet.Cells(iCurrentRow + iRowIndex, iEndColIndex))
@@ -2181,18 +2181,18 @@ Public Class cExcelClass
         End Try
     End Sub
 
-    Private Function GetDefaultPixelPerInch() As Integer
-        Dim iPixelPerInch As Integer = 0
+    Private Function GetDefaultPointsPerInch() As Integer
+        Dim iPointsPerInch As Integer = 0
 
         Dim dPointsPerInch As Double
 
         ' InchesToPoints(1) is 72, so this returns 72, not a screen pixel count.
         dPointsPerInch = moExcelApp.InchesToPoints(1)
 
-        iPixelPerInch = CInt(dPointsPerInch)
+        iPointsPerInch = CInt(dPointsPerInch)
 
    
-        Return iPixelPerInch
+        Return iPointsPerInch
 
     End Function
 
