@@ -70,7 +70,7 @@ Public Class frmLogin
     ''' Call this only once per form instance. Each call adds another KeyDown handler to every text
     ''' box, so one Enter would then send one Tab per handler.
     ''' </summary>
-    Private Sub AcceptChanges(ByVal oContainer As Control)
+    Private Sub AddEnterKeyHandlers(ByVal oContainer As Control)
         For Each oCtrl As Control In oContainer.Controls
             If TypeOf oCtrl Is TextBox Then
                 AddHandler oCtrl.KeyDown, AddressOf txt_KeyDown
@@ -79,7 +79,7 @@ Public Class frmLogin
             ' Recurses into nested containers because the text boxes sit inside group boxes, up to
             ' three levels deep under fraSqlServer.
             If Not (oCtrl.Controls.Count = 0) Then
-                AcceptChanges(oCtrl)
+                AddEnterKeyHandlers(oCtrl)
             End If
         Next
     End Sub
@@ -165,7 +165,7 @@ Public Class frmLogin
 
     Private Sub frmLogin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadFormLang()
-        AcceptChanges(Me)
+        AddEnterKeyHandlers(Me)
     End Sub
 
     Private Sub optAccess_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
